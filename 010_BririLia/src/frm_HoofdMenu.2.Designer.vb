@@ -1,0 +1,54 @@
+Partial Class frm_HoofdMenu
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnu_HoofdMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents BestandToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NieuwToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WerkgeverToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WerknemerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents EindeLogisalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GebruikersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WerkgeverToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WerknemerToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LooncodesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GrootboekToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GegevensLicentiehouderToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PeriodeblokToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BerekenenWijzigenBoekenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SerieverwerkingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintenSlipsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BetalenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoonaangifteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JounaalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ProformaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpecificatieVanDeKostprijsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CorrigerenWerkgeverspremiesEnToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WijzigenPeriodedatumInBoekingenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AOOLPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents JaarblokToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoonstaatTipToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OverzichtGrondslagenEnPremiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VerzamelloonstaatToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LijstenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SectorenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InstellingenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BeheerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InfoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LeesMijToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents VersieEnInformatieToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LeveringsvoorwaardenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LogiSalOpHetWebToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LaatsteNieuwsOpLogisalnlToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LaatsteVersieHelpOpHetInternetToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AfdrachtverminderingNietLoongerelateerdToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EindheffingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

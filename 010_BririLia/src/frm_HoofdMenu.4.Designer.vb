@@ -1,0 +1,54 @@
+Partial Class frm_HoofdMenu
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ExporterenWerknemersNaarWordExcelAsciiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ImporterenAdministratiesWgWnVorigToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImporterenAdministratiesAnderPakettViaLoonaangifteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImporterenUrenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BelangrijkNieuwsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChecklistJaarovergangToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents fbd_FindFolder As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents sfd_FindBapi As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents PLOLandbouwToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PLOTabakToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PLOUitzendStiPPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PLOVleesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents PensioenaangifteTKPdetailhandelToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tmi_InstellenMatenKnoppen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LPGAPGToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PLOHorecaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImporterenWerknemerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LpgApgSchoonmaak As ToolStripMenuItem
+    Friend WithEvents tsmUpaVoorZorg As ToolStripMenuItem
+    Friend WithEvents PensioenaangifteBakkersToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PensioenaangifteRecreatieToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents tsmUpaVoorAGH As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As ToolStripSeparator
+    Friend WithEvents ToolStripTextBox1 As ToolStripTextBox
+    Friend WithEvents tsmBerichtenverkeerHelp As ToolStripTextBox
+    Friend WithEvents btnBereken As Button
+    Friend WithEvents BtnPrintenSlips As Button
+    Friend WithEvents btnBetalen As Button
+    Friend WithEvents btnWkr As Button
+    Friend WithEvents btnLA As Button
+    Friend WithEvents btnJournaal As Button
+    Friend WithEvents btnWg As Button
+    Friend WithEvents btnEmp As Button
+    Friend WithEvents btnLooncode As Button
+    Friend WithEvents btnVerwijder As Button
+    Friend WithEvents btnHelp As Button
+    Friend WithEvents btnExit As Button
+    Friend WithEvents myTooltip As ToolTip
+    Friend WithEvents tsmUPAvoorPGB As ToolStripMenuItem
+    Friend WithEvents ApgArchitecten As ToolStripMenuItem
+    Friend WithEvents tsmUpaVoorAZL As ToolStripMenuItem
+    Friend WithEvents tsmPaCentric As ToolStripMenuItem
+    Friend WithEvents SpaWW_toolstripmenuitem As ToolStripMenuItem
+    Friend WithEvents tsm_Cript As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator20 As ToolStripSeparator
+    Friend WithEvents Werkkostenregeling As ToolStripMenuItem
+End Class

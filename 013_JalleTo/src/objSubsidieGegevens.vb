@@ -1,0 +1,11 @@
+''' <summary>
+''' All figures are stored as text, unparsed and unchecked here.
+''' </summary>
+Public Class objSubsidieGegevens
+    Public naam As String
+    Public uren As String
+    Public jaarLoon As String
+    Public leefTijd As String
+    Public toetsLoon As String
+    Public subsidie As String
+End Class
