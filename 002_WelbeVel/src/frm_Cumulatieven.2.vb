@@ -38,7 +38,7 @@ Partial Public Class frm_Cumulatieven
             CumEmp(127) = lgs_GrondslagSvwLoonG.GetalAsFormatted
             CumEmp(177) = lgs_GrondslagSvwLoonB.GetalAsFormatted
             CumEmp(128) = lgs_Grondslag8AG.GetalAsFormatted
-            CumEmp(128) = lgs_Grondslag8AB.GetalAsFormatted
+            CumEmp(178) = lgs_Grondslag8AB.GetalAsFormatted
             CumEmp(129) = lgs_Grondslag9BG.GetalAsFormatted
             CumEmp(179) = lgs_Grondslag9BB.GetalAsFormatted
             CumEmp(130) = lgs_GrondslagNettoG.GetalAsFormatted
@@ -199,7 +199,7 @@ Partial Public Class frm_Cumulatieven
             lgs_GrondslagSvwLoonG.AddValue(CumEmp(127))
             lgs_GrondslagSvwLoonB.AddValue(CumEmp(177))
             lgs_Grondslag8AG.AddValue(CumEmp(128))
-            lgs_Grondslag8AB.AddValue(CumEmp(128))
+            lgs_Grondslag8AB.AddValue(CumEmp(178))
             lgs_Grondslag9BG.AddValue(CumEmp(129))
             lgs_Grondslag9BB.AddValue(CumEmp(179))
             lgs_GrondslagNettoG.AddValue(CumEmp(130))

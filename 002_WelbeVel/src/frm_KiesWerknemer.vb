@@ -50,11 +50,11 @@ Public Class frm_KiesWerknemer
             ErBnaam = ""
 
             If e.KeyCode = Keys.Enter Then
-                If ActiveControl.Name <> "txt_Zoek" Or ActiveControl.Name <> "lst_Werknemers" Then
+                ' Enter in the search box or the employee list is left to their own KeyDown (open).
+                If ActiveControl.Name <> "txt_Zoek" And ActiveControl.Name <> "lst_WerkNemers" Then
                     SendKeys.Send("{TAB}")
+                    e.SuppressKeyPress = True
                 End If
-
-                e.SuppressKeyPress = True
                 Exit Sub
             End If
             ' Key codes 112 and 113 are F1 and F2; both open the help page.
@@ -860,7 +860,7 @@ Public Class frm_KiesWerknemer
             ' User and settings are written out before PrintWerkNemerGegevens.exe starts. The
             ' program receives only the login name and FromWerknemer on its command line.
             lcSchrijfGebruikerEnInstellingen()
-            ErBnaam = Pad & "PrintWerkNemerGegevens.exe"
+            ErBnaam = Pad & "PrintWerknemerGegevens.exe"
             Process.Start(ErBnaam, gebruiker.loginNaam & " FromWerknemer")
         Catch ex As Exception
             ErModule = "Werknemer - frm_KiesWerknemer - cmd_Export_Click"

@@ -114,7 +114,7 @@ Public Class Frm1Wgkies
                 Exit Sub
             End If
 
-            ErBnaam = Pad & WgNr & "\" & WgNr & "wg.dat"
+            ErBnaam = Pad & WgNr & "\" & WgNr & "WG.dat"
             LeesWgStam()
             ' Hide keeps this form and its selection alive while the period step is shown.
             Me.Hide()

@@ -46,7 +46,7 @@ Public Class Frm4Las
             Do While Leg <> ""
                 If Leg <> "." And Leg <> ".." Then
                     ' Compares only the last three characters, case-insensitively, so
-                    ' "aangifte.xml" matches and is stored as "AANGIFTE.XML".
+                    ' "aangifte.xml" matches and is stored as "aangifte.xml".
                     If UCase(Strings.Right(Leg, 3)) = "XML" Then
                         LaatstMap = LaatstMap + 1
                         Best(LaatstMap) = UCase(Leg)

@@ -25,7 +25,7 @@ Public Class Frm7WgEmps
     ''' </summary>
     Private Sub Frm7WgEmps_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Fase = 3 : ErBnaam = Pad & "MASEMP.FIX" : Dim nr As Integer
+            Fase = 3 : ErBnaam = Pad & "masEmp.fix" : Dim nr As Integer
             Using sr As StreamReader = New StreamReader(ErBnaam)
                 Do While Not (sr.EndOfStream)
                     ' nr starts at 0, so the template's first line lands in MasE(1) and MasE(0)
@@ -527,7 +527,7 @@ Verderlezn1:
             MessKop = "SelnoDor Imnport Derden" : MessBody = "Het is mogelijk dat namen met bijzondere leestekens door u aangepast moeten worden." : Antw = MessageBox.Show(MessBody, MessKop, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             ' The settings file is written before instell.exe starts, so keuzeMenu is on disk when
             ' it launches.
-            Fase = 7 : instellingen.keuzeMenu = "VanJaarX" : instellingen.WriteFile(gebruiker) : Fase = 11 : ErBnaam = "Instell.exe" : Shell("instell.exe " & gebruiker.loginNaam, AppWinStyle.NormalFocus)
+            Fase = 7 : instellingen.keuzeMenu = "VanJaarX" : instellingen.WriteFile(gebruiker) : Fase = 11 : ErBnaam = "instell.exe" : Shell("instell.exe " & gebruiker.loginNaam, AppWinStyle.NormalFocus)
             QuitApplication()
         Catch ex As Exception
             ErModule = "LS_Imp3en - frm7WgEmps - Cmd_Volgende" : ErPres()

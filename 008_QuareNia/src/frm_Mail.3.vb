@@ -129,7 +129,7 @@ Partial Public Class frm_Mail
             Dim BestaatFix As Boolean = False
 
             Dim Bnaam As String
-            If File.Exists(Pad & "mailafzs.kop") Then
+            If File.Exists(Pad & "MailAfzs.kop") Then
                 'Als er bestanden zijn dan verdient een 'Vorig' mail de voorkeur
             ElseIf ditJaar = 2019 And File.Exists(Pad & "mail.fix") Then       'Is een Afzender uit 2019             'Maar Is het de eerste keer dan een fix afzender 
                 ' The one-time sender is only imported when Starter found no senders.

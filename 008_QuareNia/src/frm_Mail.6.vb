@@ -116,7 +116,7 @@ Partial Public Class frm_Mail
         BovenSend = False
     End Sub
 
-    Private Sub GPoort_Leave(sender As Object, e As EventArgs)
+    Private Sub GPoort_Leave(sender As Object, e As EventArgs) Handles GPoort.Leave
         Try
             GeneralFunctions.Fase = 0
             GeneralFunctions.ErBnaam = ""
@@ -133,7 +133,7 @@ Partial Public Class frm_Mail
         End Try
     End Sub
 
-    Private Sub btnAfzOpslaan_Click(sender As Object, e As EventArgs)
+    Private Sub btnAfzOpslaan_Click(sender As Object, e As EventArgs) Handles btnAfzOpslaan.Click
         Try
             SchrijfAfzenders(AfzLaatste)
             btnAfzOpslaan.Enabled = False
@@ -143,7 +143,7 @@ Partial Public Class frm_Mail
         End Try
     End Sub
 
-    Private Sub grp_Instellingen_Leave(sender As Object, e As EventArgs)
+    Private Sub grp_Instellingen_Leave(sender As Object, e As EventArgs) Handles grp_Twee.Leave
         Try
             SchrijfAfzNaarBestand()
         Catch ex As Exception
@@ -446,7 +446,7 @@ Afronden:
 
     End Sub
 
-    Private Sub GoogleSignButton_Click(sender As Object, e As EventArgs) Handles GoogleSignButton.Click
+    Private Sub cmd_SmtpSend_Click(sender As Object, e As EventArgs) Handles cmd_SmtpSend.Click, GoogleSignButton.Click
         Dim verzonden As Boolean = False
         Try
             GeneralFunctions.Fase = 0

@@ -35,7 +35,7 @@ Module LayOutGeneral
   Public Sub SchrijfLayoutSlips()
     Try
       Fase = 0 : ErBnaam = ""
-      ErBnaam = Pad + "Layout.kop"
+      ErBnaam = Pad + "layout.kop"
       Fase = 5
       Using LO0 As New StreamWriter(ErBnaam)
         For I = 1 To 6000

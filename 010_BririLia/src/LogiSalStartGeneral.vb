@@ -13,6 +13,8 @@ Module LogiSalStartGeneral
     Public layOutFromLayoutOptions As Boolean = False
     Public LeesLeesmij As Boolean = False
     Public VBLdoen As Boolean = False
+    ' The double quote that the user files put around each value.
+    Public Const Quotes As String = """"
 #End Region
 
 #Region "Main"
@@ -28,6 +30,10 @@ Module LogiSalStartGeneral
             ErBnaam = ""
 
             Fase = 1266
+            ' Pad and the settings are needed below (arguments, openmodu.fix, password) before
+            ' StartAltijd runs.
+            If Not GetStartDirectory() Then Exit Sub
+            gebruiker.ReadFile(instellingen, "")
 
             Fase = 3
             Dim arguments() As String = System.Environment.GetCommandLineArgs
@@ -73,9 +79,8 @@ Module LogiSalStartGeneral
             'Check if module is opened
             Fase = 12
 
-            ' Windows file names ignore case, so checking "OPENMODU.FIX" finds the lowercase file
-            ' created below. The file is created empty.
-            If IO.File.Exists(Pad & "OPENMODU.FIX") Then
+            ' A missing openmodu.fix is created empty.
+            If IO.File.Exists(Pad & "openmodu.fix") Then
             Else
                 ErBnaam = "openmodu.fix"
                 Dim opens As IO.StreamWriter = New IO.StreamWriter(Pad & "openmodu.fix")

@@ -259,7 +259,7 @@ Partial Module PrintenSlipsGeneral
                     ' In all remaining cases the user is asked for a password. Blank input exports
                     ' the PDF without protection.
                     Dim defaultValue As String = ""
-                    Dim response1 As String = InputBox("Geef wachtwoord of leeg", "Wachtwoord", defaultValue)
+                    Dim response1 As String = Interaction.InputBox("Geef wachtwoord of leeg", "Wachtwoord", defaultValue)
                     If response1 Is "" Or response1.Trim = "" Then response1 = defaultValue
                     If response1 = "" Then
                         report.Export(Pad + WgNr + "\" + pdfNaam, True)

@@ -1,6 +1,7 @@
 Imports SelnoDor
 Imports LogiSal.GeneralFunctions
 Imports LogiSal.ReportFunctions
+Imports SelnoDor.ReportFunctions
 
 Partial Module PrintenSlipsGeneral
 
@@ -163,7 +164,7 @@ Partial Module PrintenSlipsGeneral
 
     End Sub
 
-    Public Sub GridInstellingen(table As C1.C1Preview.RenderTable, Gridwelniet As String, GridKaderKleur As String, GridAchtergrondKleur As String, DitIsCijferdeel As Boolean)
+    Public Sub GridInstellingen(table As C1.C1Preview.RenderTable, Gridwelniet As String, GridKaderKleur As String, GridAchtergrondKleur As String, Optional DitIsCijferdeel As Boolean = False)
         Try
             Fase = 3
             ErBNaam = Gridwelniet

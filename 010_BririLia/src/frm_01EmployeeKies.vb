@@ -745,7 +745,7 @@ Public Class frm_01EmployeeKies
             VBLdoen = True
             Oude = WgNr
             Dim info = New ProcessStartInfo()
-            info.FileName = Pad & "JALLETO.EXE"
+            info.FileName = Pad & "jalleTo.exe"
             info.Arguments = "VBLDOEN " & periodeKeuze.ToString & " " & WgNr
             info.WindowStyle = ProcessWindowStyle.Hidden
             ' Process.Start returns without waiting, so the steps below run while JALLETO.EXE may

@@ -175,7 +175,7 @@ Public Class frm_01Keuze
                 DSteller += 1
                 ' Every selected slip points to the same employee file; only the slip name in
                 ' DS(n, 2) tells them apart.
-                DS(DSteller, 1) = Pad & WgNr & "\" & WgNr & "sl" & EmpNr & ".dat"        ' dir\wgnrsl####.DAT
+                DS(DSteller, 1) = Pad & WgNr & "\" & WgNr & "SL" & EmpNr & ".dat"        ' dir\wgnrsl####.DAT
                 ' SubItems(5) holds SL(1, 4) as added by FillListView, the same value KiesSlip
                 ' stores in DS(n, 2), so the subitem order there must not change.
                 DS(DSteller, 2) = lvw_Slips.Items(idx).SubItems(5).Text                 ' Neem de slipnamen uit de listview
@@ -313,7 +313,7 @@ Public Class frm_01Keuze
                     ' SK and DS rows are numbered from 1 in the same order as the list rows, which
                     ' the print buttons rely on.
                     SK(slipNummer) = SL(1, 4)
-                    DS(slipNummer, 1) = Pad & WgNr & "\" & WgNr & "sl" & EmpNr & ".dat"
+                    DS(slipNummer, 1) = Pad & WgNr & "\" & WgNr & "SL" & EmpNr & ".dat"
                     DS(slipNummer, 2) = SL(1, 4)
                     DSteller = slipNummer
                 End If

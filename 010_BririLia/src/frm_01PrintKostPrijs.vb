@@ -342,7 +342,7 @@ Public Class frm_01PrintKostPrijs
             Dim bestandsNaam As String = ""
             ' The file name depends on the global WgNr and EmpNr. They must still point at the
             ' slip's employer and employee when the form closes.
-            bestandsNaam = Pad & WgNr & "\" & WgNr & "sl" & EmpNr & ".dat"
+            bestandsNaam = Pad & WgNr & "\" & WgNr & "SL" & EmpNr & ".dat"
             ErBnaam = bestandsNaam
             Dim allelienen As New List(Of String)(IO.File.ReadAllLines(bestandsNaam))
 

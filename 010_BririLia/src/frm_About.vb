@@ -79,30 +79,30 @@ Public Class frm_About
 
 
             '   20191219 ophalen versienummer LogiSal 2019 Loonaangifte.exe
-            If File.Exists(Pad & "loonaangifte.EXE") Then
+            If File.Exists(Pad & "loonaangifte.exe") Then
                 Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "loonaangifte.exe")
-                lblBV1nm.Text = "Loonaangifte.exe"
+                lblBV1nm.Text = "loonaangifte.exe"
                 lblBV1Versie.Text = "Versie " & myFVI.FileVersion
             End If
-            If File.Exists(Pad & "UPA.EXE") Then
+            If File.Exists(Pad & "upa.exe") Then
                 Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "upa.exe")
-                lblBV2nm.Text = "UPA.exe"
+                lblBV2nm.Text = "upa.exe"
                 lblBV2Versie.Text = "Versie " & myFVI.FileVersion
             End If
-            If File.Exists(Pad & "APG.EXE") Then
-                Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "apg.exe")
+            If File.Exists(Pad & "APG.exe") Then
+                Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "APG.exe")
                 lblBV3nm.Text = "APG.exe"
                 lblBV3Versie.Text = "Versie " & myFVI.FileVersion
             End If
-            If File.Exists(Pad & "Pensaang.EXE") Then
+            If File.Exists(Pad & "pensaang.exe") Then
                 Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "pensaang.exe")
                 ' The shown name differs from the file that is read, so renaming here changes only
                 ' the display.
                 lblBV4nm.Text = "PA.exe"
                 lblBV4Versie.Text = "Versie " & myFVI.FileVersion
             End If
-            If File.Exists(Pad & "PLODIV.EXE") Then
-                Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "PLODIV.exe")
+            If File.Exists(Pad & "PloDiv.exe") Then
+                Dim myFVI As FileVersionInfo = FileVersionInfo.GetVersionInfo(Pad & "PloDiv.exe")
                 lblBV5nm.Text = "PLO.exe"
                 lblBV5Versie.Text = "Versie " & myFVI.FileVersion
             End If

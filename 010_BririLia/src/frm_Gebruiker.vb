@@ -182,8 +182,9 @@ Public Class frm_Gebruiker
 
       gebruikerToEdit.WriteFile(False)
 
-      Dispose()
+      ' Closed before it is disposed: disposed first, Mono leaves the forms under this dialog disabled.
       Close()
+      Dispose()
 
     Catch ex As Exception
       ErModule = procName : ErPres() : Exit Sub

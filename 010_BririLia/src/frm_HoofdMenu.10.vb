@@ -170,7 +170,7 @@ Partial Public Class frm_HoofdMenu
             instellingen.keuzeMenu = "78"
             instellingen.WriteFile(gebruiker)
             Fase = 817
-            ErBnaam = Pad & "UPA.EXE"
+            ErBnaam = Pad & "upa.exe"
             Process.Start(ErBnaam, gebruiker.loginNaam)
         Catch ex As Exception
             ErModule = "LS_LogiSalStart - frm_HoofdMenu - UPAvoorPGB_Click"
@@ -201,7 +201,7 @@ Partial Public Class frm_HoofdMenu
             instellingen.keuzeMenu = "71"
             instellingen.WriteFile(gebruiker)
             Fase = 817
-            ErBnaam = Pad & "UPA.EXE"
+            ErBnaam = Pad & "upa.exe"
             Process.Start(ErBnaam, gebruiker.loginNaam)
         Catch ex As Exception
             ErModule = "LS_LogiSalStart - frm_HoofdMenu - UPAvoorPFZW"

@@ -101,7 +101,7 @@ Partial Public Class frm_HoofdMenu
 			' Without a second argument, loonstaat.exe gets only the login name. Windows file
 			' names ignore case, so this is the same program the report handlers start with a
 			' code.
-			erBnaam = Pad & "LoonStaat.exe"
+			erBnaam = Pad & "loonstaat.exe"
 			System.Diagnostics.Process.Start(erBnaam, gebruiker.loginNaam)
 		Catch ex As Exception
 			ErModule = "LS_LogiSalStart - frm_HoofdMenu - LoonstaatTipToolStripMenuItem_Click"

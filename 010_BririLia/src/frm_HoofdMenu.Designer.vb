@@ -21,7 +21,7 @@ Partial Class frm_HoofdMenu
         Me.GrootboekToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.GegevensLicentiehouderToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.EindeSelnodorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.EindeLogisalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PeriodeblokToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BerekenenWijzigenBoekenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SerieverwerkingToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -77,7 +77,7 @@ Partial Class frm_HoofdMenu
         Me.JaarovergangToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.BelangrijkNieuwsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChecklistJaarovergangToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LijstenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChecklistAlgemeenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ChecklistBoekingenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -98,10 +98,10 @@ Partial Class frm_HoofdMenu
         Me.ToolStripSeparator11 = New System.Windows.Forms.ToolStripSeparator()
         Me.FondsenDoorkoppelenNaarAlleInhoudingenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator12 = New System.Windows.Forms.ToolStripSeparator()
-        Me.InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.InformatieOverSectorenbranchesInLogiSalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NieuweAdministratieInEenSectorMakenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.InstellingenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SleutelLicentieSelnoDorToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SleutelLicentieLogiSalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.GegevensLicentiehouderToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator13 = New System.Windows.Forms.ToolStripSeparator()
         Me.WachtwoordToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -134,18 +134,18 @@ Partial Class frm_HoofdMenu
         Me.ImporterenUrenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ImporterenWerknemerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.InfoToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.tsmSelnoDorBestellen = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmLogiSalBestellen = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmFactVolgendJaar = New System.Windows.Forms.ToolStripMenuItem()
         Me.LeesMijToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VersieEnInformatieToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.LeveringsvoorwaardenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator5 = New System.Windows.Forms.ToolStripSeparator()
-        Me.SelnoDorOpHetWebToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.LogiSalOpHetWebToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmSalariszaken = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmClouddossier = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmLogiPoort = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
-        Me.LaatsteNieuwsOpSelnodornlToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.LaatsteNieuwsOpLogisalnlToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
         Me.LaatsteVersieHelpOpHetInternetToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.fbd_FindFolder = New System.Windows.Forms.FolderBrowserDialog()
@@ -181,7 +181,7 @@ Partial Class frm_HoofdMenu
         '
         'BestandToolStripMenuItem
         '
-        Me.BestandToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NieuwToolStripMenuItem, Me.OpenenToolStripMenuItem, Me.ToolStripSeparator1, Me.EindeSelnodorToolStripMenuItem})
+        Me.BestandToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NieuwToolStripMenuItem, Me.OpenenToolStripMenuItem, Me.ToolStripSeparator1, Me.EindeLogisalToolStripMenuItem})
         Me.BestandToolStripMenuItem.Name = "BestandToolStripMenuItem"
         Me.BestandToolStripMenuItem.Size = New System.Drawing.Size(58, 17)
         Me.BestandToolStripMenuItem.Text = "&Bestand"
@@ -257,12 +257,12 @@ Partial Class frm_HoofdMenu
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.ToolStripSeparator1.Size = New System.Drawing.Size(171, 6)
         '
-        'EindeSelnodorToolStripMenuItem
+        'EindeLogisalToolStripMenuItem
         '
-        Me.EindeSelnodorToolStripMenuItem.Name = "EindeSelnodorToolStripMenuItem"
-        Me.EindeSelnodorToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.X), System.Windows.Forms.Keys)
-        Me.EindeSelnodorToolStripMenuItem.Size = New System.Drawing.Size(174, 22)
-        Me.EindeSelnodorToolStripMenuItem.Text = "Einde SelnoDor"
+        Me.EindeLogisalToolStripMenuItem.Name = "EindeLogisalToolStripMenuItem"
+        Me.EindeLogisalToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.X), System.Windows.Forms.Keys)
+        Me.EindeLogisalToolStripMenuItem.Size = New System.Drawing.Size(174, 22)
+        Me.EindeLogisalToolStripMenuItem.Text = "Einde SelnoDor"
         '
         'PeriodeblokToolStripMenuItem
         '
@@ -587,7 +587,7 @@ Partial Class frm_HoofdMenu
         '
         'JaarovergangToolStripMenuItem
         '
-        Me.JaarovergangToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BelangrijkNieuwsToolStripMenuItem, Me.ChecklistJaarovergangToolStripMenuItem, Me.ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem})
+        Me.JaarovergangToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BelangrijkNieuwsToolStripMenuItem, Me.ChecklistJaarovergangToolStripMenuItem, Me.ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem})
         Me.JaarovergangToolStripMenuItem.Name = "JaarovergangToolStripMenuItem"
         Me.JaarovergangToolStripMenuItem.Size = New System.Drawing.Size(286, 22)
         Me.JaarovergangToolStripMenuItem.Text = "Jaarovergang"
@@ -604,11 +604,11 @@ Partial Class frm_HoofdMenu
         Me.ChecklistJaarovergangToolStripMenuItem.Size = New System.Drawing.Size(329, 22)
         Me.ChecklistJaarovergangToolStripMenuItem.Text = "Checklist jaarovergang"
         '
-        'ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem
+        'ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem
         '
-        Me.ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem.Name = "ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem"
-        Me.ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem.Size = New System.Drawing.Size(329, 22)
-        Me.ImporterenAdmnistratiesWgWnSelnoDorVorigJaarToolStripMenuItem.Text = "Importeren administraties (Wg/Wn) SelnoDor vorig jaar"
+        Me.ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem.Name = "ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem"
+        Me.ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem.Size = New System.Drawing.Size(329, 22)
+        Me.ImporterenAdmnistratiesWgWnLogiSalVorigJaarToolStripMenuItem.Text = "Importeren administraties (Wg/Wn) SelnoDor vorig jaar"
         '
         'LijstenToolStripMenuItem
         '
@@ -690,7 +690,7 @@ Partial Class frm_HoofdMenu
         '
         'SectorenToolStripMenuItem
         '
-        Me.SectorenToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SectorlijstToolStripMenuItem, Me.FondsenlijstToolStripMenuItem, Me.ControlelijstKoppelingenMetInhoudingenToolStripMenuItem, Me.ToolStripSeparator11, Me.FondsenDoorkoppelenNaarAlleInhoudingenToolStripMenuItem, Me.ToolStripSeparator12, Me.InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem, Me.NieuweAdministratieInEenSectorMakenToolStripMenuItem})
+        Me.SectorenToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SectorlijstToolStripMenuItem, Me.FondsenlijstToolStripMenuItem, Me.ControlelijstKoppelingenMetInhoudingenToolStripMenuItem, Me.ToolStripSeparator11, Me.FondsenDoorkoppelenNaarAlleInhoudingenToolStripMenuItem, Me.ToolStripSeparator12, Me.InformatieOverSectorenbranchesInLogiSalToolStripMenuItem, Me.NieuweAdministratieInEenSectorMakenToolStripMenuItem})
         Me.SectorenToolStripMenuItem.Name = "SectorenToolStripMenuItem"
         Me.SectorenToolStripMenuItem.Size = New System.Drawing.Size(62, 17)
         Me.SectorenToolStripMenuItem.Text = "&Sectoren"
@@ -729,11 +729,11 @@ Partial Class frm_HoofdMenu
         Me.ToolStripSeparator12.Name = "ToolStripSeparator12"
         Me.ToolStripSeparator12.Size = New System.Drawing.Size(384, 6)
         '
-        'InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem
+        'InformatieOverSectorenbranchesInLogiSalToolStripMenuItem
         '
-        Me.InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem.Name = "InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem"
-        Me.InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem.Size = New System.Drawing.Size(387, 22)
-        Me.InformatieOverSectorenbranchesInSelnoDorToolStripMenuItem.Text = "Informatie over sectoren (branches) in SelnoDor"
+        Me.InformatieOverSectorenbranchesInLogiSalToolStripMenuItem.Name = "InformatieOverSectorenbranchesInLogiSalToolStripMenuItem"
+        Me.InformatieOverSectorenbranchesInLogiSalToolStripMenuItem.Size = New System.Drawing.Size(387, 22)
+        Me.InformatieOverSectorenbranchesInLogiSalToolStripMenuItem.Text = "Informatie over sectoren (branches) in SelnoDor"
         '
         'NieuweAdministratieInEenSectorMakenToolStripMenuItem
         '
@@ -743,16 +743,16 @@ Partial Class frm_HoofdMenu
         '
         'InstellingenToolStripMenuItem
         '
-        Me.InstellingenToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SleutelLicentieSelnoDorToolStripMenuItem, Me.GegevensLicentiehouderToolStripMenuItem1, Me.ToolStripSeparator13, Me.WachtwoordToolStripMenuItem, Me.PrinterstandaardToolStripMenuItem, Me.EmailInstellingenToolStripMenuItem, Me.tmi_InstellenMatenKnoppen, Me.LayoutSalarisspecificatieToolStripMenuItem, Me.ToolStripSeparator14, Me.MinimumlonenToolStripMenuItem})
+        Me.InstellingenToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SleutelLicentieLogiSalToolStripMenuItem, Me.GegevensLicentiehouderToolStripMenuItem1, Me.ToolStripSeparator13, Me.WachtwoordToolStripMenuItem, Me.PrinterstandaardToolStripMenuItem, Me.EmailInstellingenToolStripMenuItem, Me.tmi_InstellenMatenKnoppen, Me.LayoutSalarisspecificatieToolStripMenuItem, Me.ToolStripSeparator14, Me.MinimumlonenToolStripMenuItem})
         Me.InstellingenToolStripMenuItem.Name = "InstellingenToolStripMenuItem"
         Me.InstellingenToolStripMenuItem.Size = New System.Drawing.Size(74, 17)
         Me.InstellingenToolStripMenuItem.Text = "I&nstellingen"
         '
-        'SleutelLicentieSelnoDorToolStripMenuItem
+        'SleutelLicentieLogiSalToolStripMenuItem
         '
-        Me.SleutelLicentieSelnoDorToolStripMenuItem.Name = "SleutelLicentieSelnoDorToolStripMenuItem"
-        Me.SleutelLicentieSelnoDorToolStripMenuItem.Size = New System.Drawing.Size(302, 22)
-        Me.SleutelLicentieSelnoDorToolStripMenuItem.Text = "Sleutel licentie SelnoDor"
+        Me.SleutelLicentieLogiSalToolStripMenuItem.Name = "SleutelLicentieLogiSalToolStripMenuItem"
+        Me.SleutelLicentieLogiSalToolStripMenuItem.Size = New System.Drawing.Size(302, 22)
+        Me.SleutelLicentieLogiSalToolStripMenuItem.Text = "Sleutel licentie SelnoDor"
         '
         'GegevensLicentiehouderToolStripMenuItem1
         '
@@ -944,17 +944,17 @@ Partial Class frm_HoofdMenu
         '
         'InfoToolStripMenuItem
         '
-        Me.InfoToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmSelnoDorBestellen, Me.tsmFactVolgendJaar, Me.LeesMijToolStripMenuItem, Me.VersieEnInformatieToolStripMenuItem, Me.LeveringsvoorwaardenToolStripMenuItem, Me.ToolStripSeparator5, Me.SelnoDorOpHetWebToolStripMenuItem, Me.tsmSalariszaken, Me.tsmClouddossier, Me.tsmLogiPoort, Me.ToolStripSeparator6, Me.LaatsteNieuwsOpSelnodornlToolStripMenuItem, Me.ToolStripSeparator7, Me.LaatsteVersieHelpOpHetInternetToolStripMenuItem})
+        Me.InfoToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmLogiSalBestellen, Me.tsmFactVolgendJaar, Me.LeesMijToolStripMenuItem, Me.VersieEnInformatieToolStripMenuItem, Me.LeveringsvoorwaardenToolStripMenuItem, Me.ToolStripSeparator5, Me.LogiSalOpHetWebToolStripMenuItem, Me.tsmSalariszaken, Me.tsmClouddossier, Me.tsmLogiPoort, Me.ToolStripSeparator6, Me.LaatsteNieuwsOpLogisalnlToolStripMenuItem, Me.ToolStripSeparator7, Me.LaatsteVersieHelpOpHetInternetToolStripMenuItem})
         Me.InfoToolStripMenuItem.Name = "InfoToolStripMenuItem"
         Me.InfoToolStripMenuItem.Size = New System.Drawing.Size(39, 17)
         Me.InfoToolStripMenuItem.Text = "In&fo"
         '
-        'tsmSelnoDorBestellen
+        'tsmLogiSalBestellen
         '
-        Me.tsmSelnoDorBestellen.Name = "tsmSelnoDorBestellen"
-        Me.tsmSelnoDorBestellen.Size = New System.Drawing.Size(282, 22)
-        Me.tsmSelnoDorBestellen.Text = "Bestel SelnoDor nu!"
-        Me.tsmSelnoDorBestellen.Visible = False
+        Me.tsmLogiSalBestellen.Name = "tsmLogiSalBestellen"
+        Me.tsmLogiSalBestellen.Size = New System.Drawing.Size(282, 22)
+        Me.tsmLogiSalBestellen.Text = "Bestel SelnoDor nu!"
+        Me.tsmLogiSalBestellen.Visible = False
         '
         'tsmFactVolgendJaar
         '
@@ -988,12 +988,12 @@ Partial Class frm_HoofdMenu
         Me.ToolStripSeparator5.Name = "ToolStripSeparator5"
         Me.ToolStripSeparator5.Size = New System.Drawing.Size(279, 6)
         '
-        'SelnoDorOpHetWebToolStripMenuItem
+        'LogiSalOpHetWebToolStripMenuItem
         '
-        Me.SelnoDorOpHetWebToolStripMenuItem.Name = "SelnoDorOpHetWebToolStripMenuItem"
-        Me.SelnoDorOpHetWebToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
-        Me.SelnoDorOpHetWebToolStripMenuItem.Size = New System.Drawing.Size(282, 22)
-        Me.SelnoDorOpHetWebToolStripMenuItem.Text = "productsite.example"
+        Me.LogiSalOpHetWebToolStripMenuItem.Name = "LogiSalOpHetWebToolStripMenuItem"
+        Me.LogiSalOpHetWebToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
+        Me.LogiSalOpHetWebToolStripMenuItem.Size = New System.Drawing.Size(282, 22)
+        Me.LogiSalOpHetWebToolStripMenuItem.Text = "productsite.example"
         '
         'tsmSalariszaken
         '
@@ -1018,12 +1018,12 @@ Partial Class frm_HoofdMenu
         Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
         Me.ToolStripSeparator6.Size = New System.Drawing.Size(279, 6)
         '
-        'LaatsteNieuwsOpSelnodornlToolStripMenuItem
+        'LaatsteNieuwsOpLogisalnlToolStripMenuItem
         '
-        Me.LaatsteNieuwsOpSelnodornlToolStripMenuItem.Name = "LaatsteNieuwsOpSelnodornlToolStripMenuItem"
-        Me.LaatsteNieuwsOpSelnodornlToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
-        Me.LaatsteNieuwsOpSelnodornlToolStripMenuItem.Size = New System.Drawing.Size(282, 22)
-        Me.LaatsteNieuwsOpSelnodornlToolStripMenuItem.Text = "Laatste nieuws op productsite.example"
+        Me.LaatsteNieuwsOpLogisalnlToolStripMenuItem.Name = "LaatsteNieuwsOpLogisalnlToolStripMenuItem"
+        Me.LaatsteNieuwsOpLogisalnlToolStripMenuItem.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N), System.Windows.Forms.Keys)
+        Me.LaatsteNieuwsOpLogisalnlToolStripMenuItem.Size = New System.Drawing.Size(282, 22)
+        Me.LaatsteNieuwsOpLogisalnlToolStripMenuItem.Text = "Laatste nieuws op productsite.example"
         '
         'ToolStripSeparator7
         '

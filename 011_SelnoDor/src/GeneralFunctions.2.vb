@@ -83,7 +83,7 @@ Partial Public Class GeneralFunctions
             If Bulken Then Return False
             CBO = 0
             Fase = 23
-            Using fl As New StreamReader(Pad & "OPENBEST.FIX")
+            Using fl As New StreamReader(Pad & "openbest.fix")
                 Do While Not fl.EndOfStream
                     j = j + 1
                     ' Quotes are removed and names are compared without regard to case. Oude is

@@ -12,7 +12,7 @@ Partial Public Class GeneralFunctions
             ErBnaam = ""
             i = 1
             k = 0
-            ErBnaam = Pad & WgNr & "\" & WgNr & "LK" & EmpNr & ".DAT"
+            ErBnaam = Pad & WgNr & "\" & WgNr & "LK" & EmpNr & ".dat"
             ' On a two-dimensional array, this clears the first 155 elements in row-major order.
             Array.Clear(Wlk, 0, 155)
             Fase = 6
@@ -435,7 +435,7 @@ Partial Public Class GeneralFunctions
         Dim j As Integer
         Try
             Fase = 0
-            ErBnaam = Pad & WgNr & "\" & WgNr & "Afd.dat"
+            ErBnaam = Pad & WgNr & "\" & WgNr & "afd.dat"
             Using sr As New StreamReader(ErBnaam)
                 ' The first 100 lines are departments and the next 50 go to BHP, so the file needs
                 ' at least 150 lines.
@@ -491,7 +491,7 @@ Partial Public Class GeneralFunctions
             Fase = 0
             ErBnaam = ""
             k = 0
-            ErBnaam = Pad & WgNr & "\" & WgNr & "wg.dat"
+            ErBnaam = Pad & WgNr & "\" & WgNr & "WG.dat"
             Fase = 14
             Using sr As New StreamReader(ErBnaam)
                 While Not sr.EndOfStream

@@ -148,7 +148,7 @@ Partial Public Class GeneralFunctions
             Fase = 0
             ErBnaam = ""
             Fase = 15
-            ErBnaam = Pad & WgNr & "\" & WgNr & "reser.dat"
+            ErBnaam = Pad & WgNr & "\" & WgNr & "RESER.DAT"
             sw = New StreamWriter(ErBnaam) ' WGReserving openen ( OUTPUT ) ....
             Using sw
                 ' The file holds 9 × 30 = 270 lines, written row by row, so ResStam must reach (9,

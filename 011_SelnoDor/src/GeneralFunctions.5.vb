@@ -646,7 +646,7 @@ Partial Public Class GeneralFunctions
     ''' With returnNothing set, a zero value gives Nothing. String.Format without a provider uses
     ''' the current culture.
     ''' </summary>
-    Public Shared Function FormatNumber(value As Double, numberOfDecimals As Integer, Optional returnNothing As Boolean = False, Optional noNumberGroupSeperator As Boolean = False, Optional verwijderLaatsteNullen As Boolean = False, Optional minimumDecimals As Integer = 0) As String
+    Public Shared Function FormatNumber(value As Double, Optional numberOfDecimals As Integer = 2, Optional returnNothing As Boolean = False, Optional noNumberGroupSeperator As Boolean = False, Optional verwijderLaatsteNullen As Boolean = False, Optional minimumDecimals As Integer = 0) As String
 
 
         Dim mask As String
@@ -706,7 +706,7 @@ Partial Public Class GeneralFunctions
 
     End Function
 
-    Public Shared Function FormatNumber(value As String, numberOfDecimals As Integer, Optional returnNothing As Boolean = False, Optional noNumberGroupSeperator As Boolean = False, Optional verwijderLaatsteNullen As Boolean = False, Optional minimumDecimals As Integer = 0) As String
+    Public Shared Function FormatNumber(value As String, Optional numberOfDecimals As Integer = 2, Optional returnNothing As Boolean = False, Optional noNumberGroupSeperator As Boolean = False, Optional verwijderLaatsteNullen As Boolean = False, Optional minimumDecimals As Integer = 0) As String
 
 
         Dim mask As String

@@ -46,7 +46,7 @@ Partial Public Class GeneralFunctions
             Fase = 0
             ErBnaam = ""
 
-            Using lees As StreamReader = New StreamReader(Pad & "OPENMODU.FIX")
+            Using lees As StreamReader = New StreamReader(Pad & "openmodu.fix")
                 While Not lees.EndOfStream
                     regel = lees.ReadLine().Replace("""", "")
                     ' The match ignores case and double quotes.
@@ -78,7 +78,7 @@ Partial Public Class GeneralFunctions
 
         Try
             Fase = 0
-            ErBnaam = Pad & "OpenModu.Fix"
+            ErBnaam = Pad & "openmodu.fix"
 
             If writeFile Then
                 Using lees = New StreamReader(ErBnaam)
@@ -388,7 +388,7 @@ Partial Public Class GeneralFunctions
             ' The user picks a directory by number, with 1 as the default. Non-numeric or
             ' out-of-range input throws, and the catch returns an empty string. An empty file
             ' gives no entries, so any choice ends the same way.
-            keuze = InputBox(msg, "SelnoDor", 1)
+            keuze = Interaction.InputBox(msg, "SelnoDor", 1)
             directory = dirList(keuze - 1).ToString
 
             Return directory

@@ -13,6 +13,11 @@ Partial Public Class GeneralFunctions
         ToStart
         ToEnd
         ToUserposition
+        Left = ToStart
+        Links = ToStart
+        prepend = ToStart
+        Right = ToEnd
+        rijEnd = ToEnd
     End Enum
 
     Public Enum returnType
@@ -22,6 +27,9 @@ Partial Public Class GeneralFunctions
         uren
         minuten
         seconden
+        Days = dagen
+        returnTotaalDagen = dagen
+        Gen = dagen
     End Enum
 
     Public Structure sOlpInformatie

@@ -141,7 +141,7 @@ Partial Public Class GeneralFunctions
     ''' ToUserposition never shortens. For example, "42" padded with "0" to 5 at the start gives
     ''' "00042".
     ''' </summary>
-    Public Shared Function AddCharToString(WithString As String, Character As String, MaxLength As Integer, startPosition As StartPosition, Optional Position As Integer = Nothing) As String
+    Public Shared Function AddCharToString(WithString As String, Character As String, MaxLength As Integer, Optional startPosition As StartPosition = StartPosition.ToEnd, Optional Position As Integer = Nothing) As String
         Try
             ErBnaam = WithString
             Fase = 0
@@ -271,13 +271,13 @@ Partial Public Class GeneralFunctions
                     QuitApplication()
                 End If
             End If
+            Fase = 20
+            gebruiker.ReadFile(instellingen, "")
             ' The demo flag is set for any office name containing DEMONSTRATIE, in any case. It is
             ' never cleared here.
             If instellingen.naamKantoor.ToUpper.IndexOf("DEMONSTRATIE") <> -1 Then
                 DemoVersie = True
             End If
-            Fase = 20
-            gebruiker.ReadFile(instellingen, "")
             ' opties is padded with "0" to at least 13 characters so fixed-position reads stay
             ' inside the string. A longer value is left as it is.
             While instellingen.opties.Length < 13
@@ -355,7 +355,7 @@ Partial Public Class GeneralFunctions
     Public Shared Sub LeesAlgpercFix()
         Try
             Fase = 0
-            ErBnaam = Pad & "ALGPERC.FIX"
+            ErBnaam = Pad & "algperc.fix"
             Dim xTekstregel As String
             Dim xControleTeller As Integer
             Using reader As New StreamReader(ErBnaam)

@@ -25,6 +25,9 @@ Public Class ReportFunctions
         Werkgever
         Werknemer
         Pagina
+        Adres = Werknemer
+        Slip = Pagina
+        VelShrink = Pagina
     End Enum
 
 
@@ -539,7 +542,7 @@ Public Class ReportFunctions
     ''' Does nothing when no table with this name exists. The table is looked up again on every
     ''' call.
     ''' </summary>
-    Sub FillTableCell(report As C1PrintDocument, tableName As String, value As String, row As Integer, column As Integer, Optional fontBold As Boolean = False)
+    Sub FillTableCell(report As C1PrintDocument, tableName As String, value As String, row As Integer, Optional column As Integer = 0, Optional fontBold As Boolean = False)
         Dim table As RenderTable = Nothing
         Try
             table = FindTable(report, tableName)

@@ -25,7 +25,7 @@ Partial Public Class frm_03KeuzePeriode
             ErBnaam = ""
 
             'Berekening: totalen Blok: Wettelijk or Business objLoonstaat en objLoonstaat trappen 
-            If (LoonStaatGeneral.blokLoonStaatWettelijk = True Or LoonStaatGeneral.blokLoonStaatSelnoDor = True) And Not LoonStaatWerkNemer.listWettelijkeLoonStaat.Count = 0 Then
+            If (LoonStaatGeneral.blokLoonStaatWettelijk = True Or LoonStaatGeneral.blokLoonStaatLogiSal = True) And Not LoonStaatWerkNemer.listWettelijkeLoonStaat.Count = 0 Then
                 ' Runs when either the statutory or the business flag is on. Both flags lead to
                 ' the same list and the same single total row.
                 Dim objPeriodiekTOT As New objWettelijkeLoonStaat

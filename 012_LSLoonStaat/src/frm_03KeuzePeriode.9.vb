@@ -35,8 +35,8 @@ Partial Public Class frm_03KeuzePeriode
             If blokLoonStaatWettelijk = True Then
                 LoonstaatWettelijk2Csv(loonStaatPrint, data)
             End If
-            If blokLoonStaatSelnoDor = True Then
-                LoonstaatSelnoDor2Csv(loonStaatPrint, data)
+            If blokLoonStaatLogiSal = True Then
+                LoonstaatLogiSal2Csv(loonStaatPrint, data)
             End If
             If blokInhoudingenWn = True Then
                 InhoudingenWn2Csv(loonStaatPrint, data)

@@ -72,7 +72,7 @@ Partial Public Class frm_03KeuzePeriode
 
 #Region " Form "
 
-    Private Sub frm_03KeuzePeriode_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frm_03KeuzePeriode_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
 
             Me.cmd_Printen.Text = "&Printen"
@@ -88,7 +88,7 @@ Partial Public Class frm_03KeuzePeriode
         End Try
     End Sub
 
-    Private Sub frm_03KeuzePeriode_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frm_03KeuzePeriode_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             Fase = 0
             Erbnaam = ""
@@ -105,7 +105,7 @@ Partial Public Class frm_03KeuzePeriode
         End Try
     End Sub
 
-    Private Sub frm_03KeuzePeriode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frm_03KeuzePeriode_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             Fase = 0
             Erbnaam = ""
@@ -128,7 +128,7 @@ Partial Public Class frm_03KeuzePeriode
         End Try
     End Sub
 
-    Private Sub frm_03KeuzePeriode_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frm_03KeuzePeriode_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Fase = 0
             Erbnaam = ""

@@ -268,7 +268,7 @@ Partial Public Class frmEmolu
                 ' previous period. Padding with spaces makes a short string read as not set. For
                 ' four-week schoonmaak at 21 or 67, and four-week bouw at 67, the notice shows
                 ' even when flag 1 is off.
-                If Left(WG(43) & " ", 1) = "1" Then
+                If Strings.Left(WG(43) & " ", 1) = "1" Then
                     trouwdatumErgJarig = True
                 ElseIf Val(Emp(90)) = 2 And (Leeftijd = 21 Or Leeftijd = 67) And SectorSchoonmaak Then
                     trouwdatumErgJarig = True
@@ -493,7 +493,7 @@ Partial Public Class frmEmolu
                             ' the hire date (if Dmid) to the dismissal date (if Dmud).
                             Dim RVRUren As Double = BepaalRoosterUren(ConvDatum(PerBeginDdVoorCorrInDienst),
                                                         ConvDatum(PerDatum),
-                                                        Val(Left(Emp(86), 4)) / 100,
+                                                        Val(Strings.Left(Emp(86), 4)) / 100,
                                                         Val(Mid(Emp(86), 5, 4)) / 100,
                                                         Val(Mid(Emp(86), 9, 4)) / 100,
                                                         Val(Mid(Emp(86), 13, 4)) / 100,
@@ -512,7 +512,7 @@ Partial Public Class frmEmolu
 
                             Dim totRoosterUren As Double = BepaalRoosterUren(ConvDatum(Oude),
                                                         ConvDatum(pDuringDateEnd),
-                                                        Val(Left(Emp(86), 4)) / 100,
+                                                        Val(Strings.Left(Emp(86), 4)) / 100,
                                                         Val(Mid(Emp(86), 5, 4)) / 100,
                                                         Val(Mid(Emp(86), 9, 4)) / 100,
                                                         Val(Mid(Emp(86), 13, 4)) / 100,
@@ -900,8 +900,8 @@ Partial Public Class frmEmolu
                 ' Each of Emp(111) to Emp(119) holds cents in its last seven characters, with a
                 ' trailing "-" for negative. Val stops at the minus sign, so "012345-" gives 12345
                 ' / 100 = 123.45, and the next line makes it -123.45.
-                CumSn(i) = Val(Right(Emp(110 + i), 7)) / 100
-                If Right(Emp(110 + i), 1) = "-" Then CumSn(i) = CumSn(i) * -1
+                CumSn(i) = Val(Strings.Right(Emp(110 + i), 7)) / 100
+                If Strings.Right(Emp(110 + i), 1) = "-" Then CumSn(i) = CumSn(i) * -1
             Next i
 
             ResBeginJaar()
@@ -1115,8 +1115,8 @@ Partial Public Class frmEmolu
             ' characters. That employee's bookings up to WG(27) are added into the same totals
             ' with Cumulatieven(True). A booking of theirs in the current period clears
             ' UniekePeriode.
-            If Left(Emp(59) & "   ", 3) = "v2n" Then
-                Cumb = Right(Emp(59), 4)
+            If Strings.Left(Emp(59) & "   ", 3) = "v2n" Then
+                Cumb = Strings.Right(Emp(59), 4)
                 If Val(Cumb) <> 0 Then
                     'WIJZIGEN HIER IS ONTZETTEND GEVAARLIJK
 

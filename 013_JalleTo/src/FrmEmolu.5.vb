@@ -46,7 +46,7 @@ Partial Public Class frmEmolu
 
             ' ************** availability.DAT ***************************************************
             Fase = 120
-            Bnaam = WgNr & "EM" & EmpNr & ".DAT"
+            Bnaam = WgNr & "EM" & EmpNr & ".dat"
 
             LeesWerknemerBestand()
 
@@ -1018,7 +1018,7 @@ Partial Public Class frmEmolu
             Fase = 1837
             ' A missing or unreadable note file raises an exception that lands in the Catch. The
             ' minimum wage step and FormActief after it then do not run.
-            rtbBood.LoadFile(Pad & WgNr & "\" & WgNr & "te" & EmpNr & ".dat")
+            rtbBood.LoadFile(Pad & WgNr & "\" & WgNr & "TE" & EmpNr & ".dat")
 
             hulp1 = Len(rtbBood.Text)
 

@@ -75,19 +75,19 @@ Public Class FrmHistorie
                 Else                   'ontleend aan 8030
                     ' Pads the period to three digits, so "7" becomes "007".
                     Oude = "000" & SL(1, 2) 'periode
-                    Oude = Right$(Oude, 3)
+                    Oude = Strings.Right(Oude, 3)
                     lstlijn = Oude
                     lstlijn = lstlijn & "  " & SL(1, 3) 'soort
                     ' Right-aligns the net amount in 10 characters, so "1234.50" becomes "
                     ' 1234.50"; longer values lose their leading characters.
                     Oude = DoubleToDecs(Val(SL(3, 5)), 2) 'netto
                     Oude = "          " & Oude
-                    Oude = Right$(Oude, 10)
+                    Oude = Strings.Right(Oude, 10)
                     lstlijn = lstlijn & "  " & Oude
                     lstlijn = lstlijn & "    " & SL(20, 1) ' lkst 1
                     Oude = DoubleToDecs(Val(SL(20, 3)), 2) 'Bedrag
                     Oude = "          " & Oude
-                    Oude = Right$(Oude, 12)
+                    Oude = Strings.Right(Oude, 12)
                     lstlijn = lstlijn & "  " & Oude
                     lstlijn = lstlijn & "    " & SL(1, 4) 'Maakdatum/tijd
                     ' LAAG on row 5 means the low rate. Otherwise the first WNSWE* row from row 20

@@ -55,7 +55,7 @@ Public Class FrmRTB
             ' Example: Pad "C:\Data\", WgNr "12", EmpNr "5" gives "C:\Data\12\12TE.DAT" for the
             ' employer and "C:\Data\12\12te5.dat" for the employee.
             RtbWgnaam = "" & GeneralFunctions.Pad & GeneralFunctions.WgNr & "\" & GeneralFunctions.WgNr & "TE.DAT"
-            Rtbnaam = "" & GeneralFunctions.Pad & GeneralFunctions.WgNr & "\" & GeneralFunctions.WgNr & "te" & GeneralFunctions.EmpNr & ".dat"
+            Rtbnaam = "" & GeneralFunctions.Pad & GeneralFunctions.WgNr & "\" & GeneralFunctions.WgNr & "TE" & GeneralFunctions.EmpNr & ".dat"
             ' The window is placed next to frmKies, or next to frmEmolu when NotitieStatus is set.
             If Not JalleToBas.NotitieStatus Then
                 Me.Text = "Notities " & GeneralFunctions.WgNr & " " & GeneralFunctions.WG(1) & "."

@@ -144,7 +144,7 @@ Partial Public Class FrmSlipZien
             Oude = Oude & "Voer het hogere bedrag aan loonheffing in of kies voor Annuleren/Cancel."
             Oude = Oude & Environment.NewLine
             Oude = Oude & "U hoeft geen minteken te gebruiken."
-            Tg = InputBox(Oude, "Loonheffing ")
+            Tg = Interaction.InputBox(Oude, "Loonheffing ")
             Fase = 8
             Khh = Val(Tg) * -1
             If Khh < LH Then
@@ -154,7 +154,7 @@ Partial Public Class FrmSlipZien
                 Oude = Oude & Environment.NewLine
                 Oude = Oude & "Vraag de helpdesk om toestemming en voer hieronder de code in."
                 Oude = Oude & Environment.NewLine
-                Tg2 = InputBox(Oude, "Loonheffing ")
+                Tg2 = Interaction.InputBox(Oude, "Loonheffing ")
                 Fase = 14
                 If Tg2 = "" Then Exit Sub
                 Fase = 16 : Teg1 = DateTime.Now.Day

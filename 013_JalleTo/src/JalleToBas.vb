@@ -437,7 +437,7 @@ Module JalleToBas
         Dim caocounter As Integer
         Dim readder As String
         Try
-            ErBnaam = Pad + "CAO.FIX"
+            ErBnaam = Pad + "cao.fix"
 
 
             Using CaoReader As New IO.StreamReader(ErBnaam)
@@ -607,7 +607,7 @@ Module JalleToBas
                 ByzP = 52
                 If Not Bulken And Not TWK Then
                     Oude = "LogiSal kan geen percentage voor een eventuele bijzondere beloning berekenen." & Environment.NewLine & "Dat komt omdat het jaarloon niet berekend kan worden a.d.h.v. de loonkodes. " & Environment.NewLine & "U kunt een geschat jaarloon ingeven bij WERKNEMER > tab FISCAAL." & Environment.NewLine & "Wilt u voor nu een percentage ingeven? "
-                    Oude = InputBox(Oude, "Bijzondere beloning", "52")
+                    Oude = Interaction.InputBox(Oude, "Bijzondere beloning", "52")
                     If Val(Oude) > 0 And Val(Oude) < 60 Then
                         ByzP = Val(Oude)
                     End If

@@ -1,6 +1,6 @@
 Imports SelnoDor.GeneralFunctions
 
-Module ModBereek
+Partial Module ModBereek
 
     Public Sub Diversen()
 

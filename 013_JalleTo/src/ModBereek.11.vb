@@ -4,15 +4,6 @@ Option Explicit On
 Imports LogiSal.GeneralFunctions
 Partial Module ModBereek
 
-    Public ByzGrSlag As Double
-    Public wgByzGrslag As Double
-    Public WGByz As Double
-    Public EmpByz As Double
-    Public WgPercDP As Double
-    Public EmpPercDP As Double
-    Public Fran As Double
-    Public MaxGrSlVT As Double
-    Public FranVT As Double
 
     Public Sub A80BerekenenSocialeLasten()
 

@@ -3,9 +3,6 @@ Imports LogiSal.GeneralFunctions
 
 Partial Module ModBereek
 
-    Public VcrMaxDg, VcrMaxWk, VcrMaxVier, VcrMaxMnd, VcrMaxKw As Double
-    Public VcrFrDg, VcrFrWk, VcrFrVier, VcrFrMnd, VcrFrKw As Double
-    Public VcrMaxJaar, VcrFrJaar As Double
 
     Public Sub VcrFrMaxHalen(ByVal X As Integer)
         Try

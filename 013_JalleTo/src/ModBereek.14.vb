@@ -1,11 +1,6 @@
 Imports LogiSal.GeneralFunctions
 
 Partial Module ModBereek
-    Public GrondslagPemp As Double
-    Public GrondslagPwg As Double
-    Private VcrMaxGrsl As Double
-    Private VcrMinGrsl As Double
-    Private VcrFran As Double
 
     ''' <summary>
     ''' Builds the wage-tax table code as LHkorting, "/", the group code, then the Emp(67)

@@ -372,7 +372,7 @@ Partial Module ModBereek
                         aantAar = aantAar - 1
                     ElseIf (aantAar * 12) = DateDiff("m",
                                                     ConvDatum(Emp(10)), ConvDatum(sdatum)) AndAlso
-                                                    Day(ConvDatum(sdatum)) < Day(ConvDatum(Emp(10))) Then
+                                                    DateAndTime.Day(ConvDatum(sdatum)) < DateAndTime.Day(ConvDatum(Emp(10))) Then
                         aantAar = aantAar - 1
                     End If
 

@@ -28,15 +28,6 @@ Imports SelnoDor.Verloning
 
 Partial Module ModBereek
 	
-    Public QxCum As Double
-    Public XFcum As Double
-    Public PsHUvt As Double
-    Public PsHUpt As Double
-    Public NettoVolNaarVcr As Boolean
-    Private Deeltijdsysteem As String
-    Private SysteemBreukIU As String
-    Private Jaardagen As Integer
-    Private Jaaruren As Double
 
     Public Sub BepaalDezePeriodeJarig()
         Try

@@ -7,7 +7,6 @@ Partial Module ModBereek
 
     ' wijzig inhX ook in uitkeringsmodulemiddeling
 	
-    Private InhVTUren As Double
 
     ''' <summary>
     ''' Works out the contribution base for one deduction and splits it into employee and employer

@@ -4,10 +4,7 @@ Imports JalleTo.modAfdrukken
 Imports JalleTo.RekenB
 
 Partial Module ModBereek
-    Public AwfJongere As Boolean
-    Public AwfJongOnderGrens As Boolean
 
-    Private volloonGedaan As Boolean
 
     Public Sub A2Bereekschema()               'Bepaalt het juiste bereek
         Try

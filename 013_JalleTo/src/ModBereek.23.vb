@@ -1,7 +1,5 @@
 Imports LogiSal.GeneralFunctions
 Partial Module ModBereek
-    Public Emp92wasnul As Boolean
-    Public AfwPerBeginDD As Boolean
     Sub BerekenVOL()
         Try
             Fase = 12

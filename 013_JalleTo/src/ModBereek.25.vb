@@ -3,8 +3,6 @@ Option Explicit On
 Imports LogiSal.GeneralFunctions
 
 Partial Module ModBereek
-    Public MinimumUurloon As Double
-    Public AfwijkendBrutoUurloon As Double
 
     Public Sub BepaalEmpUurLoon(Optional ByVal BepaalBasisLoon As Boolean = False)
         Try

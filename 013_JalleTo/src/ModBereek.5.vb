@@ -5,14 +5,12 @@ Imports SelnoDor.GeneralFunctions
 ''' Works out the contribution and tax bases from the wage rows in SL and writes them back into SL
 ''' for the reservation and deduction routines.
 ''' </summary>
-Module ModBereek
+Partial Module ModBereek
     '   Declaratie van variabelen
-    Public TmWe, TmWa, TmZvw, TmZvwV, TmAof, TmAok, TmUfo As Double
     ''' <summary>
     ''' Element 1 holds "stop" or "201". Element 3 holds the amount that is added to every
     ''' first-group base when element 1 is "201".
     ''' </summary>
-    Private Schoon201() As String
 
     '   Routine voor bereken, grondslagen en inhoudingen !!
     Public Sub A5RaamInhoudingen()

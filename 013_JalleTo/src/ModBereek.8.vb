@@ -3,15 +3,6 @@ Imports LogiSal.GeneralFunctions
 Imports LogiSalClasses
 
 Partial Module ModBereek
-    Public Grondslag As Double ' bepaald door BepGrondslag voor elk voorkomen
-    Public wgGrondslag As Double ' bepaald door BepGrondslag voor elk voorkomen
-    Public WgDeel As Double
-    Public EmpDeel As Double
-    Public Perc1Wg As Double
-    Public Perc1Em As Double
-    Public MaxGrSl As Double
-    Private InhProdCode As String
-    Public VTparam As Int32
     Public Function BepaalDezePeriodeAfwijkendeFactor(ByVal DeetIn As Date, ByVal DeetEind As Date) As Double
         Dim fact As Double = 0.0#
         Dim DezePeriodeAfwijkendeFactor As Double

@@ -26,7 +26,7 @@ Partial Public Class frmEmolu
             Oude &= Environment.NewLine
             Oude &= "Als u gewoon alles doorbetaald gebruikt u 100."
             Oude &= Environment.NewLine
-            InpBoxAntw = InputBox(Oude, "Zorg en Welzijn Ziekte", "100")
+            InpBoxAntw = Interaction.InputBox(Oude, "Zorg en Welzijn Ziekte", "100")
             ' An empty answer, including Cancel, counts as 100.
             If InpBoxAntw = "" Then InpBoxAntw = "100"
             ' Val reads only a dot as decimal separator; without this replace, "85,5" would become
@@ -182,7 +182,7 @@ Partial Public Class frmEmolu
                         loonDagen = _
                         DagTel(ConvDatum(PerBeginDd), _
                                ConvDatum(PerDatum), _
-                               Val(Left(Emp(86), 4)) / 100.0, _
+                               Val(Strings.Left(Emp(86), 4)) / 100.0, _
                                Val((Mid(Emp(86), 5, 4))) / 100.0, _
                                Val((Mid(Emp(86), 9, 4))) / 100.0, _
                                Val((Mid(Emp(86), 13, 4))) / 100.0, _

@@ -162,7 +162,7 @@ Partial Public Class frmEmolu
         Try
             ' InputBox returns an empty string on Cancel, and that empty value is stored too; the
             ' input is not checked to be a whole number.
-            Emp(57) = InputBox("Geef nieuw vast overeengekomen jaarloon in hele euro's ", "VOL")
+            Emp(57) = Interaction.InputBox("Geef nieuw vast overeengekomen jaarloon in hele euro's ", "VOL")
         Catch ex As Exception
             ErModule = "JalleToN - FrmEmolu - WijzigenVastOvereengekomenLooneenmalig"
             ErPres()

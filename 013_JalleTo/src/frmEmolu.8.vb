@@ -393,7 +393,7 @@ Partial Public Class frmEmolu
             Fase = 10
             x1 = SelRow
             Oude = "Geef de omschrijving van deze looncode"
-            Dim intro As String = InputBox(Oude, "Looncode", Trim(LK(2, ConvertToInt32(Wlk(1, x1)) - 100)))
+            Dim intro As String = Interaction.InputBox(Oude, "Looncode", Trim(LK(2, ConvertToInt32(Wlk(1, x1)) - 100)))
 
             test = ""
             Fase = 15

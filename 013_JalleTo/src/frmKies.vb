@@ -807,7 +807,7 @@ Public Class frmKies
             ErPres()
         End Try
     End Sub
-    Private Sub GPeriode_GotFocus(sender As Object, e As EventArgs)
+    Private Sub GPeriode_GotFocus(sender As Object, e As EventArgs) Handles GPeriode.GotFocus
         Try
             Fase = 0
             ErBnaam = ""

@@ -169,13 +169,13 @@ Partial Public Class frmWgMut
             ErBnaam = ""
             txtPdfOpslag.Text = Trim(txtPdfOpslag.Text)
             ' A folder path gets a trailing "\", e.g. "C:\Pdf" becomes "C:\Pdf\". A single
-            ' character is left as it is. Emp(36) is set even when the field is empty.
+            ' character is left as it is. WG(36) is set even when the field is empty.
             If Len(txtPdfOpslag.Text) > 1 Then
                 If Strings.Right(txtPdfOpslag.Text, 1) <> "\" Then
                     txtPdfOpslag.Text = txtPdfOpslag.Text & "\"
                 End If
             End If
-            Emp(36) = txtPdfOpslag.Text
+            WG(36) = txtPdfOpslag.Text
         Catch ex As Exception
             ErModule = "WG(dn) - FrmWgMut - txtPDFopslag_Lostfocus"
             ErPres()

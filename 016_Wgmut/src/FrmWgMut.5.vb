@@ -36,9 +36,9 @@ Partial Public Class frmWgMut
 
             txtFaxnr.Text = WG(9)
             txtEmail.Text = Trim(WG(10))
-            lgs_Iban.Text = Trim(Left(WG(11), 34))
+            lgs_Iban.Text = Trim(Strings.Left(WG(11), 34))
             ' WG(11) holds the IBAN in the first 34 chars and the BIC in the last 11.
-            txtBBic.Text = Trim(Right(WG(11), 11))
+            txtBBic.Text = Trim(Strings.Right(WG(11), 11))
 
             MebLBnr.Text = WG(12)
             MebUvi.Text = WG(13)
@@ -53,7 +53,7 @@ Partial Public Class frmWgMut
             ' 3 chars throws on Substring and ends the fill in the Catch.
             If WG(17).IndexOf(";") = -1 Then
                 'oude wijze
-                LogoInfo = Right(WG(17), Len(WG(17)) - 3)
+                LogoInfo = Strings.Right(WG(17), Len(WG(17)) - 3)
             Else
                 LogoInfo = WG(17).Substring(4)
             End If
@@ -119,7 +119,7 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
                     SectorBouw = False
 
                     '-- TOG Bouw      13 juni 2016 (URENSLIP FD)
-                    If Left(WG(25), 4) = "10 -" Or Left(WG(25), 4) = "51 -" Then
+                    If Strings.Left(WG(25), 4) = "10 -" Or Strings.Left(WG(25), 4) = "51 -" Then
                         SectorBouw = True
                     End If
             End Select
@@ -200,7 +200,7 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
             ' after; keep any programmatic SelectedIndex change inside such a bracket, as is also
             ' done for LstBP.
             Oude = "vanstart"
-            lstLaTv.SelectedIndex = ConvertToInt32(Left(WG(21), 1))
+            lstLaTv.SelectedIndex = ConvertToInt32(Strings.Left(WG(21), 1))
             Oude = ""
             ' WG(21) is a fixed-width record: char 1 is the period-type index, then 13 periods of
             ' 10 chars, each a 5-char begin and a 5-char end. Period k begins at 2+10k and ends at
@@ -243,11 +243,11 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
             Pos2 = InStr(WG(25), "-")
             If Pos2 > 0 Then
                 Dim tCao As String
-                tCao = Left(WG(25), Pos2 - 1)
+                tCao = Strings.Left(WG(25), Pos2 - 1)
                 CaoNr = 0
                 Do
                     CaoNr = CaoNr + 1
-                    If Left(Cao(CaoNr), Len(tCao)) = tCao Then
+                    If Strings.Left(Cao(CaoNr), Len(tCao)) = tCao Then
                         LstCao.SelectedIndex = CaoNr - 1
                         Exit Do
                     End If
@@ -256,12 +256,12 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
                 LstCao.SelectedIndex = 0
             End If
             txtBoodsch.Text = WG(26)
-            MebPerDat.Text = Left(WG(28), 5)
+            MebPerDat.Text = Strings.Left(WG(28), 5)
             txtPvfAchmea.Text = WG(30)
 
             Fase = 10
             ' A WG(30) value starting with "950" shows CmdPvfDigi.
-            If Left(WG(30), 3) = "950" Then
+            If Strings.Left(WG(30), 3) = "950" Then
                 CmdPvfDigi.Visible = True
             Else
                 CmdPvfDigi.Visible = False
@@ -271,7 +271,7 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
             txtZoeknaam.Text = WG(32)
 
             If Len(WG(33)) < 2 Then WG(33) = "00"
-            GIntPolis.Text = Left(WG(33), 2)
+            GIntPolis.Text = Strings.Left(WG(33), 2)
 
             If WG(33) = "" Then
                 If Val(WG(73)) = 176 Then
@@ -303,9 +303,9 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
             txtPdfOpslag.Text = WG(36)
             ' WG(37) holds the IBAN in chars 1-34, the BIC in chars 35-45 and the GGrek value in
             ' the last 20 chars.
-            lgs_Grek.Text = Trim(Left(WG(37), 34))
+            lgs_Grek.Text = Trim(Strings.Left(WG(37), 34))
             txtGBic.Text = Trim(Mid(WG(37), 35, 11))
-            GGrek.Text = Trim(Right(WG(37), 20))
+            GGrek.Text = Trim(Strings.Right(WG(37), 20))
 
             '--- Overige
             Fase = 20
@@ -315,7 +315,7 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
                 WG(40) = WG(40) & "0"
             Loop
 
-            ChkZD.Checked = CijferNaarBool(Left(WG(40), 1))
+            ChkZD.Checked = CijferNaarBool(Strings.Left(WG(40), 1))
             chkOntOpSl.Checked = CijferNaarBool(Mid(WG(40), 2, 1))
             chkBerOpSl.Checked = CijferNaarBool(Mid(WG(40), 3, 1))
             chkAfdOpSl.Checked = CijferNaarBool(Mid(WG(40), 4, 1))
@@ -434,15 +434,15 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
 
 
             '--- ZP-code
-            GZD.Text = Left(WG(41) & "   ", 3)
+            GZD.Text = Strings.Left(WG(41) & "   ", 3)
             ' The ZP value is taken only from a WG(41) of 6 chars or more whose last 3 chars are
             ' below 100. "ABC050" gives "050"; "ABC150" or a short value gives "100".
             If Len(WG(41)) < 6 Then
                 '--- Oude gegevens
                 GZP.Text = "100"
             Else
-                If Val(Right(WG(41), 3)) < 100 Then
-                    GZP.Text = Right(WG(41), 3)
+                If Val(Strings.Right(WG(41), 3)) < 100 Then
+                    GZP.Text = Strings.Right(WG(41), 3)
                 Else
                     GZP.Text = "100"
                 End If
@@ -455,7 +455,7 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
             Fase = 24
             ' WG(43) is a flag string read by position. Missing positions give Val("") = 0, so
             ' they read as unchecked.
-            If Val(Left(WG(43) & "        ", 1)) = 1 Then
+            If Val(Strings.Left(WG(43) & "        ", 1)) = 1 Then
                 ChkPelsalixVerjaar.Checked = True
             Else
                 ChkPelsalixVerjaar.Checked = False
@@ -594,7 +594,7 @@ EISCRNR:            If WG(22).Length < 4 Then                  'opvullen crnrcla
             Fase = 35
             ' A WG(47) shorter than 2 chars or starting with a space gets the default payment
             ' text.
-            If Len(WG(47)) < 2 Or Left(WG(47), 1) = " " Then
+            If Len(WG(47)) < 2 Or Strings.Left(WG(47), 1) = " " Then
                 TxtBGCOmschr.Text = "NETTO LOON "
             Else
                 TxtBGCOmschr.Text = WG(47)

@@ -100,8 +100,8 @@ Partial Public Class frmWgMut
             ' backslash (a UNC path such as "\\srv\share"). Anything else is stored as empty.
             If Len(NieuwWg(36)) > 0 Then
                 Fout = 1
-                If Asc(Left(UCase(NieuwWg(36)), 1)) >= 65 And Asc(Left(UCase(NieuwWg(36)), 1)) <= 90 Then Fout = 0
-                If Left(NieuwWg(36), 1) = "\" Then Fout = 0
+                If Asc(Strings.Left(UCase(NieuwWg(36)), 1)) >= 65 And Asc(Strings.Left(UCase(NieuwWg(36)), 1)) <= 90 Then Fout = 0
+                If Strings.Left(NieuwWg(36), 1) = "\" Then Fout = 0
                 If Fout = 1 Then NieuwWg(36) = ""
             End If
             Grek = ""
@@ -286,10 +286,10 @@ Partial Public Class frmWgMut
             If OptAfd1.Checked = True Then BHP(7) = "1"
             ' Checks WG(52), WG(82) … WG(322): ten entries, 30 apart. They are written after the
             ' comparison, so these replacements don't set Changed.
-            For I = 50 To 320 Step 30 : If Left(WG(I + 2), 3) = "WNS" Then WG(I + 2) = "P"
+            For I = 50 To 320 Step 30 : If Strings.Left(WG(I + 2), 3) = "WNS" Then WG(I + 2) = "P"
             Next
             ' Same for WG(652), WG(682) … WG(922).
-            For I = 650 To 920 Step 30 : If Left(WG(I + 2), 3) = "WNS" Then WG(I + 2) = "Ov"
+            For I = 650 To 920 Step 30 : If Strings.Left(WG(I + 2), 3) = "WNS" Then WG(I + 2) = "Ov"
             Next
 
 
@@ -349,10 +349,10 @@ Partial Public Class frmWgMut
             Fase = 0
             ErBnaam = ""
             CD1.FileName = "journaal" & WgNr
-            Oude = UCase(Left(Pad, 1))
+            Oude = UCase(Strings.Left(Pad, 1))
             ' Only a path starting with a drive letter sets the start folder, as "C:\" from
             ' "C:...". An empty Pad makes Asc throw, which the Catch reports.
-            If Asc(Oude) >= 65 And Asc(Oude) <= 90 Then CD1.InitialDirectory = Left(Pad, 2) + "\" 'local drive
+            If Asc(Oude) >= 65 And Asc(Oude) <= 90 Then CD1.InitialDirectory = Strings.Left(Pad, 2) + "\" 'local drive
             ' With no package selected, SelectedIndex is -1 and the array lookup throws, which the
             ' Catch reports.
             If UCase(BHpakketten(LstBP.SelectedIndex)) = "EXACT-ONLINE" Then
@@ -410,12 +410,12 @@ Partial Public Class frmWgMut
             statusPDF = True
             DoelPad = txtPdfOpslag.Text
             If Trim(DoelPad) = "" Then
-                DoelPad = Left(Pad, 2) & "\"
+                DoelPad = Strings.Left(Pad, 2) & "\"
             End If
             FolderBrowserDialog1.SelectedPath = txtPdfOpslag.Text
             FolderBrowserDialog1.ShowDialog()
             DoelPad = FolderBrowserDialog1.SelectedPath
-            If Right(DoelPad, 1) <> "\" Then DoelPad += "\"
+            If Strings.Right(DoelPad, 1) <> "\" Then DoelPad += "\"
 
             txtPdfOpslag.Text = DoelPad
             ' Written straight into WG without setting Changed.

@@ -326,9 +326,9 @@ Module ModWg
             ' "MAS" selects the master ledger file; any other value is treated as an employer
             ' number with its own folder. grt is filled from index 1 and has room for 100 lines.
             If strLocWgNr = "MAS" Then
-                ErBnaam = Pad & "MASGRT.FIX"
+                ErBnaam = Pad & "masgrt.fix"
             Else
-                ErBnaam = Pad & strLocWgNr & "\" & strLocWgNr & "GRT.DAT"
+                ErBnaam = Pad & strLocWgNr & "\" & strLocWgNr & "grt.dat"
             End If
 
             Dim x As Integer

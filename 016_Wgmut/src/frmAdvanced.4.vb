@@ -49,19 +49,19 @@ Partial Public Class frmAdvanced
             Fase = 8 'RvMStabel
             ' The first tier reuses amount slots 55 and 56 as percentages. Codes starting with "P"
             ' match none of the LstBP tests above, so LstBP stays at index 0 for them.
-            If Left(WG(57 + InhNr * 30), 1) = "P" Then  'Alleen bij premiepercentage
+            If Strings.Left(WG(57 + InhNr * 30), 1) = "P" Then  'Alleen bij premiepercentage
                 GPrWg1.Text = WG(55 + InhNr * 30)
                 GPrEmp1.Text = WG(56 + InhNr * 30)
                 ' WG(76) and WG(77) hold the second and third rate tiers. Each has a day-month
                 ' start in the first five characters, the employee rate in characters 9 to 15 and
                 ' the employer rate in 19 to 25. The start is checked as a date in BoekJaar, and
                 ' the third tier is read only when the second has a valid date.
-                If IsDatum(Left(WG(76 + InhNr * 30), 5) & "/" & BoekJaar) = True Then
-                    MebPrDD2.Text = Left(WG(76 + InhNr * 30), 5)
+                If IsDatum(Strings.Left(WG(76 + InhNr * 30), 5) & "/" & BoekJaar) = True Then
+                    MebPrDD2.Text = Strings.Left(WG(76 + InhNr * 30), 5)
                     GPrWg2.Text = Mid(WG(76 + InhNr * 30), 9, 7)
                     GPrEmp2.Text = Mid(WG(76 + InhNr * 30), 19, 7)
-                    If IsDatum(Left(WG(77 + InhNr * 30), 5) & "/" & BoekJaar) = True Then
-                        MebPrDd3.Text = Left(WG(77 + InhNr * 30), 5)
+                    If IsDatum(Strings.Left(WG(77 + InhNr * 30), 5) & "/" & BoekJaar) = True Then
+                        MebPrDd3.Text = Strings.Left(WG(77 + InhNr * 30), 5)
                         GPrWg3.Text = Mid(WG(77 + InhNr * 30), 9, 7)
                         GPrEmp3.Text = Mid(WG(77 + InhNr * 30), 19, 7)
                     Else
@@ -74,7 +74,7 @@ Partial Public Class frmAdvanced
             Fase = 10 'Stabel 2 rekenmethode
             ' Padding with three spaces keeps the three-character compare valid for short or empty
             ' codes. WNS codes keep whatever method the options already have.
-            If Left(WG(52 + InhNr * 30) & "   ", 3) <> "WNS" Then 'Alles behalve WNS
+            If Strings.Left(WG(52 + InhNr * 30) & "   ", 3) <> "WNS" Then 'Alles behalve WNS
                 OptRekenMethode0.Text = "Periode (max niet over byzloon)"
                 OptRekenMethodeM.Text = "Periode (max over gewoon en byzloon)"
                 OptRekenMethode1.Text = "Cumulatieve berekening"
@@ -99,12 +99,12 @@ Partial Public Class frmAdvanced
             ' to-age or "AG" (any case) in the last two, as in "18AG" or "1865". Any other length
             ' clears the from-age and ChkAG.
             If Len(WG(63 + InhNr * 30)) = 4 Then
-                GLeeftVan.Text = Left(WG(63 + InhNr * 30), 2)
-                If UCase(Right(WG(63 + InhNr * 30), 2)) = "AG" Then
+                GLeeftVan.Text = Strings.Left(WG(63 + InhNr * 30), 2)
+                If UCase(Strings.Right(WG(63 + InhNr * 30), 2)) = "AG" Then
                     ChkAG.Checked = True
                     GLeeftTM.Text = ""
                 Else
-                    GLeeftTM.Text = Right(WG(63 + InhNr * 30), 2)
+                    GLeeftTM.Text = Strings.Right(WG(63 + InhNr * 30), 2)
                     ChkAG.Checked = False
                 End If
             Else
@@ -115,15 +115,15 @@ Partial Public Class frmAdvanced
             ' Eight characters means two four-digit birth years, as in "19502000". Any other
             ' length clears both.
             If Len(WG(64 + InhNr * 30)) = 8 Then
-                GGebJVan.Text = Left(WG(64 + InhNr * 30), 4)
-                GGebJtm.Text = Right(WG(64 + InhNr * 30), 4)
+                GGebJVan.Text = Strings.Left(WG(64 + InhNr * 30), 4)
+                GGebJtm.Text = Strings.Right(WG(64 + InhNr * 30), 4)
             Else
                 GGebJVan.Text = ""
                 GGebJtm.Text = ""
             End If
 
             ' Only a leading "N" clears the box, so empty text counts as checked.
-            If Left(WG(65 + InhNr * 30), 1) = "N" Then
+            If Strings.Left(WG(65 + InhNr * 30), 1) = "N" Then
                 ChkGehJa.Checked = False
             Else
                 ChkGehJa.Checked = True
@@ -170,21 +170,21 @@ Partial Public Class frmAdvanced
             ' The tests run in order and later ones win. "U2" first checks OptFran4 through the
             ' one-letter test and then OptFran5. "M" selects the same option as "T". A code
             ' matching none of them leaves the options as they were.
-            If Left(WG(53 + InhNr * 30), 1) = "N" Then OptFran0.Checked = True
-            If Left(WG(53 + InhNr * 30), 1) = "J" Then OptFran1.Checked = True
-            If Left(WG(53 + InhNr * 30), 1) = "T" Then OptFran2.Checked = True
-            If Left(WG(53 + InhNr * 30), 1) = "D" Then OptFran3.Checked = True
-            If Left(WG(53 + InhNr * 30), 1) = "U" Then OptFran4.Checked = True
-            If Left(WG(53 + InhNr * 30), 2) = "U1" Then OptFran4.Checked = True
-            If Left(WG(53 + InhNr * 30), 2) = "U2" Then OptFran5.Checked = True
-            If Left(WG(53 + InhNr * 30), 1) = "M" Then OptFran2.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 1) = "N" Then OptFran0.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 1) = "J" Then OptFran1.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 1) = "T" Then OptFran2.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 1) = "D" Then OptFran3.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 1) = "U" Then OptFran4.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 2) = "U1" Then OptFran4.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 2) = "U2" Then OptFran5.Checked = True
+            If Strings.Left(WG(53 + InhNr * 30), 1) = "M" Then OptFran2.Checked = True
             ' Unlike the franchise options, a bare "U" selects no option here.
-            If Left(WG(54 + InhNr * 30), 1) = "N" Then OptMD0.Checked = True
-            If Left(WG(54 + InhNr * 30), 1) = "J" Then OptMD1.Checked = True
-            If Left(WG(54 + InhNr * 30), 1) = "D" Then OptMD3.Checked = True
-            If Left(WG(54 + InhNr * 30), 1) = "T" Then OptMD2.Checked = True
-            If Left(WG(54 + InhNr * 30), 2) = "U1" Then OptMD4.Checked = True
-            If Left(WG(54 + InhNr * 30), 2) = "U2" Then OptMD5.Checked = True
+            If Strings.Left(WG(54 + InhNr * 30), 1) = "N" Then OptMD0.Checked = True
+            If Strings.Left(WG(54 + InhNr * 30), 1) = "J" Then OptMD1.Checked = True
+            If Strings.Left(WG(54 + InhNr * 30), 1) = "D" Then OptMD3.Checked = True
+            If Strings.Left(WG(54 + InhNr * 30), 1) = "T" Then OptMD2.Checked = True
+            If Strings.Left(WG(54 + InhNr * 30), 2) = "U1" Then OptMD4.Checked = True
+            If Strings.Left(WG(54 + InhNr * 30), 2) = "U2" Then OptMD5.Checked = True
             Oude = ""
 
             Fase = 18
@@ -241,14 +241,14 @@ Partial Public Class frmAdvanced
             If InhNr >= 10 And InhNr < 20 And WG(52 + InhNr * 30) <> "SPAWW" Then
                 Getal = AP(80) / 260
                 Tekst = Format(Getal, "#.###")
-                Tekst = Left(Tekst, 6)
+                Tekst = Strings.Left(Tekst, 6)
                 GFranM.Text = "0"
 
                 Try
                     ' Drops the first three characters of the code, so "WNSWE*" is matched as
                     ' "WE*". A code shorter than three characters makes Right raise an error,
                     ' which the empty Catch swallows, leaving the three fields as they were.
-                    Select Case Right(WG(52 + InhNr * 30), Len(WG(52 + InhNr * 30)) - 3)
+                    Select Case Strings.Right(WG(52 + InhNr * 30), Len(WG(52 + InhNr * 30)) - 3)
                         Case "WA*"
                             GFran.Text = "0"
                             GMaxDL.Text = Tekst
@@ -328,35 +328,35 @@ Partial Public Class frmAdvanced
                 txtPensAangNr.Visible = False
             Else
                 Fase = 33
-                Fran = Left(WG(53 + InhNr * 30), 2)
+                Fran = Strings.Left(WG(53 + InhNr * 30), 2)
                 Oude = Mid(WG(53 + InhNr * 30), 3, 10)
                 ' Strips leading zeros. A field of only zeros ends as empty text, and the loop
                 ' stops because Left of empty text is not "0".
-                Do While Left(Oude, 1) = "0"
-                    Oude = Right(Oude, Len(Oude) - 1)
+                Do While Strings.Left(Oude, 1) = "0"
+                    Oude = Strings.Right(Oude, Len(Oude) - 1)
                 Loop
                 GFran.Text = Oude
                 ' Slot 53 is 22 characters long: a two-character code, a ten-digit franchise in
                 ' characters 3 to 12, then eight integer digits and two decimals. Characters 13 to
                 ' 20 "00001234" with the tail "50" show as "1234.50".
-                GFranM.Text = Int(Val(Mid(WG(53 + InhNr * 30), 13, 8))) & "." & Right(WG(53 + InhNr * 30), 2)
+                GFranM.Text = Int(Val(Mid(WG(53 + InhNr * 30), 13, 8))) & "." & Strings.Right(WG(53 + InhNr * 30), 2)
 
-                MDL = Left(WG(54 + InhNr * 30), 2)
+                MDL = Strings.Left(WG(54 + InhNr * 30), 2)
                 Oude = Mid(WG(54 + InhNr * 30), 3, 10)
-                Do While Left(Oude, 1) = "0"
-                    Oude = Right(Oude, Len(Oude) - 1)
+                Do While Strings.Left(Oude, 1) = "0"
+                    Oude = Strings.Right(Oude, Len(Oude) - 1)
                 Loop
                 GMaxDL.Text = Oude
 
                 'Minimum Jaarloon:
-                Oude = Right(WG(54 + InhNr * 30), 10)
-                GMaxlJaar.Text = Int(Val(Left(Oude, 8))) & "." & Right(Oude, 2)
+                Oude = Strings.Right(WG(54 + InhNr * 30), 10)
+                GMaxlJaar.Text = Int(Val(Strings.Left(Oude, 8))) & "." & Strings.Right(Oude, 2)
                 ' A missing or short value is replaced in WG by a 22-character default so Mid has
                 ' data to read. Its zeros strip down to an empty GMinL.
                 If Len(WG(66 + InhNr * 30)) < 10 Then WG(66 + InhNr * 30) = "DD00000000000000000000"
                 Oude = Mid(WG(66 + InhNr * 30), 3, 10)
-                Do While Left(Oude, 1) = "0"
-                    Oude = Right(Oude, Len(Oude) - 1)
+                Do While Strings.Left(Oude, 1) = "0"
+                    Oude = Strings.Right(Oude, Len(Oude) - 1)
                 Loop
                 GMinL.Text = Oude
                 Fase = 451

@@ -40,7 +40,7 @@ Partial Public Class frmAfds
 			Dim i As Int32
 			' List row k shows department k+1, so TempAfd(SelectedIndex + 1) holds the name of the
 			' selected row.
-			For i = 0 To 98
+			For i = 0 To 99
 				TempAfd(i + 1) = Afd(i + 1)
 				LstAfd.Items.Add(i + 1 & " " & Afd(i + 1))
 			Next

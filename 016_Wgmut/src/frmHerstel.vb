@@ -193,7 +193,7 @@ Public Class frmHerstel
                         i = 0
 
                         Try
-                            Using sl As New IO.StreamReader(ErBnaam)
+                            Using sl As New IO.StreamReader(Bnaam)
                                 Do While Not sl.EndOfStream
                                     i = i + 1
                                     Oude = AanhalingstekensWeg(sl.ReadLine)
@@ -290,11 +290,11 @@ Public Class frmHerstel
                 If LetOpLk <> "leeg" Then
                     ErBnaam = Pad & LetOpLk
                 Else
-                    ErBnaam = Pad & "maslk.fix"
+                    ErBnaam = Pad & "MASLK.FIX"
                 End If
 
                 ' Overwrites the employer's LK.DAT with the chosen master file.
-                FileCopy(ErBnaam, Pad & WgNr & "\" & WgNr & "LK.DAT")
+                FileCopy(ErBnaam, Pad & WgNr & "\" & WgNr & "LK.dat")
             End If
 
             If ChkResv.Checked = True Then  '   Herstellen reserveringen
@@ -302,7 +302,7 @@ Public Class frmHerstel
                 If LetOpRev <> "leeg" Then
                     ErBnaam = Pad & LetOpRev
                 Else
-                    ErBnaam = Pad & "masreser.fix"
+                    ErBnaam = Pad & "MASRESER.FIX"
                 End If
                 FileCopy(ErBnaam, Pad & WgNr & "\" & WgNr & "RESER.DAT")
                 ' Clears the cached reservation snapshot, so it no longer holds the data from the
@@ -317,11 +317,11 @@ Public Class frmHerstel
 
             If ChkGrt.Checked = True Then   '   Herstellen Grootboekboekingen
                 Fase = 36
-                ErBnaam = Pad & "Masgrt.fix"
-                FileCopy(Pad & "Masgrt.fix", Pad & WgNr & "\" & WgNr & "GRT.DAT")
+                ErBnaam = Pad & "masgrt.fix"
+                FileCopy(Pad & "masgrt.fix", Pad & WgNr & "\" & WgNr & "grt.dat")
                 Fase = 361
-                ErBnaam = Pad & "Masgrt2.fix"
-                FileCopy(Pad & "Masgrt2.fix", Pad & WgNr & "\" & WgNr & "GRT2.DAT")
+                ErBnaam = Pad & "masgrt2.fix"
+                FileCopy(Pad & "masgrt2.fix", Pad & WgNr & "\" & WgNr & "grt2.dat")
             End If
 
             Fase = 369

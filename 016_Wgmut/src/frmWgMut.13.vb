@@ -243,7 +243,7 @@ Partial Public Class frmWgMut
                     ' The check ignores case, and the whole path is upper-cased when ".TXT" is
                     ' added. For example, "c:\exp\jp" becomes "C:\EXP\JP.TXT", "jp.txt" stays as
                     ' it is, and an empty field becomes ".TXT".
-                    If UCase(Right(txtBestand.Text, 4)) <> ".TXT" Then
+                    If UCase(Strings.Right(txtBestand.Text, 4)) <> ".TXT" Then
                         txtBestand.Text = UCase(txtBestand.Text) & ".TXT"
                     End If
                 Case "FIS2000" : BHP(4) = "1" : BHP(5) = "1" : BHP(6) = "0" : BHP(8) = "2"

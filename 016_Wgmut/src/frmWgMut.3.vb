@@ -61,7 +61,7 @@ Partial Public Class frmWgMut
                 If CloseKomtVan = "Andere" Then
                     Application.OpenForms.Item("frmWgKies").Visible = True
                 ElseIf CloseKomtVan = "Grootboek" Then
-                    Shell("grootboek.exe " + GeneralFunctions.gebruiker.loginNaam, AppWinStyle.NormalFocus)
+                    Shell(GeneralFunctions.Pad + "grootboek.exe " + GeneralFunctions.gebruiker.loginNaam, AppWinStyle.NormalFocus)
                     GeneralFunctions.CloseForm("frmWgKies")
                 ElseIf CloseKomtVan = "SectorWijzigen" Then
                     frmHerstel.Show()
@@ -145,10 +145,10 @@ Partial Public Class frmWgMut
                 ' Records 11 to 20 sit 30 fields apart: for x = 11 the marker is WG(352) and the
                 ' value WG(373). Only the first WNSWHK* record found is used.
                 For x = 11 To 20
-                    If Left(GeneralFunctions.WG(22 + x * 30) + "     ", 7) = "WNSWHK*" Then
+                    If Strings.Left(GeneralFunctions.WG(22 + x * 30) + "     ", 7) = "WNSWHK*" Then
                         ' 123456789012345678901234567890123456789012345678901234'
                         '0WNSWHK*    0      1      1      1A903AOW   WGMUT
-                        lCaoAw = Right(GeneralFunctions.lvp6(GeneralFunctions.ConvertToInt32(GeneralFunctions.WG(43 + x * 30)), 15), 3)
+                        lCaoAw = Strings.Right(GeneralFunctions.lvp6(GeneralFunctions.ConvertToInt32(GeneralFunctions.WG(43 + x * 30)), 15), 3)
                         Exit For
                     End If
                 Next

@@ -31,23 +31,23 @@ Partial Public Class frmWgMut
                 ' below.
                 fsvAntal(FGLng, 1) = WG(20 + FGLng * 30)
                 fsvAntal(FGLng, 2) = WG(21 + FGLng * 30)
-                If (Left(WG(23 + FGLng * 30), 1)) = "N" Then
+                If (Strings.Left(WG(23 + FGLng * 30), 1)) = "N" Then
                     Oude = "0"
                 ElseIf Val(Mid(WG(23 + FGLng * 30), 3, 10)) > 0 Then
                     Oude = Mid(WG(23 + FGLng * 30), 3, 10)
-                    Do While Left(Oude, 1) = "0"
-                        Oude = Right(Oude, Len(Oude) - 1)
+                    Do While Strings.Left(Oude, 1) = "0"
+                        Oude = Strings.Right(Oude, Len(Oude) - 1)
                     Loop
                 Else
                     Oude = "0"
                 End If
                 fsvAntal(FGLng, 3) = Oude
-                If (Left(WG(24 + FGLng * 30), 1)) = "N" Then
+                If (Strings.Left(WG(24 + FGLng * 30), 1)) = "N" Then
                     Oude = "0"
                 ElseIf Val(Mid(WG(24 + FGLng * 30), 3, 10)) > 0 Then
                     Oude = Mid(WG(24 + FGLng * 30), 3, 10)
-                    Do While Left(Oude, 1) = "0"
-                        Oude = Right(Oude, Len(Oude) - 1)
+                    Do While Strings.Left(Oude, 1) = "0"
+                        Oude = Strings.Right(Oude, Len(Oude) - 1)
                     Loop
                 Else
                     Oude = "0"
@@ -60,34 +60,34 @@ Partial Public Class frmWgMut
                 ' characters, joined with BoekJaar, form a date. The change applies only when that
                 ' date is on or before WG(28), because DateDiff("d", WG(28), date) <= 0.
                 If Len(WG(46 + FGLng * 30)) > 50 Then
-                    Oude = Left(WG(46 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
+                    Oude = Strings.Left(WG(46 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
                     If IsDatum(Oude) Then
                         If DateDiff("d", CDatum(WG(28), "00/00/0000"), CDatum(Oude, "00/00/0000")) <= 0 Then
                             ' The rate sits in characters 9 to 15 and 19 to 25. Only one leading
                             ' zero is dropped, so "0012345" becomes "012345", not "12345".
                             Oude = Mid(WG(46 + FGLng * 30), 9, 7)
-                            If Left(Oude, 1) = "0" Then
+                            If Strings.Left(Oude, 1) = "0" Then
                                 Oude = Mid(WG(46 + FGLng * 30), 10, 6)
                             End If
                             Gb = Oude
                             Oude = Mid(WG(46 + FGLng * 30), 19, 7)
-                            If Left(Oude, 1) = "0" Then
+                            If Strings.Left(Oude, 1) = "0" Then
                                 Oude = Mid(WG(46 + FGLng * 30), 20, 6)
                             End If
                             Ga = Oude
                             ' The second change in field 47 is checked only once field 46 has
                             ' applied, so when both apply the later field wins.
                             If Len(WG(47 + FGLng * 30)) > 50 Then
-                                Oude = Left(WG(47 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
+                                Oude = Strings.Left(WG(47 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
                                 If IsDatum(Oude) Then
                                     If DateDiff("d", CDatum(WG(28), "00/00/0000"), CDatum(Oude, "00/00/0000")) <= 0 Then
                                         Oude = Mid(WG(47 + FGLng * 30), 9, 7)
-                                        If Left(Oude, 1) = "0" Then
+                                        If Strings.Left(Oude, 1) = "0" Then
                                             Oude = Mid(WG(47 + FGLng * 30), 10, 6)
                                         End If
                                         Gb = Oude
                                         Oude = Mid(WG(47 + FGLng * 30), 19, 7)
-                                        If Left(Oude, 1) = "0" Then
+                                        If Strings.Left(Oude, 1) = "0" Then
                                             Oude = Mid(WG(47 + FGLng * 30), 20, 6)
                                         End If
                                         Ga = Oude
@@ -131,8 +131,8 @@ Partial Public Class frmWgMut
             For FGLng = 11 To 20
                 fwaAntal(FGLng, 1) = WG(20 + FGLng * 30)
                 fwaAntal(FGLng, 2) = WG(21 + FGLng * 30)
-                If Left(WG(22 + FGLng * 30) & "     ", 7) = "WNSWHK*" Then
-                    fwaAntal(FGLng, 1) = WG(20 + FGLng * 30) & " " & Right(lvp6(ConvertToInt32(WG(43 + FGLng * 30)), 15), 3)
+                If Strings.Left(WG(22 + FGLng * 30) & "     ", 7) = "WNSWHK*" Then
+                    fwaAntal(FGLng, 1) = WG(20 + FGLng * 30) & " " & Strings.Right(lvp6(ConvertToInt32(WG(43 + FGLng * 30)), 15), 3)
                 End If
                 ' This is an exact match, unlike the seven-character prefix test above. A code
                 ' with anything after "WNSZVW*" or "WNSZVWV*" falls through to AP(80).
@@ -148,30 +148,30 @@ Partial Public Class frmWgMut
                 ' Same dated-change handling as in FlexGridSociaalVul. Field 47 is consulted only
                 ' after field 46 has applied.
                 If Len(WG(46 + FGLng * 30)) > 50 Then
-                    Oude = Left(WG(46 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
+                    Oude = Strings.Left(WG(46 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
                     If IsDatum(Oude) Then
                         If DateDiff("d", CDatum(WG(28), "00/00/0000"), CDatum(Oude, "00/00/0000")) <= 0 Then
                             Oude = Mid(WG(46 + FGLng * 30), 9, 7)
-                            If Left(Oude, 1) = "0" Then
+                            If Strings.Left(Oude, 1) = "0" Then
                                 Oude = Mid(WG(46 + FGLng * 30), 10, 6)
                             End If
                             Gb = Oude
                             Oude = Mid(WG(46 + FGLng * 30), 19, 7)
-                            If Left(Oude, 1) = "0" Then
+                            If Strings.Left(Oude, 1) = "0" Then
                                 Oude = Mid(WG(46 + FGLng * 30), 20, 6)
                             End If
                             Ga = Oude
                             If Len(WG(47 + FGLng * 30)) > 50 Then
-                                Oude = Left(WG(47 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
+                                Oude = Strings.Left(WG(47 + FGLng * 30), 5) & "/" & ModWg.BoekJaar
                                 If IsDatum(Oude) Then
                                     If DateDiff("d", CDatum(WG(28), "00/00/0000"), CDatum(Oude, "00/00/0000")) <= 0 Then
                                         Oude = Mid(WG(47 + FGLng * 30), 9, 7)
-                                        If Left(Oude, 1) = "0" Then
+                                        If Strings.Left(Oude, 1) = "0" Then
                                             Oude = Mid(WG(47 + FGLng * 30), 10, 6)
                                         End If
                                         Gb = Oude
                                         Oude = Mid(WG(47 + FGLng * 30), 19, 7)
-                                        If Left(Oude, 1) = "0" Then
+                                        If Strings.Left(Oude, 1) = "0" Then
                                             Oude = Mid(WG(47 + FGLng * 30), 20, 6)
                                         End If
                                         Ga = Oude

@@ -1,0 +1,28 @@
+Namespace My.Resources
+    ''' <summary>
+    ''' The two arrow images of the Vorige/Volgende buttons (My/Resources.resx).
+    ''' </summary>
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>
+    Friend Module Resources
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If resourceMan Is Nothing Then resourceMan = New Global.System.Resources.ResourceManager("Wgmut.Resources", GetType(Resources).Assembly)
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property ArrowLinksBlauw() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ArrowLinksBlauw"), System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ArrowRechtsBlauw() As System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ArrowRechtsBlauw"), System.Drawing.Bitmap)
+            End Get
+        End Property
+    End Module
+End Namespace
