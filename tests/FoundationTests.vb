@@ -83,6 +83,7 @@ Public Class FoundationTests
         getal.AddValue("1.234,5")
         Assert.Equal("1.234,50", getal.Text)
         Assert.Equal(1234.5, getal.GetalAsDouble())
+        Assert.Equal("1234.50", getal.GetalAsFormatted())
         getal.AddValue(8)
         Assert.Equal("0800", getal.GetalAsFilledNoDecimalSign(4))
         getal.VerplichtNegatief = True

@@ -1,5 +1,8 @@
 Imports System.IO
 
+' The tests drive the forms' controls (Friend) directly.
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("Tests")>
+
 ''' <summary>
 ''' Globals and routines of the employee program (EmplMut) shared by its forms.
 ''' </summary>

@@ -7,6 +7,15 @@ Imports System.IO
 Partial Public Class frm_WerkNemer
     Private geladen As Boolean
 
+    ' Emp(111)..Emp(119): the employee's part of the employer's reservations 1-9 (RESER.DAT), as
+    ' 013/012/010 read it: 1 toepassen, 2 printen, 3 vrijval (J/N), 4-5 looncode 1xx (bouw),
+    ' 6-10 percentage in hundredths, 11-17 bedrag in cents (kind 11), 18-24 beginstand in cents
+    ' (negative: six digits and "-").
+    Private reserv(9) As String
+    Private resNr As Integer
+    ' The olp cao and beroep codes (Emp(43)) stand in the group of each sector; the one changed is saved.
+    Private caoGeladen, beroepGeladen As String
+
     ' Emp(58): one character per setting; the positions the calculation program reads.
     Private Const P_Vervoer = 0, P_Carpool = 1, P_Lening = 2, P_AowAlleen = 3, P_UrenGrens = 6, P_Wajong = 7
     Private Const P_Zeevarende = 8, P_Aannemer = 9, P_Nedeco = 10, P_Anoniem = 11, P_Gemoed = 12, P_Prostitutie = 13
@@ -77,6 +86,13 @@ Partial Public Class frm_WerkNemer
         Return s.Substring(0, pos) & c & s.Substring(pos + 1)
     End Function
 
+    Private Shared Function Gewijzigd(geladen As String, ParamArray waarden() As String) As String
+        For Each w In waarden
+            If w <> geladen Then Return w
+        Next
+        Return geladen
+    End Function
+
     Private Shared Function Index(lijst As Object, waarde As Integer) As Integer
         Return If(waarde >= 0 AndAlso waarde < lijst.Items.Count, waarde, -1)
     End Function
@@ -86,7 +102,16 @@ Partial Public Class frm_WerkNemer
             ErBnaam = ""
             Fase = 0
             LeesWgStam()
+            LeesReserveringen(WgNr)
             Fase = 2
+            lst_Reserveringen.Items.Clear()
+            For i = 1 To 9 : lst_Reserveringen.Items.Add(i.ToString & " " & ResStam(i, 2)) : Next
+            lst_LoonCodeBouwL.Items.Clear()
+            lst_LoonCodeBouwL.Items.Add("")
+            ' Emp(71): the special category number the calculation reads (0 = none).
+            lst_BijzondereCategorien.Items.Clear()
+            lst_BijzondereCategorien.Items.Add("0 Geen")
+            For i = 1 To 12 : lst_BijzondereCategorien.Items.Add(i.ToString) : Next
             ' Lists from the shared tables.
             cbo_Nationaliteit.Items.Clear()
             For i = 1 To NatnLaatste : cbo_Nationaliteit.Items.Add(Natn(i)) : Next
@@ -113,6 +138,7 @@ Partial Public Class frm_WerkNemer
                 If LK(2, k) <> "" Then
                     Dim regel = (k + 100).ToString & " " & LK(2, k)
                     lst_LoonCodes.Items.Add(regel)
+                    lst_LoonCodeBouwL.Items.Add(regel)
                     For Each cb In {cbo_LoonCodeTab2, cbo_LoonCodeTab3, cbo_LoonCodeTab4, cbo_LoonCodeTab5, cbo_LoonCodeTab6}
                         cb.Items.Add(regel)
                     Next
@@ -164,6 +190,9 @@ Partial Public Class frm_WerkNemer
             lbl_WerkNemerNummer.Text = "Werknemer " & EmpNr
             Dim v = TekstVelden()
             For i = 0 To v.Length - 1 Step 2 : v(i).Text = Emp(v(i + 1)) : Next
+            ' "12 AB": digits before the mask's space, letters after it (else the mask drops them).
+            Dim pc = Emp(5).Trim.Split(" "c)
+            If pc.Length = 2 Then txt_Postcode.Text = pc(0).PadRight(4) & " " & pc(1)
             v = DatumVelden()
             For i = 0 To v.Length - 1 Step 2 : v(i).AddValue(Emp(v(i + 1)), False) : Next
             lgs_BsnNummer.AddValue(Emp(9))
@@ -225,8 +254,10 @@ Partial Public Class frm_WerkNemer
             opt_EssGeen.Checked = sociaalInformatie.Less = 0
             Opt_EssActief.Checked = sociaalInformatie.Less = 1
             Opt_EssUitgezonderd.Checked = sociaalInformatie.Less = 2
-            cbo_BouwCao.Text = olpInformatie.caoCode
-            lgs_BouwBeroepsCode.AddValue(olpInformatie.beroepenCode)
+            For Each c In {cbo_BouwCao, cbo_SchoonmaakCao, cbo_AgrarischCaoCode} : c.Text = olpInformatie.caoCode : Next
+            For Each c In {lgs_BouwBeroepsCode, lgs_SchoonmaakBeroepsCode, lgs_DetailHandelBeroepsCode} : c.AddValue(olpInformatie.beroepenCode) : Next
+            caoGeladen = cbo_BouwCao.Text
+            beroepGeladen = lgs_BouwBeroepsCode.GetalAsFormatted
             cbo_SchoonmaakOlpCode.Text = olpInformatie.olpCode
             cbo_BouwVerbijzonderingIkvCode.SelectedIndex = Index(cbo_BouwVerbijzonderingIkvCode, Val(olpInformatie.verbijzonderingIkvCode))
             cboRedenEindeIkv.SelectedIndex = Index(cboRedenEindeIkv, Val(olpInformatie.redenEindeIkvCode))
@@ -255,6 +286,11 @@ Partial Public Class frm_WerkNemer
             rdb_VakantieNormaleTabel.Checked = Emp(67) <> "19" And Emp(67) <> "20"
             lst_AutoVanDeZaak.SelectedIndex = Index(lst_AutoVanDeZaak, Val(Emp(90)))
             lst_TabelPeriode.SelectedIndex = Index(lst_TabelPeriode, Val(Emp(87)))
+            lst_BijzondereCategorien.SelectedIndex = Index(lst_BijzondereCategorien, Val(Emp(71)))
+            resNr = 0
+            For i = 1 To 9 : reserv(i) = Emp(110 + i) : Next
+            lst_Reserveringen.SelectedIndex = -1
+            lst_Reserveringen.SelectedIndex = 0
             Fase = 12
             Dim lkv = {chkLkvOuderen, chkLkvGehandicapt, chkLkvBanenafspraak, chkLkvHerplaatsAgh}
             For j = 0 To 3 : lkv(j).Checked = Teken(Emp(80), j) = "1" : Next
@@ -292,7 +328,8 @@ Partial Public Class frm_WerkNemer
             For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = If(v(i).IsEmpty, "", v(i).Text) : Next
             Emp(9) = If(lgs_BsnNummer.TextNotFormatted = "", "", lgs_BsnNummer.TextAsFormatted.Replace(",", "."))
             v = GetalVelden()
-            For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = v(i).GetalAsFormatted : Next
+            ' Amounts are stored as the calculation writes and reads them (Val): "1234.5".
+            For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = DoubleToString(v(i).GetalAsDouble) : Next
             v = VinkVelden()
             For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = If(v(i).Checked, "1", "0") : Next
             v = Vlaggen58()
@@ -331,8 +368,8 @@ Partial Public Class frm_WerkNemer
             sociaalInformatie.CodeRedenEindeFlexwerker = Math.Max(0, Lst_RedenEindeIKV.SelectedIndex)
             sociaalInformatie.codeCollandAgrarisch = ConvertToInt32(Val(cbo_AgrarischCodeColland.Text))
             sociaalInformatie.Less = If(Opt_EssActief.Checked, 1, If(Opt_EssUitgezonderd.Checked, 2, 0))
-            olpInformatie.caoCode = cbo_BouwCao.Text
-            olpInformatie.beroepenCode = lgs_BouwBeroepsCode.GetalAsFormatted
+            olpInformatie.caoCode = Gewijzigd(caoGeladen, cbo_BouwCao.Text, cbo_SchoonmaakCao.Text, cbo_AgrarischCaoCode.Text)
+            olpInformatie.beroepenCode = Gewijzigd(beroepGeladen, lgs_BouwBeroepsCode.GetalAsFormatted, lgs_SchoonmaakBeroepsCode.GetalAsFormatted, lgs_DetailHandelBeroepsCode.GetalAsFormatted)
             olpInformatie.olpCode = cbo_SchoonmaakOlpCode.Text
             olpInformatie.verbijzonderingIkvCode = Math.Max(0, cbo_BouwVerbijzonderingIkvCode.SelectedIndex).ToString
             olpInformatie.redenEindeIkvCode = Math.Max(0, cboRedenEindeIkv.SelectedIndex).ToString
@@ -347,10 +384,13 @@ Partial Public Class frm_WerkNemer
             Emp(68) = Math.Max(0, lst_TabelKleur.SelectedIndex).ToString
             Emp(69) = If(ChkInwNL.Checked, "1", If(ChkInwEu.Checked, "2", "0"))
             Emp(74) = If(chk_JongGehandicapteKorting.Checked, "JGK", "")
-            Emp(66) = If(lgs_BijzonderTariefPercentage.GetalAsDouble <> 0, "B" & lgs_BijzonderTariefPercentage.GetalAsFormatted, lgs_LoonLHVorigJaar.GetalAsFormatted)
+            Emp(66) = If(lgs_BijzonderTariefPercentage.GetalAsDouble <> 0, "B" & DoubleToString(lgs_BijzonderTariefPercentage.GetalAsDouble), DoubleToString(lgs_LoonLHVorigJaar.GetalAsDouble))
             Emp(67) = If(rdb_VakantieDagenMin20.Checked, "19", If(rdb_VakantieDagenPlus20.Checked, "20", ""))
             Emp(90) = Math.Max(0, lst_AutoVanDeZaak.SelectedIndex).ToString
             Emp(87) = Math.Max(0, lst_TabelPeriode.SelectedIndex).ToString
+            Emp(71) = Math.Max(0, lst_BijzondereCategorien.SelectedIndex).ToString
+            BewaarReservering()
+            For i = 1 To 9 : Emp(110 + i) = reserv(i) : Next
             Dim lkv = {chkLkvOuderen, chkLkvGehandicapt, chkLkvBanenafspraak, chkLkvHerplaatsAgh}
             For j = 0 To 3 : Emp(80) = ZetTeken(Emp(80), j, If(lkv(j).Checked, "1", "0")) : Next
             Emp(58) = ZetTeken(Emp(58), P_GenPact, If(rdbGP80.Checked, "1", If(rdbGP70.Checked, "2", If(rdbGP60.Checked, "3", "0"))))
@@ -371,6 +411,50 @@ Partial Public Class frm_WerkNemer
             SchrijfEmpDex()
         Catch ex As Exception
             ErModule = "Empl - frm_WerkNemer - BewaarWerkNemer"
+            ErPres()
+        End Try
+    End Sub
+
+    ''' <summary>Shows reservation resNr (1-9) of reserv() on the Resver tab.</summary>
+    Private Sub ToonReservering()
+        If resNr = 0 Then Exit Sub
+        Dim r = reserv(resNr).PadRight(24)
+        lbl_GeenReservering.Visible = ResStam(resNr, 1) <> "J"
+        chk_ReserveringToepassen.Checked = r.Substring(0, 1) = "J"
+        chk_ReserveringPrinten.Checked = r.Substring(1, 1) = "J"
+        chk_ReserveringVrijval.Checked = r.Substring(2, 1) = "J"
+        lst_LoonCodeBouwL.SelectedIndex = 0
+        For n = 1 To lst_LoonCodeBouwL.Items.Count - 1
+            If lst_LoonCodeBouwL.Items(n).ToString.StartsWith("1" & r.Substring(3, 2) & " ") Then lst_LoonCodeBouwL.SelectedIndex = n
+        Next
+        Dim bedrag = Val(ResStam(resNr, 9)) = 11
+        lbl_ReserveringPB.Text = If(bedrag, "Bedrag", "Percentage")
+        lgs_ReserveringPB.AddValue(Val(If(bedrag, r.Substring(10, 7), r.Substring(5, 5))) / 100)
+        Dim min = r.EndsWith("-")
+        lgs_ReserveringBegin.AddValue(Val(r.Substring(17, If(min, 6, 7))) / If(min, -100, 100))
+    End Sub
+
+    ''' <summary>Puts the Resver tab's controls back into reserv(resNr).</summary>
+    Private Sub BewaarReservering()
+        If resNr = 0 Then Exit Sub
+        Dim r = reserv(resNr).PadRight(24)
+        Dim jn = Function(c As CheckBox) If(c.Checked, "J", "N")
+        Dim code = If(lst_LoonCodeBouwL.SelectedIndex > 0, lst_LoonCodeBouwL.Text.Substring(1, 2), "00")
+        Dim pb = Math.Round(lgs_ReserveringPB.GetalAsDouble * 100)
+        Dim begin = Math.Round(lgs_ReserveringBegin.GetalAsDouble * 100)
+        Dim bedrag = Val(ResStam(resNr, 9)) = 11
+        reserv(resNr) = jn(chk_ReserveringToepassen) & jn(chk_ReserveringPrinten) & jn(chk_ReserveringVrijval) & code &
+            If(bedrag, r.Substring(5, 5), pb.ToString("00000")) & If(bedrag, pb.ToString("0000000"), r.Substring(10, 7)) &
+            If(begin < 0, (-begin).ToString("000000") & "-", begin.ToString("0000000"))
+    End Sub
+
+    Private Sub lst_Reserveringen_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lst_Reserveringen.SelectedIndexChanged
+        Try
+            BewaarReservering()
+            resNr = lst_Reserveringen.SelectedIndex + 1
+            ToonReservering()
+        Catch ex As Exception
+            ErModule = "Empl - frm_WerkNemer - lst_Reserveringen_SelectedIndexChanged"
             ErPres()
         End Try
     End Sub
@@ -421,7 +505,7 @@ Partial Public Class frm_WerkNemer
                 Exit Sub
             End If
             Wlk(1, vrij) = code
-            Wlk(2, vrij) = lgs_LoonCodeBedrag.GetalAsFormatted
+            Wlk(2, vrij) = DoubleToDecs(lgs_LoonCodeBedrag.GetalAsDouble, 2)
             pnl_LoonVergoedingen.Visible = False
             VulLoonCodes()
         Catch ex As Exception

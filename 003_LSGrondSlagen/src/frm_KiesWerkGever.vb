@@ -75,6 +75,7 @@ Public Class frm_KiesWerkGever
     Private Sub cmd_Ok_Click(sender As Object, e As EventArgs) Handles cmd_Ok.Click, lst_WerkGevers.DoubleClick
         Try
             Fase = 7 : ErBnaam = ""
+            If Not cmd_Ok.Enabled Then Exit Sub
             LeesWgStam()
             LeesLoonKode(WgNr)
             Array.Clear(EmpDex, 0, 10001)

@@ -180,11 +180,10 @@ Public Class frm_01EmployeeKies
         Dim kostPrijsSpecificatie As New List(Of objSalarisSpecificatie)
         Try
             Fase = 0 : ErBnaam = ""
-            ' "PROFORMA" fills characters 0 to 7 and character 8 is skipped, so the booking to
-            ' print starts at index 9. The caller has checked that the id is at least 8 characters
-            ' long.
+            ' "PROFORMA" fills characters 0 to 7 and the booking's time stamp follows directly
+            ' (013 sends "PROFORMA" & SL(1, 4)), so the booking to print starts at index 8.
             If slipIdPrinten.Substring(0, 8) = "PROFORMA" Then
-                WensSlip = slipIdPrinten.Substring(9)
+                WensSlip = slipIdPrinten.Substring(8)
                 onderdeelKostPrijs = True
             Else
                 WensSlip = slipIdPrinten

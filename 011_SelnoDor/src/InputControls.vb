@@ -51,9 +51,12 @@ Public Class LogiSalNumberBox
         Return CDec(GetalAsDouble())
     End Function
 
-    ''' <summary>Het getal met AantalDecimalen decimalen ("1.234,50"; leeg geeft "0,00").</summary>
+    ''' <summary>Het getal zoals de bestanden het bewaren en Val het leest: AantalDecimalen decimalen
+    ''' met een punt, zonder scheidingstekens ("1234.50"); AutoFill vult aan tot MaxLength ("0012").</summary>
     Public Function GetalAsFormatted() As String
-        Return Opmaak(GetalAsDouble())
+        Dim tekst As String = DoubleToDecs(GetalAsDouble(), AantalDecimalen)
+        If AutoFill AndAlso MaxLength < 32767 Then tekst = tekst.PadLeft(MaxLength, "0"c)
+        Return tekst
     End Function
 
     ''' <summary>Zonder decimaalteken en scheidingstekens, links aangevuld met nullen: 8,00 uur met

@@ -446,6 +446,35 @@ Partial Public Class frm_03KeuzePeriode
             'lees Loon kodes tabel
             GeneralFunctions.LeesLoonKode(GeneralFunctions.WgNr)
 
+            ' bedragTotaal: per wage code 100 to 199 the amounts booked in the chosen periods, on
+            ' the slips of the chosen employee or of all employees.
+            Dim bedragen(99) As Double
+            Dim empNrs As New List(Of String)
+            If alleWerkNemers Then
+                For m As Integer = 1 To GeneralFunctions.EmpLaatste
+                    empNrs.Add(GeneralFunctions.EmpDex(m).Substring(0, 4))
+                Next
+            Else
+                empNrs.Add(GeneralFunctions.EmpNr)
+            End If
+            For Each nr As String In empNrs
+                Dim ix As Integer = 0
+                If GeneralFunctions.LeesSlipFile(GeneralFunctions.WgNr, nr) Then
+                    Do Until GeneralFunctions.BoeknEind
+                        ix += 1
+                        GeneralFunctions.LeesBoeking(ix)
+                        If GeneralFunctions.SL(1, 1) = "LEEG" Then
+                            GeneralFunctions.BoeknEind = True
+                        ElseIf Not LSperiodeKeuze OrElse PeriodeCheck() Then
+                            For i As Integer = 20 To GeneralFunctions.SlLaatste - 1
+                                Dim lc As Integer = GeneralFunctions.ConvertToInt32(GeneralFunctions.SL(i, 1))
+                                If lc >= 100 And lc < 200 Then bedragen(lc - 100) += GeneralFunctions.ConvertToDouble(GeneralFunctions.SL(i, 3))
+                            Next
+                        End If
+                    Loop
+                End If
+            Next
+
             Dim alleLooncodesTotalen As objAlleLoonCodesTotalen
             For lk_nr As Integer = 0 To 99
                 ' Entries with a blank description are left out of the printed list.
@@ -453,6 +482,7 @@ Partial Public Class frm_03KeuzePeriode
                     alleLooncodesTotalen = New objAlleLoonCodesTotalen
                     alleLooncodesTotalen.code = GeneralFunctions.LK(1, lk_nr) + 100
                     alleLooncodesTotalen.omschrijving = GeneralFunctions.LK(2, lk_nr).Trim
+                    alleLooncodesTotalen.bedragTotaal = bedragen(lk_nr)
                     loonStaatPrint.listAlleLoonCodesTotalen.Add(alleLooncodesTotalen)
                 End If
             Next

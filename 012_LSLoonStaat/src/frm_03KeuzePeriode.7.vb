@@ -216,7 +216,7 @@ Partial Public Class frm_03KeuzePeriode
 
             ' LK columns are indexed by row code minus 100, so row code 137 reads LK column 37.
             iPtr = ConvertToInt32(LK(7, ConvertToInt32(SL(teller, 1)) - 100))
-            strLk = LK(4, ConvertToInt32(SL(teller, 1)) - 100).PadRight(25)
+            strLk = LK(4, ConvertToInt32(SL(teller, 1)) - 100).PadRight(31)
             ' Above 900 the row is treated as a wage type. Only these rows are checked for
             ' deduction flags, and they skip the wage classification.
             If iPtr > 900 Then ' is loonsoort

@@ -39,6 +39,7 @@ Public Class FrmBoek
             Oude = Oude + "."
             lblKop.Text = Oude
             Oude = ""
+            SetToolTips()
             Vullist()
         Catch ex As Exception
             ErModule = "WKR - FrmBoek - FrmBoek_Load"
@@ -146,7 +147,7 @@ Public Class FrmBoek
             ' Column 0 is a sort key MMDD built from the DD/MM text, for example "05/03" gives
             ' "0305". As fixed-width digit strings they compare in date order.
             For T = 11 To BoeT
-                Boekingen(T, 0) = Right(Boekingen(T, 1), 2) + Left(Boekingen(T, 1), 2)
+                Boekingen(T, 0) = Strings.Right(Boekingen(T, 1), 2) + Strings.Left(Boekingen(T, 1), 2)
             Next
             ' Each row is compared with every later row and swapped when the later key is smaller,
             ' so after pass T row T holds the earliest remaining date. All four columns move
@@ -202,7 +203,8 @@ Public Class FrmBoek
                 N = BoeT
             End If
             Boekingen(N, 1) = MebPerDatum.Text
-            Boekingen(N, 2) = GBedrag.Text
+            ' Stored with a decimal point, the form FrmPrint's and FrmWkrHfd's Val read.
+            Boekingen(N, 2) = DoubleToString(GBedrag.GetalAsDouble())
             Boekingen(N, 3) = TxtTekst.Text
             MebPerDatum.Text = "__/__"
             GBedrag.Text = ""

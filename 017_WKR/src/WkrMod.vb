@@ -78,6 +78,14 @@ Module WkrMod
 
     End sub
 
+    ''' <summary>
+    ''' Free space of the scheme over a taxable wage bill: AP(24)% up to AP(12) and AP(22)% over
+    ''' the rest (algperc.fix; 2020: 3% up to 400000, 1.2% above), cut to whole euros.
+    ''' </summary>
+    Public Function VrijeRuimte(loonsom As Double) As Double
+        Return Afkap(AP(24) / 100 * Math.Min(loonsom, AP(12)) + AP(22) / 100 * Math.Max(0, loonsom - AP(12)), 0)
+    End Function
+
     Public Sub LeesWkr(strLocWgNr As String)
 
         ' lees WKR

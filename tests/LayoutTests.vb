@@ -1,0 +1,65 @@
+Imports System.Reflection
+Imports BririLia
+
+''' <summary>
+''' The slip layout editor (010 frm_LayoutOptions): a layout loaded, changed and saved to
+''' layout.kop, and the command line "Layout wg wn datum tijd nr" opening it on that layout.
+''' </summary>
+Public Class LayoutTests
+    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+
+    Private Shared Function Veld(Of T)(frm As Form, naam As String) As T
+        Return CType(frm.GetType.GetProperty(naam, Alles).GetValue(frm), T)
+    End Function
+
+    <Fact>
+    Public Sub LayoutIsLoadedChangedSavedAndReadBack()
+        NieuwPad()
+        StartAltijd()
+        instellingen.layOutCode = "103"
+        Dim editor As New frm_LayoutOptions
+        editor.Show() : Application.DoEvents()
+        Assert.Equal(2, Veld(Of ListBox)(editor, "lst_LayoutCodes").SelectedIndex)
+        Assert.Equal("20", Veld(Of TextBox)(editor, "lgs_BasisPosLeft").Text)
+        Veld(Of TextBox)(editor, "lgs_BasisPosLeft").Text = "33"
+        Veld(Of TextBox)(editor, "txt_KopRegelFontName").Text = "Courier New"
+        Veld(Of Button)(editor, "cmd_CumKopieren").PerformClick()
+        editor.Close()
+
+        LeesLayoutSlips()
+        GetLayout(103)
+        Assert.Equal("33", SV(70))
+        Assert.Equal("Courier New", SV(72))
+        Assert.Equal("Courier New", SV(92))
+        GetLayout(1)
+        Assert.Equal("20", SV(70))
+        editor = New frm_LayoutOptions
+        editor.Show() : Application.DoEvents()
+        Assert.Equal("33", Veld(Of TextBox)(editor, "lgs_BasisPosLeft").Text)
+        editor.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineOpensTheEditorOnItsLayout()
+        Dim pad = NieuwPad()
+        StartAltijd()
+        Dim gekozen As Integer = -1
+        Dim sluit As New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler sluit.Tick, Sub()
+                                   Dim f = Application.OpenForms.OfType(Of frm_LayoutOptions).FirstOrDefault
+                                   If f Is Nothing Then Exit Sub
+                                   gekozen = Veld(Of ListBox)(f, "lst_LayoutCodes").SelectedIndex
+                                   f.Close()
+                               End Sub
+        Dim start = GetType(frm_LayoutOptions).Assembly.GetType("BririLia.LogiSalStartGeneral")
+        Try
+            start.GetMethod("LayOutActions", Alles).Invoke(Nothing, New Object() {New String() {"logisal2020.exe", "Layout", "001", "0001", "29-02-2020", "10:00:00", "5"}})
+        Finally
+            sluit.Dispose()
+            start.GetField("layOutFromWerkgever", Alles).SetValue(Nothing, False)
+        End Try
+        Assert.Equal(4, gekozen)
+        Assert.Equal("001", instellingen.werkGeverLaatstGeopend)
+        Assert.DoesNotContain("LAYOUT", File.ReadAllText(Path.Combine(pad, "openmodu.fix")).ToUpper)
+    End Sub
+End Class

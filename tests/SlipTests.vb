@@ -1,0 +1,211 @@
+Imports System.Reflection
+Imports BririLia
+Imports PdfSharp.Pdf.IO
+
+''' <summary>
+''' Salary slips and cost-price specifications (010 print part): the slip record built from booked
+''' slip files, the preview, the PDF with its password, the mail list for LogiMail and the command
+''' line of 013's booking buttons. Dialogs are answered by a timer.
+''' </summary>
+Public Class SlipTests
+    Implements IDisposable
+    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+    Private ReadOnly meldingen As New List(Of String)
+    Private antwoord As String = "1"
+    Private getoond As List(Of objSalarisSpecificatie)
+    Private WithEvents beantwoord As New Timer With {.Interval = 50, .Enabled = True}
+
+    ''' <summary>Message boxes are kept and answered; InputBox gets antwoord; a modal preview is read and closed.</summary>
+    Private Sub beantwoord_Tick(sender As Object, e As EventArgs) Handles beantwoord.Tick
+        For Each f In Application.OpenForms.Cast(Of Form).ToList
+            Select Case f.GetType.Name
+                Case "MessageBoxForm"
+                    meldingen.Add(CStr(f.GetType.GetField("msgbox_text", Alles)?.GetValue(f)))
+                    f.DialogResult = DialogResult.Yes
+                Case "InputBox"
+                    Veld(Of TextBox)(f, "txtAntwoord").Text = antwoord
+                    f.DialogResult = DialogResult.OK
+                Case "frm_01PrintSlipFile", "frm_01PrintKostPrijs"
+                    If f.Modal Then getoond = Specificaties(f) : f.Close()
+            End Select
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        beantwoord.Dispose()
+        quitingApplication = True
+        For Each f In Application.OpenForms.Cast(Of Form).ToList : f.Close() : Next
+        quitingApplication = False
+    End Sub
+
+    Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
+        Dim p = obj.GetType.GetProperty(naam, Alles)
+        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
+    End Function
+
+    Private Shared Function Specificaties(f As Form) As List(Of objSalarisSpecificatie)
+        Return Veld(Of List(Of objSalarisSpecificatie))(f, If(TypeOf f Is frm_01PrintSlipFile, "salarisSpecificaties", "kostPrijsSpecificaties"))
+    End Function
+
+    ''' <summary>Employer 001 with its employees; 0001 gets two bookings, 0002 one (period 2).</summary>
+    Private Function Werkgever(Optional wachtwoord As String = "") As String
+        Dim pad = NieuwPad()
+        StartAltijd()
+        Werknemer(pad, "0001", "jan@example.nl", wachtwoord)
+        Werknemer(pad, "0002", "piet@example.nl", "")
+        Boek("0001", "1", "31-01-2020 10:00:00", "3000.00", "550.00", "2450.00")
+        Boek("0001", "2", "29-02-2020 10:00:00", "3100.00", "580.00", "2520.00")
+        Boek("0002", "2", "29-02-2020 11:00:00", "2000.00", "300.00", "1700.00")
+        WgNr = "001" : EmpNr = "0001"
+        Return pad
+    End Function
+
+    ''' <summary>
+    ''' Fills what the slip reads and the shipped records leave empty: Emp(11) (sex), e-mail, PDF
+    ''' password and the 119-position net-account records Emp(12/21/27/29/50).
+    ''' </summary>
+    Private Shared Sub Werknemer(pad As String, nr As String, email As String, wachtwoord As String)
+        Dim bestand = Path.Combine(pad, "001", "001EM" & nr & ".dat")
+        Dim r = File.ReadAllLines(bestand)
+        r(10) = "0M0001 Nederlandse" : r(25) = email : r(37) = wachtwoord
+        For Each i In {12, 21, 27, 29, 50} : r(i - 1) = r(i - 1).PadRight(122) : Next
+        File.WriteAllLines(bestand, r)
+    End Sub
+
+    ''' <summary>Books one slip after those in the slip file, written as 013 writes it.</summary>
+    Private Shared Sub Boek(emp As String, periode As String, stempel As String, bruto As String, lh As String, netto As String)
+        Dim r = If(LeesSlipFile("001", emp), lsfLaatste, 0)
+        Dim regels = {"STARTSLIP;" & periode & ";" & stempel.Substring(0, 10) & ";" & stempel & ";1", "10112", "2000;;21.75;0;" & netto,
+                      ";40;;;" & bruto, "250;;;173.33;17.31;;;;;;;;Onbepaalde tijd", ";;;;" & bruto, "", "", "", "", "", "", "", "",
+                      ";;1", "", "", ";15/03/1980", "", "100;;" & bruto & ";;0000100001", "410;" & bruto & ";-" & lh, "EINDESLIP"}
+        For Each regel In regels
+            r += 1
+            Dim v = regel.Split(";"c)
+            For k = 1 To Slipvelden : lsf(r, k) = If(k <= v.Length, v(k - 1), "") : Next
+        Next
+        lsfLaatste = r
+        SchrijfSlipFile("001", emp)
+    End Sub
+
+    Private Shared Function Regels(spec As objSalarisSpecificatie) As String
+        Return String.Join("|", spec.slipGegevens.Select(Function(s) s.omschrijving.Trim & "=" & s.brutoNetto))
+    End Function
+
+    ''' <summary>The print module (PrintenSlipsGeneral, Friend in logisal2020.exe): calls a Sub or sets a field.</summary>
+    Private Shared Function Printen(naam As String, ParamArray args() As Object) As Object
+        Dim m = GetType(frm_HoofdMenu).Assembly.GetType("BririLia.PrintenSlipsGeneral")
+        Dim veld = m.GetField(naam, Alles)
+        If veld IsNot Nothing Then veld.SetValue(Nothing, args(0)) : Return Nothing
+        Dim methode = m.GetMethods(Alles).First(Function(x) x.Name = naam AndAlso x.GetParameters.Length >= args.Length)
+        Return methode.Invoke(Nothing, args.Concat(Enumerable.Repeat(Type.Missing, methode.GetParameters.Length - args.Length)).ToArray)
+    End Function
+
+    Private Shared Function Start(Of T As {Form, New})() As T
+        Dim frm As New T
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub OneEmployeesBookingGivesItsSlipInThePreview()
+        Werkgever()
+        Printen("GetAlgemeneGegevens")
+        Dim keuze = Start(Of frm_01Keuze)()
+        Dim lijst = Veld(Of ListView)(keuze, "lvw_Slips")
+        Assert.Equal(2, lijst.Items.Count)
+        lijst.Items(1).Selected = True
+        Veld(Of Button)(keuze, "cmd_SalarisSpecificatie").PerformClick()
+
+        Dim voorbeeld = Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single
+        Dim spec = Specificaties(voorbeeld).Single
+        Assert.Equal("2", spec.periodeNummer)
+        Assert.Contains("|Salaris=3.100,00|Loonheffing tabel=-580,00|", Regels(spec))
+        Assert.EndsWith("Netto totaal in Euro=2.520,00", Regels(spec))
+        Assert.Equal("6.100,00", spec.heffingsLoonCum)
+        Assert.Equal("1.130,00", spec.loonHeffingCum)
+        Assert.Contains("Jansen, J.", spec.werkNemerNaam)
+        Assert.NotNull(Veld(Of C1.Win.C1Preview.C1PrintPreviewControl)(voorbeeld, "cpp_PrintPreview").Document)
+        Assert.Empty(meldingen)
+    End Sub
+
+    <Fact>
+    Public Sub PdfPerEmployeeIsLockedWithTheEmployeesPassword()
+        Dim pad = Werkgever("geheim")
+        Printen("GetAlgemeneGegevens")
+        LeesEmpStam()
+        Printen("CumulatievenReserveringen")
+        Printen("onderdeelKostPrijs", False)
+        Printen("WensSlip", "29-02-2020 10:00:00")
+        Dim specs As New List(Of objSalarisSpecificatie)
+        Printen("PrintEen", specs)
+        Dim map = Path.Combine(pad, "pdf") & "/"
+        Directory.CreateDirectory(map)
+        antwoord = "1"                                   ' file names from employer and employee number
+        Assert.True(Printen("SaveSalarisSpecificatieAsPdf", True, specs, map, New C1.C1Preview.C1PrintDocument, True))
+        Dim pdf = map & "W001E0001P2.pdf"
+        Assert.ThrowsAny(Of Exception)(Sub() PdfReader.Open(pdf, PdfDocumentOpenMode.Import).Dispose())
+        Using doc = PdfReader.Open(pdf, "geheim", PdfDocumentOpenMode.Import)
+            Assert.Equal(1, doc.PageCount)
+        End Using
+        Assert.Empty(meldingen)
+    End Sub
+
+    <Fact>
+    Public Sub PeriodForAllEmployeesIsMailedThroughLogiMail()
+        Dim pad = Werkgever()
+        Dim exe = Path.Combine(pad, "LogiMail.exe")
+        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "echo ""$*"" > """ & pad & "/gestart.txt""" & vbLf)
+        Process.Start("chmod", "+x " & exe).WaitForExit()
+        Printen("GetAlgemeneGegevens")
+        Dim opties = Start(Of frm_01WerkgeverOpties)()
+        Veld(Of RadioButton)(opties, "rdb_EenPeriode").Checked = True
+        Veld(Of LogiSalNumberBox)(opties, "lgs_Periode").Text = "2"
+        Veld(Of Button)(opties, "cmd_SalarisSpecificatie").PerformClick()
+        Dim voorbeeld = Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single
+        Assert.Equal({"0001", "0002"}, Specificaties(voorbeeld).Select(Function(s) s.werkNemerNummer))
+
+        antwoord = "1"                                   ' to each employee; names by number
+        Veld(Of Button)(voorbeeld, "cmd_Email").PerformClick()
+        Dim lijst As New List(Of objMailGegevens)
+        Assert.True(New objMailGegevens().ReadFile(lijst, objMailGegevens.eOptie.SeriePrintenSlips, gebruiker.loginNaam))
+        Assert.Equal({"jan@example.nl", "piet@example.nl"}, lijst.Select(Function(m) m.Email))
+        Assert.All(lijst, Sub(m) Assert.True(File.Exists(m.Attachment), m.Attachment))
+        For i = 1 To 100
+            If File.Exists(Path.Combine(pad, "gestart.txt")) Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
+        Assert.Equal("SeriePrintenSlips", File.ReadAllText(Path.Combine(pad, "gestart.txt")).Trim)
+        Assert.Empty(meldingen)
+    End Sub
+
+    ''' <summary>logisal2020.exe BoekenEnPrinten wg wn date time layout login, as 013's buttons start it.</summary>
+    Private Sub BoekenEnPrinten(datum As String, tijd As String)
+        Dim start = GetType(frm_HoofdMenu).Assembly.GetType("BririLia.LogiSalStartGeneral")
+        start.GetMethod("BoekenEnPrintenActies", Alles).Invoke(Nothing, {New String() {"logisal2020.exe", "BoekenEnPrinten", "001", "0001", datum, tijd, "101", "sup"}})
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineShowsTheBookedSlip()
+        Werkgever()
+        BoekenEnPrinten("31-01-2020", "10:00:00")
+        Dim spec = getoond.Single
+        Assert.Equal("1", spec.periodeNummer)
+        Assert.EndsWith("Netto totaal in Euro=2.450,00", Regels(spec))
+        Assert.Equal("", instellingen.SlipIDPrinten)
+        Assert.Empty(meldingen)
+    End Sub
+
+    <Fact>
+    Public Sub ProformaShowsItsCostPriceAndRemovesTheBooking()
+        Dim pad = Werkgever()
+        BoekenEnPrinten("PROFORMA31-01-2020", "10:00:00")
+        Dim spec = getoond.Single
+        Assert.Equal("1", spec.periodeNummer)
+        Assert.Contains(spec.kostPrijsGegevens, Function(k) k.bedrag = "2.450,00")
+        Dim slips = File.ReadAllText(Path.Combine(pad, "001", "001SL0001.dat"))
+        Assert.DoesNotContain("31-01-2020 10:00:00", slips)
+        Assert.Contains("29-02-2020 10:00:00", slips)
+        Assert.Empty(meldingen)
+    End Sub
+End Class
