@@ -23,6 +23,7 @@ Public Class LayoutTests
         Assert.Equal("20", Veld(Of TextBox)(editor, "lgs_BasisPosLeft").Text)
         Veld(Of TextBox)(editor, "lgs_BasisPosLeft").Text = "33"
         Veld(Of TextBox)(editor, "txt_KopRegelFontName").Text = "Courier New"
+        Veld(Of TabControl)(editor, "tbc_LayoutGegevens").SelectedIndex = 4
         Veld(Of Button)(editor, "cmd_CumKopieren").PerformClick()
         editor.Close()
 

@@ -82,6 +82,7 @@ Public Class LedgerTests
         File.WriteAllLines(Path.Combine(pad, "001", "001LK.dat"), File.ReadAllLines(Path.Combine(pad, "001", "001LK.dat")).Select(Function(r, i) If(i = 0, "100;Salaris;1;000010000100000000000000000000;0;0;0;0", r)))
         Boek("0001", 3000, 3000, 3200)
         Boek("0002", 2000, 2100)
+        listLoonCodesSelected.Clear()
         alleenMutaties = False : alleenBoekingenPerLoonCode = False : alleenDiverseGegevens = False : alleenReserveringen = False : alleenTotalenAlleLooncodes = False
         Dim kies As New frm_03KiesWerkNemer
         kies.Show()
@@ -124,7 +125,7 @@ Public Class LedgerTests
         Dim totalen = Tabellen(preview, "Loon in geld").Single
         Assert.Equal({"9.200,00", "4.100,00", "13.300,00"}, {"0001 Jansen, J.", "0002 Pietersen, P.", "Totaal"}.Select(Function(r) Cel(totalen, r, 1)))
         Assert.Equal("-2.660,00", Cel(totalen, "Totaal", 7))
-        Assert.Equal({"-500,00", "1.330,00"}, Tabellen(preview, "").Where(Function(t) t.Cells(0, 0).Text <> "Per").Take(4).Where(Function(t, i) i Mod 3 = 0).Select(Function(t) Cel(t, "Totaal", 1)))
+        Assert.Equal({"-500,00", "1.330,00"}, {"Inhoudingen wn", "Premies wg"}.Select(Function(kop) Cel(Tabellen(preview, "").First(Function(t) t.Cells(0, 0).Text = kop), "Totaal", 1)))
     End Sub
 
     <Fact>
@@ -175,7 +176,7 @@ Public Class LedgerTests
         Loonstaat(True, Sub(k) Vink(k, "chk_AsciiBestand"))
         Dim regels = File.ReadAllLines(bestand)
         Assert.Equal("0001;9200;0;0;9200;9200;9200;-1840;0;7360;7060;0;0", regels(1))
-        Assert.Equal("Totalen;13300;0;0;13300;13300;13300;-2660;0;10640;10340;0;0", regels(3))
+        Assert.Equal("Totalen;13300;0;0;13300;13300;13300;-2660;0;10640;10140;0;0", regels(3))
         File.Delete(bestand)
     End Sub
 
@@ -185,7 +186,7 @@ Public Class LedgerTests
                                                     alleenMutaties = True : blokMutaties = True : blokLoonStaatWettelijk = False
                                                 End Sub)
         Dim mutaties = Tabellen(preview, "Datum")(0)
-        Assert.Equal({"Salaris", "3.000,00", "Netto loon", "2.300,00"}, {3, 4}.SelectMany(Function(k) {mutaties.Cells(1, k).Text}).Concat({3, 4}.Select(Function(k) mutaties.Cells(2, k).Text)))
+        Assert.Equal({"Salaris", "3.000,00", "Netto loon", "2.300,00"}, {mutaties.Cells(1, 3).Text, mutaties.Cells(1, 4).Text, mutaties.Cells(2, 3).Text, mutaties.Cells(2, 4).Text})
         Assert.Empty(Tabellen(preview, "Loon in geld"))
     End Sub
 

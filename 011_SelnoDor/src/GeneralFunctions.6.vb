@@ -326,9 +326,9 @@ Partial Public Class GeneralFunctions
             'Kasstaat in debug modus (in VS)
             ErBnaam = ""
             'Check: bevindt het exe bestand zich op het dat-pad (temp directory)
-            Pad = ConvertToUncPath(Application.StartupPath) & "\"
+            Pad = ConvertToUncPath(Application.StartupPath) & IO.Path.DirectorySeparatorChar
             ' An instel.kop next to the executable marks the startup folder as the data folder.
-            ' Pad always ends in a backslash.
+            ' Pad always ends in the folder separator (a backslash on Windows).
             If File.Exists(Pad & "instel.kop") Then
                 Return True
             Else
