@@ -28,6 +28,7 @@ Public Class LedgerTests
                 velden.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
             ElseIf TypeOf f Is frm_03LoonCodes AndAlso f.Visible Then
                 Veld(Of ListBox)(f, "lst_LoonCodes").SetSelected(0, True)
+                Veld(Of Button)(f, "cmd_VoegToe").Enabled = True
                 Veld(Of Button)(f, "cmd_VoegToe").PerformClick()
                 Veld(Of Button)(f, "cmd_Ok").PerformClick()
             End If

@@ -136,7 +136,8 @@ Public Class LedgerTotalsTests
         ' Rows 1 and 2 the employees, 3 blank, 4 the totals: days, hours, wage, SV wage, taxable wage, pension.
         Assert.Equal("6.100,00", Cel(preview, "VerzamelLoonStaat", 1, 10))
         Assert.Equal({"Totalen", "80", "505,05", "10.101,00", "10.101,00", "10.101,00", "8.100,00"}, {0, 7, 8, 10, 11, 12, 13}.Select(Function(k) Cel(preview, "VerzamelLoonStaat", 4, k)))
-        Assert.Equal("Totaal;;;;;;;80,00;505,05;2,0000;10.101,00;10.101,00;10.101,00;8.100,00;", File.ReadAllLines(bestand).Last)
+        ' Part-time factor: each employee's hours over 261 working days of WG(18) / 5 = 8 hours.
+        Assert.Equal("Totaal;;;;;;;80,00;505,05;0,2419;10.101,00;10.101,00;10.101,00;8.100,00;", File.ReadAllLines(bestand).Last)
     End Sub
 
     <Fact>

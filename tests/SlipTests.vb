@@ -32,10 +32,10 @@ Public Class SlipTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        beantwoord.Dispose()
         quitingApplication = True
         For Each f In Application.OpenForms.Cast(Of Form).ToList : f.Close() : Next
         quitingApplication = False
+        beantwoord.Dispose()
     End Sub
 
     Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
@@ -183,6 +183,10 @@ Public Class SlipTests
     Private Sub BoekenEnPrinten(datum As String, tijd As String)
         Dim start = GetType(frm_HoofdMenu).Assembly.GetType("BririLia.LogiSalStartGeneral")
         start.GetMethod("BoekenEnPrintenActies", Alles).Invoke(Nothing, {New String() {"logisal2020.exe", "BoekenEnPrinten", "001", "0001", datum, tijd, "101", "sup"}})
+        ' The picker disposes itself inside its own ShowDialog (Jumpie); Mono then keeps it as the
+        ' thread's main form, which later forms' tool strips would use. The program ends here.
+        Dim draad = GetType(Application).GetNestedType("MWFThread", Alles)
+        draad.GetProperty("Context", Alles).SetValue(draad.GetProperty("Current", Alles).GetValue(Nothing), Nothing)
     End Sub
 
     <Fact>

@@ -102,7 +102,7 @@ Public Class Frm1Wgkies
             WgNr = Strings.Left(List1.Text, 3)
             DoelPad = Pad & WgNr
             LeesEmpDex()
-            If ML > 0 Then
+            If EmpLaatste > 0 Then
                 Oude = "U kunt niet importeren in een administratie waar al werknemers zijn aangemaakt."
                 Oude &= vbCr
                 Oude &= "Maak eerst een nieuwe lege werkgever."

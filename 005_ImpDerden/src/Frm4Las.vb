@@ -49,7 +49,7 @@ Public Class Frm4Las
                     ' "aangifte.xml" matches and is stored as "aangifte.xml".
                     If UCase(Strings.Right(Leg, 3)) = "XML" Then
                         LaatstMap = LaatstMap + 1
-                        Best(LaatstMap) = UCase(Leg)
+                        Best(LaatstMap) = Leg
                     End If
                 End If
                 ' Dir without arguments continues the listing started above and returns "" when no

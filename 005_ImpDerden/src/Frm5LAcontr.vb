@@ -1,4 +1,4 @@
-Imports iG = LogiSal.GeneralFunctions
+Imports iG = SelnoDor.GeneralFunctions
 Imports LogiSal.GeneralFunctions
 
 ''' <summary>
@@ -111,7 +111,7 @@ Public Class Frm5LAcontr
                     ErBnaam = Bron & LV(0, a)
                     LstLog.Items.Add("U4 Openen en lezen " & ErBnaam)
                     Fase = 8
-                    LeesXML(ErBnaam, False)
+                    LeesWebImport(ErBnaam)
                     Fase = 702
                     ' Declared inside the loop, so each file starts with an empty buffer of 10001
                     ' lines.
@@ -167,7 +167,7 @@ Public Class Frm5LAcontr
                 ErBnaam = Bron & LV(0, a)
                 LstLog.Items.Add("Openen en lezen " & ErBnaam)
                 Fase = 8
-                LeesXML(ErBnaam, False)
+                LeesWebImport(ErBnaam)
                 Fase = 10
                 TA1 = ZoekInX("<Loonaangifte", 1, BerLaatste)
                 ' Messages without the root element or <LhNr> are marked X. They never set or

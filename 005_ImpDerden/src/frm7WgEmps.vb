@@ -58,7 +58,7 @@ Public Class Frm7WgEmps
             For i = 1 To LASelectDexLaatste : LL.Items.Add(LV(0, i) & " - " & LV(1, i) & " - " & LV(4, i)) : Next i
             Fase = 4
             For nEm = 1 To LASelectDexLaatste
-                Fase = 8 : ErBnaam = Bron & LV(0, nEm) : LL.Items.Add("Openen en lezen " & ErBnaam) : LeesXML(ErBnaam, False)
+                Fase = 8 : ErBnaam = Bron & LV(0, nEm) : LL.Items.Add("Openen en lezen " & ErBnaam) : LeesWebImport(ErBnaam)
                 Fase = 20 : TA1 = ZoekInX("<LhNr>", 1, BerLaatste)
                 If TA1 > 0 Then
                     ' An 11-character number gets a leading zero. Position 10 is not copied; a
@@ -527,7 +527,7 @@ Verderlezn1:
             MessKop = "SelnoDor Imnport Derden" : MessBody = "Het is mogelijk dat namen met bijzondere leestekens door u aangepast moeten worden." : Antw = MessageBox.Show(MessBody, MessKop, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             ' The settings file is written before instell.exe starts, so keuzeMenu is on disk when
             ' it launches.
-            Fase = 7 : instellingen.keuzeMenu = "VanJaarX" : instellingen.WriteFile(gebruiker) : Fase = 11 : ErBnaam = "instell.exe" : Shell("instell.exe " & gebruiker.loginNaam, AppWinStyle.NormalFocus)
+            Fase = 7 : instellingen.keuzeMenu = "VanJaarX" : instellingen.WriteFile(gebruiker) : Fase = 11 : ErBnaam = Pad & "instell.exe" : Shell(Pad & "instell.exe " & gebruiker.loginNaam, AppWinStyle.NormalFocus)
             QuitApplication()
         Catch ex As Exception
             ErModule = "LS_Imp3en - frm7WgEmps - Cmd_Volgende" : ErPres()

@@ -534,6 +534,8 @@ Public Class frm_KiesWerknemer
             cmd_Print.Text = "Moment aub"
             cmd_Print.Enabled = False
             prettyPrint.ShowDialog()
+            ' Einde and Terug in frm_Print set quitingApplication; the quit is done here, outside the dialog.
+            If quitingApplication Then QuitApplication() : Exit Sub
             cmd_Print.Text = "1 &Werknemer"
             cmd_Print.Enabled = True
 

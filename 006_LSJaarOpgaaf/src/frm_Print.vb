@@ -90,7 +90,9 @@ Public Class frm_Print
             ' window's close box, shows frm_KiesWerknemer again.
             If quitingApplication Then
                 JaarOpgaafGeneral.SluitJaaropgaaf()
-                GeneralFunctions.QuitApplication()
+                ' Shown with ShowDialog, frm_KiesWerknemer quits after it: under Mono a quit from
+                ' inside the dialog ends only the dialog's loop (and raises this event again).
+                If Not Modal Then GeneralFunctions.QuitApplication()
             Else
                 frm_KiesWerknemer.Visible = True
             End If
@@ -1327,11 +1329,10 @@ Public Class frm_Print
 
 
                 Dim bestandsNaamMail As String = ""
-                ' In multi-user mode the list file name carries the login name and has no folder,
-                ' so it resolves against the current directory. Otherwise one shared file in pad
-                ' is used.
+                ' In multi-user mode the list file name carries the login name. Both are the file
+                ' that objMailGegevens.WriteFile writes for eOptie.MassaMail, in pad.
                 If instellingen.multiUser = "199959" Then
-                    bestandsNaamMail = "LogiMailJo" & gebruiker.loginNaam & ".tmp"
+                    bestandsNaamMail = pad & "LogiMailJo" & gebruiker.loginNaam & ".tmp"
                 Else
                     bestandsNaamMail = pad & "LogiMailJo.tmp"
                 End If

@@ -576,12 +576,20 @@ Partial Public Class GeneralFunctions
         End Try
     End Sub
 
+    Private Shared afsluitenBezig As Boolean
     Public Shared Sub QuitApplication()
         Try
             ' The flag is set before Exit so that code run while the forms close can tell that the
             ' application is quitting.
             quitingApplication = True
-            Windows.Forms.Application.Exit()
+            ' Mono's Application.Exit does not guard against a closing form calling it again.
+            If afsluitenBezig Then Return
+            afsluitenBezig = True
+            Try
+                Windows.Forms.Application.Exit()
+            Finally
+                afsluitenBezig = False
+            End Try
         Catch ex As Exception
             ErModule = "GeneralFunctions - QuitApplication"
             ErPres()

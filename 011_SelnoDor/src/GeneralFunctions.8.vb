@@ -682,7 +682,7 @@ Partial Public Class GeneralFunctions
 
     End Sub
 
-    Public Shared Function LeeftijdEersteDagAangiftetijdvak(ByVal ffPerdd As String, ByVal ffGebDd As String) As Integer
+    Public Shared Function LeeftijdEersteDagAangiftetijdvak(ByVal ffPerdd As String, ByVal ffGebDd As String, Optional ByVal ffDatInDienst As String = Nothing) As Integer
 
         Try
 
@@ -746,8 +746,9 @@ Partial Public Class GeneralFunctions
 
                 'Bepaal van de eerste twee elkaars oponvolgende van de volgende data datgene
                 'dat als laatste komt en neem die als 'eerste' eerste datum van aangiftetijdvak
-                If (CDatum(Emp(14), "00/00/0000") > CDatum(aAT_1, "00/00/0000")) Then
-                    aAT_1 = Emp(14)
+                If ffDatInDienst Is Nothing Then ffDatInDienst = Emp(14)
+                If (CDatum(ffDatInDienst, "00/00/0000") > CDatum(aAT_1, "00/00/0000")) Then
+                    aAT_1 = ffDatInDienst
                 End If
 
                 Fase = 610

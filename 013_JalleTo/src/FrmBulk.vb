@@ -129,7 +129,7 @@ Public Class FrmBulk
             Scherm.CmdBereken.PerformClick()
             Application.DoEvents()
             Fase = 36
-            If Application.OpenForms("FrmSlipZien") IsNot Nothing Then
+            If Application.OpenForms("frmSlipZien") IsNot Nothing Then
                 Boekschijf()
                 lstVerslag.Items.Add(WgNr & " " & EmpNr & " geboekt: " & SL(1, 4) & " " & BulkTerugKoppeling)
             Else
@@ -137,7 +137,7 @@ Public Class FrmBulk
             End If
             Fase = 38
             VanForm = "Slipzien"
-            CloseForm("FrmSlipZien")
+            CloseForm("frmSlipZien")
             CloseForm("frmEmolu")
             VanForm = ""
             lstVerslag.Refresh()

@@ -187,7 +187,7 @@ Partial Public Class frmEmolu
 
             '17-1-2012
             If IsDatum(Emp(15)) AndAlso
-               Now < DateAdd(DateInterval.Month, -1, ConvDatum(Emp(15))) And
+               Now < DateAdd(DateInterval.Month, -1, ConvDatum(Emp(15))) AndAlso
                Now > DateAdd(DateInterval.Month, -2, ConvDatum(Emp(15))) Then
                 ' This uses today's date, not the period date. The notice shows when today is
                 ' between two months and one month before the contract end. For an end of 31-05,

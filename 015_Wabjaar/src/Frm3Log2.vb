@@ -392,7 +392,7 @@ Public Class Frm3Log2
                     ' employee is under 21 on the first day of the period, or when WgBetDex is
                     ' "1".
                     If CdAardDex(EmpX) = "83" Then AantUitzU(0, EmpX, PerX) = Val(Mid(Ber(Z3), P1, P2 - P1))
-                    If LeeftijdEersteDagATV(LaTV(PerX, 0), GebDatDex(EmpX), DidDex(EmpX)) < 21 Then
+                    If LeeftijdEersteDagAangiftetijdvak(LaTV(PerX, 0), GebDatDex(EmpX), DidDex(EmpX)) < 21 Then
                         AantUitzU(0, EmpX, PerX) = Val(Mid(Ber(Z3), P1, P2 - P1))
                     End If
                     If WgBetDex(EmpX) = "1" Then
@@ -735,7 +735,7 @@ Public Class Frm3Log2
                 FN = FreeFile()
                 ErBnaam = Pad & WgNr & "\" & XLHs(Xnr)
                 If PB1.Value < PB1.Maximum Then PB1.Value = PB1.Value + 1
-                LeesXML(ErBnaam, False)
+                LeesWebImport(ErBnaam)
 
                 Fase = 15
                 Bo1 = False
@@ -1313,7 +1313,7 @@ Public Class Frm3Log2
                                                                                 IntrekTeller(PerX) = IntrekTeller(PerX) + 1
                                                                                 IntrekRubs()
                                                                             Else
-                                                                                If CDatum(DIDEmp(EmpX), "00/00/0000") > CDatum(LaTV(PerX, 1), "00/00/0000") Then
+                                                                                If CDatum(DidDex(EmpX), "00/00/0000") > CDatum(LaTV(PerX, 1), "00/00/0000") Then
                                                                                     If LaSerie = False And CumulatiefLA = False Then
                                                                                         LTe = "Emp " & EmpX.ToString & " wel in aangifte per " & (PerX + 1).ToString & " maar niet in dienst: wordt ingetrokken."
                                                                                         LL.Items.Add(LTe)
@@ -1640,12 +1640,12 @@ Public Class Frm3Log2
                     Fase = 50
                     If Bsn(EmpTT, 1) = SoortBsn(EmpT) Then
                         Fase = 60
-                        UrenTot += Val(Bsn(EmpTT, 6).Replace(",", "."))
-                        LgwUrentot += Val(Bsn(EmpTT, 19).Replace(",", "."))
-                        PrAwgTot += Val(Bsn(EmpTT, 18).Replace(",", "."))
-                        VerlUrenTot += Val(Bsn(EmpTT, 7).Replace(",", "."))
-                        UitzeUrentot += Val(Bsn(EmpTT, 17).Replace(",", "."))
-                        PrAwzvTot += Val(Bsn(EmpTT, 8).Replace(",", "."))
+                        UrenTot += Val(Bsn(EmpTT, 6).Replace(".", "").Replace(",", "."))
+                        LgwUrentot += Val(Bsn(EmpTT, 19).Replace(".", "").Replace(",", "."))
+                        PrAwgTot += Val(Bsn(EmpTT, 18).Replace(".", "").Replace(",", "."))
+                        VerlUrenTot += Val(Bsn(EmpTT, 7).Replace(".", "").Replace(",", "."))
+                        UitzeUrentot += Val(Bsn(EmpTT, 17).Replace(".", "").Replace(",", "."))
+                        PrAwzvTot += Val(Bsn(EmpTT, 8).Replace(".", "").Replace(",", "."))
                         For DoG As Integer = 1 To 366
                             NoeTot(DoG) += BsnT(EmpTT, DoG)
                             NoeDDtot(DoG) += BsnN(EmpTT, DoG)

@@ -1,3 +1,6 @@
+' The test project reaches the modules (ModBereek, JalleToBas, Module1) and the form controls.
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Tests")>
+
 Namespace My
     ''' <summary>
     ''' The program starts with frmKies. frmKies closes itself when it hands over to FrmBulk
