@@ -13,7 +13,7 @@ Imports PdfSharp.Pdf.IO
 Public Class AnnualStatementTests
     Implements IDisposable
     Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
-    Private Shared ReadOnly Portal As Net.HttpListener = EssPortal.Portal.Start(18766)
+    Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18766))
     Private ReadOnly meldingen As New List(Of String)
     Private ReadOnly antwoorden As New Queue(Of String)
     Private wachtwoord As String = ""
@@ -28,10 +28,11 @@ Public Class AnnualStatementTests
             If f.GetType.Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
                 meldingen.Add(CStr(f.GetType.GetField("msgbox_text", Alles).GetValue(f)))
                 f.DialogResult = DialogResult.Yes
-            ElseIf TypeOf f Is InputBox AndAlso f.DialogResult = DialogResult.None Then
+            ElseIf TypeOf f Is InputBox AndAlso CStr(f.Tag) <> Veld(Of Label)(f, "lblPrompt").Text Then
+                f.Tag = Veld(Of Label)(f, "lblPrompt").Text              ' one answer per question (one box may ask two)
                 Veld(Of TextBox)(f, "txtAntwoord").Text = antwoorden.Dequeue
                 f.DialogResult = DialogResult.OK
-            ElseIf TypeOf dialoog Is FolderBrowserDialog AndAlso f.DialogResult = DialogResult.None Then
+            ElseIf TypeOf dialoog Is FolderBrowserDialog Then
                 f.DialogResult = DialogResult.OK
             ElseIf TypeOf dialoog Is FileDialog Then
                 Dim velden = Onder(f)
@@ -42,10 +43,13 @@ Public Class AnnualStatementTests
                 Veld(Of CheckBox)(f, "chkOpslaan").Checked = True
                 Veld(Of Button)(f, "cmd_OkKlein").PerformClick()
             ElseIf TypeOf f Is frm_Print AndAlso bijPrint IsNot Nothing Then
+                ' Outside this tick, so that the timer also answers the dialogs that bij opens.
                 Dim bij = bijPrint
                 bijPrint = Nothing
-                bij(f)
-                f.Close()
+                f.BeginInvoke(New MethodInvoker(Sub()
+                                                    bij(f)
+                                                    f.Close()
+                                                End Sub))
             End If
         Next
     End Sub
@@ -55,6 +59,7 @@ Public Class AnnualStatementTests
             If Not f.IsDisposed Then f.Close()
         Next
         klok.Dispose()
+        Environment.SetEnvironmentVariable("ESS_URL", Nothing)
     End Sub
 
     Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
@@ -144,6 +149,7 @@ Public Class AnnualStatementTests
     Private Function Kies(knop As String, Optional zet As Action(Of frm_KiesWerknemer) = Nothing, Optional bij As Action(Of Form) = Nothing) As (getoond As List(Of String), opgaves As List(Of objJaarOpgave))
         Dim keuze = Kiezer()
         keuze.Show()
+        GetType(Form).GetMethod("OnActivated", Alles).Invoke(keuze, {EventArgs.Empty})   ' Xvfb has no window manager to activate it
         Application.DoEvents()
         zet?.Invoke(keuze)
         Dim getoond As New List(Of String), opgaves As New List(Of objJaarOpgave)
@@ -259,6 +265,7 @@ Public Class AnnualStatementTests
     <Fact>
     Public Sub EssUploadTakesTheStatementsOfTheEmployeesOnEss()
         Jaar()
+        Assert.True(Portal.Value.IsListening)
         Environment.SetEnvironmentVariable("ESS_URL", "http://127.0.0.1:18766/")
         Kies("cmd_PrintAll", bij:=Sub(p) Klik(p, "cmd_Ess"))
         Assert.Contains("naar ESS verstuurd", meldingen.Single)

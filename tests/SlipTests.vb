@@ -57,6 +57,7 @@ Public Class SlipTests
         Boek("0001", "2", "29-02-2020 10:00:00", "3100.00", "580.00", "2520.00")
         Boek("0002", "2", "29-02-2020 11:00:00", "2000.00", "300.00", "1700.00")
         WgNr = "001" : EmpNr = "0001"
+        Printen("PrintenSlipsStart")                     ' what the picker's Load does after the key check
         Return pad
     End Function
 

@@ -5,6 +5,10 @@
 ''' </summary>
 Public Module TestPad
     Public Function NieuwPad() As String
+        ' Forms a previous test left open are removed without running their closing code.
+        For Each f In Application.OpenForms.Cast(Of Form).ToList
+            f.Dispose()
+        Next
         Dim bron = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "data")
         Dim doel = Path.Combine(Path.GetTempPath(), "logisal-" & Guid.NewGuid.ToString("N"))
         For Each bestand In Directory.GetFiles(bron, "*", SearchOption.AllDirectories)
