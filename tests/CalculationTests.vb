@@ -7,6 +7,7 @@ Imports JalleTo
 ''' rewards. Expected figures are worked out by hand from the shipped 2020 tables.
 ''' </summary>
 Public Class CalculationTests
+    Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18769))
 
     Private Sub Begin()
         NieuwPad()
@@ -154,5 +155,107 @@ Public Class CalculationTests
             ByzPercBepalen()
             Assert.Equal(geval.Item2, ByzP)
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Deleting a booking of an employee on ESS (WG(40) position 35, Less in Emp(41) field 10)
+    ''' deletes its slip in the stand-in portal (port 18769); messages are answered Yes.
+    ''' </summary>
+    <Fact>
+    Public Sub HistoryDeleteRemovesTheSlipFromEss()
+        Begin()
+        WG(40) = WG(40).Remove(34, 1).Insert(34, "1")
+        Dim em = Path.Combine(Pad, "001", "001EM0001.dat"), r = File.ReadAllLines(em)
+        r(40) = "0;0;0;0;0;0;0;0;0;1;0" : File.WriteAllLines(em, r)
+        Bereken("0001") : Boekschijf() : Sluit()
+        LeesSlipFile(WgNr, EmpNr)
+        Dim bestand = Path.Combine(Pad, "slip.pdf"), bedrijf = LogiKlantnr & ".001"
+        File.WriteAllText(bestand, "%PDF-1.4")
+        Assert.True(Portal.Value.IsListening)
+        Environment.SetEnvironmentVariable("ESS_URL", "http://127.0.0.1:18769/")
+        Dim api As New LessClass.Helpers.ApiHelpers
+        api.GetToken() : api.DeleteCompanyHard(bedrijf, "")      ' one store for all tests of this run
+        api.CreateCompany(bedrijf, "Demo BV", "loon@demo.nl")
+        api.UploadDoc(New LessClass.Helpers.IDocuments(bestand, "123456782", bedrijf, 2020, 1, lsf(1, 9), LessClass.EnumDocType.Salaris))
+        api.InfoCompany(bedrijf)
+        Assert.Contains("""documents"":[""" & bedrijf & "_123456782_2020_1_" & lsf(1, 9) & """]", Oude)
+        Dim ja As New Timer With {.Interval = 50, .Enabled = True}, koppen As New List(Of String)
+        AddHandler ja.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
+                                    koppen.Add(f.Text) : f.DialogResult = DialogResult.Yes
+                                Next
+                            End Sub
+        Dim h As New FrmHistorie
+        h.Show()
+        h.LstSL.SelectedIndex = 0
+        GetType(FrmHistorie).GetMethod("cmdDel_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(h, {h, EventArgs.Empty})
+        ja.Dispose()
+        h.Hide()
+        api.InfoCompany(bedrijf)
+        Assert.Contains("""documents"":[]", Oude)
+        Assert.Equal({"Verwijderen", "LogiSal-Ess"}, koppen)
+        api.DeleteCompanyHard(bedrijf, "")
+        Environment.SetEnvironmentVariable("ESS_URL", Nothing)
+    End Sub
+
+    ''' <summary>The cost price (SL(4,1), which PROFORMA's specification shows) counts the wage codes flagged for it.</summary>
+    <Fact>
+    Public Sub ProformaCostPriceCountsTheSalary()
+        Begin()
+        Bereken("0001")
+        Sluit()
+        Assert.Equal("3500", SL(4, 1))
+    End Sub
+
+    ''' <summary>Hours shown with a decimal comma ("104,40") reach the calculation whole.</summary>
+    <Fact>
+    Public Sub HoursWithADecimalCommaReachTheSlip()
+        Begin()
+        Bereken("0002")
+        Sluit()
+        Assert.Equal(104.4, UrenVanGuren)
+    End Sub
+
+    ''' <summary>Book then another: the booking is written and the choice screen comes back.</summary>
+    <Fact>
+    Public Sub BookThenAnotherReturnsToTheChoice()
+        Begin()
+        StarterAlGedaan = True
+        Dim kies = JalleTo.My.MyProject.Forms.frmKies
+        kies.Show() : kies.Hide()
+        Bereken("0001")
+        CType(Application.OpenForms("frmSlipZien"), FrmSlipZien).CmdBenA.PerformClick()
+        Assert.True(LeesSlipFile("001", "0001"))
+        Assert.True(kies.Visible)
+        Assert.Null(Application.OpenForms("frmSlipZien"))
+        kies.Dispose() : StarterAlGedaan = False
+    End Sub
+
+    ''' <summary>Changing a booking from the history works on the KA/KB copies; going back restores it.</summary>
+    <Fact>
+    Public Sub ChangingABookingAndGoingBackRestoresIt()
+        Begin()
+        Bereken("0001") : Boekschijf() : Sluit()
+        Dim sl = Path.Combine(Pad, "001", "001SL0001.dat"), geboekt = File.ReadAllText(sl)
+        LeesSlipFile(WgNr, EmpNr)
+        Dim ok As New Timer With {.Interval = 50, .Enabled = True}, meldingen As New List(Of String)
+        AddHandler ok.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is frmBoodschap OrElse x.GetType.Name = "MessageBoxForm").ToList
+                                    meldingen.Add(f.GetType.Name) : f.DialogResult = DialogResult.OK
+                                Next
+                            End Sub
+        Dim h As New FrmHistorie
+        h.Show()
+        h.LstSL.SelectedIndex = 0
+        h.CmdBoekWijz.PerformClick()
+        Assert.True(File.Exists(Path.Combine(Pad, "001", "001KA0001.dat")))
+        Assert.DoesNotContain("STARTSLIP", File.ReadAllText(sl))
+        CType(Application.OpenForms("frmEmolu"), frmEmolu).CmdTerug.PerformClick()
+        Assert.Equal(geboekt, File.ReadAllText(sl))
+        Assert.False(File.Exists(Path.Combine(Pad, "001", "001KA0001.dat")))
+        ok.Dispose()
+        Assert.Equal({"frmBoodschap"}, meldingen)
+        Assert.True(h.Visible)
+        h.Dispose() : VanForm = ""
     End Sub
 End Class

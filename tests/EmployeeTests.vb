@@ -7,6 +7,7 @@ Imports WelbeVel
 ''' </summary>
 Public Class EmployeeTests
     Implements IDisposable
+    Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18770))
     Private ReadOnly meldingen As New List(Of String)
     Private WithEvents beantwoord As New Timer With {.Interval = 50, .Enabled = True}
 
@@ -170,5 +171,29 @@ Public Class EmployeeTests
         rooster.lgs_UrenMaandag.AddValue(6.5)
         rooster.cmd_Einde.PerformClick()
         Assert.Equal("0650080008000800080004000000", Emp(86))
+    End Sub
+
+    ''' <summary>"Update ESS" sends the employee on ESS (Less 1) to the stand-in portal (port 18770).</summary>
+    <Fact>
+    Public Sub UpdateEssSendsTheEmployee()
+        NieuwPad()
+        Dim em = Path.Combine(Pad, "001", "001EM0001.dat"), r = File.ReadAllLines(em)
+        r(25) = "jan@example.nl" : r(40) = "0;0;0;0;0;0;0;0;0;1;0"
+        File.WriteAllLines(em, r)
+        Assert.True(Portal.Value.IsListening)
+        Environment.SetEnvironmentVariable("ESS_URL", "http://127.0.0.1:18770/")
+        StarterAlGedaan = False
+        Kiezer("0001").cmd_Openen.PerformClick()
+        Dim wn = Open(Of frm_WerkNemer)()
+        Dim api As New LessClass.Helpers.ApiHelpers
+        api.GetToken() : api.DeleteCompanyHard(LogiKlantnr & ".001", "")      ' one store for all tests of this run
+        api.CreateCompany(LogiKlantnr & ".001", "Demo BV", "loon@demo.nl")
+        wn.txt_AchterNaam.Text = "Visser"
+        GetType(frm_WerkNemer).GetMethod("btn_UpdateLess_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(wn, {wn, EventArgs.Empty})
+        Assert.Equal({"Werknemer is bijgewerkt in SelnoDor-ESS"}, meldingen)
+        api.InfoCompany(LogiKlantnr & ".001")
+        Assert.Matches("""employees"":\[""1234\.?56\.?782 J\. Visser jan@example\.nl 2015-01-01", Oude)
+        api.DeleteCompanyHard(LogiKlantnr & ".001", "")
+        Environment.SetEnvironmentVariable("ESS_URL", Nothing)
     End Sub
 End Class

@@ -4,17 +4,24 @@ Imports Wgmut
 ''' <summary>
 ''' Employer maintenance (WgMut): a new employer from the branch template, its record through
 ''' frmWgMut, a deduction slot in frmAdvanced, a reset in frmHerstel, departments, and the
-''' tax-number and UVI checks. Message boxes are answered Yes and their captions kept.
+''' tax-number and UVI checks, the ESS tab. Message boxes are answered Yes (captions and texts kept), input boxes from antwoorden.
 ''' </summary>
 Public Class EmployerTests
 
-    Private ReadOnly meldingen As New List(Of String)
+    Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18767))
+    Private ReadOnly meldingen As New List(Of String), teksten As New List(Of String)
+    Private ReadOnly antwoorden As New Queue(Of String)     ' for InputBox: a plain Form with one TextBox
 
     Private Sub Beantwoord(actie As Action)
         Dim t As New Timer With {.Interval = 50}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If f.GetType.Name.Contains("MessageBox") AndAlso f.DialogResult <> DialogResult.Yes Then meldingen.Add(f.Text) : f.DialogResult = DialogResult.Yes
+                                   If f.GetType.Name.Contains("MessageBox") AndAlso f.DialogResult <> DialogResult.Yes Then
+                                       meldingen.Add(f.Text) : f.DialogResult = DialogResult.Yes
+                                       teksten.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)))
+                                   ElseIf f.GetType Is GetType(Form) AndAlso f.Modal AndAlso f.DialogResult = DialogResult.None Then
+                                       f.Controls.OfType(Of TextBox).Single.Text = antwoorden.Dequeue : f.DialogResult = DialogResult.OK
+                                   End If
                                Next
                            End Sub
         t.Start()
@@ -126,5 +133,168 @@ Public Class EmployerTests
                        f.Close()
                    End Sub)
         Assert.Equal({"Controle", "Invoercontrole"}, meldingen.Distinct)
+    End Sub
+
+    ''' <summary>
+    ''' The ESS tab against the stand-in portal (port 18767), behind its gate: position 8 of opties
+    ''' is the ESS status the menu fetches (1 in service; 0 and 2 keep the group disabled).
+    ''' </summary>
+    <Fact>
+    Public Sub EssTabPutsTheEmployerAndItsEmployeesInThePortalAndRemovesThem()
+        NieuwPad() : StartAltijd() : ModWg.StartDezeModule()
+        instellingen.opties = "0000000100000"
+        Dim em = Path.Combine(Pad, "001", "001EM0001.dat"), r = File.ReadAllLines(em)
+        r(25) = "jan@example.nl" : File.WriteAllLines(em, r)
+        Assert.True(Portal.Value.IsListening)
+        Environment.SetEnvironmentVariable("ESS_URL", "http://127.0.0.1:18767/")
+        Dim bedrijf = LogiKlantnr & ".001"
+        Dim info = Function()
+                       Dim api As New LessClass.Helpers.ApiHelpers
+                       api.GetToken() : api.InfoCompany(bedrijf)
+                       Return Oude
+                   End Function
+        Dim schoon As New LessClass.Helpers.ApiHelpers    ' the stand-in keeps one store for all tests of this run
+        schoon.GetToken() : schoon.DeleteCompanyHard(bedrijf, "")
+        For Each a In {"loon@demo.nl", "Doorgaan", "001"} : antwoorden.Enqueue(a) : Next
+        WgNr = "001"
+        Beantwoord(Sub()
+                       Dim f As New frmWgMut
+                       f.Show()
+                       Assert.True(f.Grp_Less.Enabled)
+                       Dim klik = Sub(naam As String) GetType(frmWgMut).GetMethod(naam, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+                       klik("Chk_LESS_Click")
+                       Assert.Contains("""name"":""Demo BV"",""email"":""loon@demo.nl"",""status"":""actief""", info())
+                       f.txtNaam.Text = "Demo BV Utrecht"
+                       klik("btn_LessUpdate_Click")
+                       Assert.Contains("""name"":""Demo BV Utrecht""", info())
+                       klik("btn_LessEmps_Click")
+                       Assert.Contains("0002 FOUT. E-mailadres niet goed.", f.Lst_Less.Items.Cast(Of String))
+                       Assert.Contains("""employees"":[""123456782 J. Jansen, J. jan@example.nl 2015-01-01", info())
+                       Assert.DoesNotContain("111222333", info())
+                       klik("btnInfoESS_Click")
+                       Assert.Contains("name:Demo BV Utrecht", teksten.Last)
+                       klik("btn_LessDelete_Click")
+                       f.Close()
+                   End Sub)
+        Assert.Equal("[]", info())
+        Assert.Empty(antwoorden)
+        Assert.DoesNotContain("LogiSal Foutmelding", meldingen)
+        Environment.SetEnvironmentVariable("ESS_URL", Nothing)
+    End Sub
+
+    ''' <summary>Acts once on the dialog named naam as soon as it shows (ShowDialog holds the caller).</summary>
+    Private Sub BijDialoog(naam As String, actie As Action(Of Form))
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               Dim d = Application.OpenForms(naam)
+                               If d Is Nothing OrElse Not d.Visible Then Exit Sub
+                               t.Stop()
+                               actie(d)
+                           End Sub
+        t.Start()
+    End Sub
+
+    <Fact>
+    Public Sub SlipTabLayoutOptionAndLogoAreSavedAndReopened()
+        NieuweWerkgever()
+        File.WriteAllBytes(Pad & "005\logo.jpg", {})
+        Beantwoord(Sub()
+                       Dim f As New frmWgMut
+                       f.Show()
+                       f.SStab1.SelectedIndex = 2
+                       f.BtnLayoutNr.Text = "103"
+                       f.chkEngels.Checked = True
+                       BijDialoog("frmLogo", Sub(l)
+                                                 DirectCast(l, frmLogo).List1.SelectedIndex = 0
+                                                 l.Close()
+                                             End Sub)
+                       f.cmdGoLogo.PerformClick()
+                       f.Close()
+                       Dim g As New frmWgMut
+                       g.Show()
+                       Assert.Equal("103", g.BtnLayoutNr.Text)
+                       Assert.True(g.chkEngels.Checked)
+                       g.Close()
+                   End Sub)
+        Assert.Equal("103;0;;;;LOGO.JPG", WG(17))
+        Assert.Empty(meldingen)
+    End Sub
+
+    <Fact>
+    Public Sub ExportSettingsOfFrmExportGoToAfdDat()
+        NieuweWerkgever()
+        Beantwoord(Sub()
+                       Dim f As New frmWgMut
+                       f.Show()
+                       f.SStab1.SelectedIndex = 3
+                       f.LstBP.SelectedItem = "Exact"
+                       BijDialoog("frmExport", Sub(d)
+                                                   DirectCast(d, frmExport).txt1.Text = "70"
+                                                   d.Close()
+                                               End Sub)
+                       f.CmdExport.PerformClick()
+                       f.Close()
+                   End Sub)
+        Dim afd = File.ReadAllLines(Pad & "005\005afd.dat")
+        Assert.Equal({"""Exact""", """70"""}, {afd(100), afd(109)})
+    End Sub
+
+    <Fact>
+    Public Sub BasesAndNotesAreSavedFromTheirButtons()
+        NieuweWerkgever()
+        Dim terug As String = ""
+        Beantwoord(Sub()
+                       Dim f As New frmWgMut
+                       f.Show()
+                       BijDialoog("frmGrondies", Sub(d)
+                                                     DirectCast(d, frmGrondies).TxtNmGr6.Text = "Pensioengrondslag"
+                                                     DirectCast(d, frmGrondies).CmdExit.PerformClick()
+                                                 End Sub)
+                       f.cmdGrondies.PerformClick()
+                       BijDialoog("frmRTB", Sub(d)
+                                                DirectCast(d, frmRTB).RTB.Text = "Bakker belt elke maandag"
+                                                d.Close()
+                                            End Sub)
+                       f.cmdRTB.PerformClick()
+                       BijDialoog("frmRTB", Sub(d)
+                                                terug = DirectCast(d, frmRTB).RTB.Text
+                                                d.Close()
+                                            End Sub)
+                       f.cmdRTB.PerformClick()
+                       f.Close()
+                   End Sub)
+        Assert.Equal("""Pensioengrondslag""", File.ReadAllLines(Pad & "005\005GRSL.DAT")(6))
+        Assert.Equal("Bakker belt elke maandag", terug.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub CaoCodeGoesToAllEmployees()
+        NieuwPad() : StartAltijd() : ModWg.StartDezeModule()
+        WgNr = "001"
+        Beantwoord(Sub()
+                       Dim f As New frmWgMut
+                       f.Show()
+                       f.LstCao.SelectedIndex = 0
+                       f.cmdCaoEmps.Visible = True
+                       f.cmdCaoEmps.PerformClick()
+                       f.Close()
+                   End Sub)
+        For Each nr In {"0001", "0002"}
+            Assert.Equal("""0""", File.ReadAllLines(Pad & "001\001EM" & nr & ".dat")(44))
+        Next
+        Assert.Equal({"Code Cao"}, meldingen)
+    End Sub
+
+    <Fact>
+    Public Sub LayoutButtonOfANewEmployerSaysThereAreNoBookings()
+        NieuweWerkgever()
+        Beantwoord(Sub()
+                       Dim f As New frmWgMut
+                       f.Show()
+                       f.SStab1.SelectedIndex = 2
+                       f.cmd_LayOut.PerformClick()
+                       f.Close()
+                   End Sub)
+        Assert.Equal({"Indeling Salarisspecificatie"}, meldingen)
     End Sub
 End Class

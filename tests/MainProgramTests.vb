@@ -13,7 +13,8 @@ Public Class MainProgramTests
     Private wachtwoord As String = ""
     Private WithEvents beantwoord As New Timer With {.Interval = 50, .Enabled = True}
 
-    ''' <summary>Message boxes are kept and answered Yes; the InputBox gets antwoord, frm_Gebruiker wachtwoord.</summary>
+    ''' <summary>Message boxes are kept and answered Yes; the InputBox gets antwoord, frm_Gebruiker wachtwoord,
+    ''' Mono's print dialog OK (its default printer).</summary>
     Private Sub beantwoord_Tick(sender As Object, e As EventArgs) Handles beantwoord.Tick
         For Each f In Application.OpenForms.Cast(Of Form).ToList
             Select Case f.GetType.Name
@@ -28,6 +29,8 @@ Public Class MainProgramTests
                         Veld(Of TextBox)(f, "txt_Wachtwoord").Text = wachtwoord
                         Veld(Of Button)(f, "cmd_Ok").PerformClick()
                     End If
+                Case "DialogForm"
+                    Veld(Of Button)(Veld(Of PrintDialog)(f, "owner"), "accept_button").PerformClick()
             End Select
         Next
     End Sub
@@ -137,5 +140,86 @@ Public Class MainProgramTests
         Veld(Of Button)(knoppen, "cmd_Einde").PerformClick()
         instellingen = New objInstellingen : instellingen.ReadFile()
         Assert.StartsWith("H100/B100/BER255/PRI16711680/", instellingen.KnoppenHoofdmenu)
+    End Sub
+
+    <Fact>
+    Public Sub WrongKeyIsRefusedAndTheDemoLicenceIsSaved()
+        NieuwPad()
+        StartAltijd()
+        instellingen.naamKantoor = "Bakkerij Jansen" : instellingen.sleutel = "" : instellingen.WriteFile(gebruiker)
+        Dim sleutel = Start(Of frm_Sleutel2)()
+        Veld(Of TextBox)(sleutel, "txt_LicentieHouder").Text = "Bakkerij Jansen"
+        Veld(Of MaskedTextBox)(sleutel, "txt_Sleutel").Text = "2012-3456-7890-1234-5678"
+        Veld(Of Button)(sleutel, "cmd_Ok").PerformClick()
+        Assert.Contains("Uw sleutel klopt niet. Controleer uw invoer.", meldingen)
+        Dim opgeslagen As New objInstellingen : opgeslagen.ReadFile()
+        Assert.Equal("", opgeslagen.sleutel)
+        Veld(Of Button)(sleutel, "cmd_DemoVersie").PerformClick()
+        opgeslagen.ReadFile()
+        Assert.Equal({"DEMONSTRATIE", demoSleutel}, {opgeslagen.naamKantoor, opgeslagen.sleutel})
+    End Sub
+
+    <Fact>
+    Public Sub LicenceDataAreSavedAndAWrongTaxNumberIsRefused()
+        Dim pad = NieuwPad()
+        StartAltijd()
+        Dim lic = Start(Of frm_LicentieGegevens)()
+        Dim nummer = Veld(Of LogiSalMaskedBox)(lic, "lgs_LoonBelastingNummer")
+        Dim verlaat = GetType(frm_LicentieGegevens).GetMethod("lgs_LoonBelastingNummer_Leave", Alles)
+        Veld(Of TextBox)(lic, "txt_ContactPersoon").Text = "Piet Jansen"
+        nummer.AddValue("1234.56.789.L.01")
+        verlaat.Invoke(lic, {nummer, EventArgs.Empty})
+        Assert.Contains("Geen geldig loonbelastingnummer. Voer een bestaand nummer in of 0000.00.000.L.00", meldingen)
+        Assert.Equal("", nummer.TextNotFormatted)
+        nummer.AddValue("1112.22.333.L.01")
+        verlaat.Invoke(lic, {nummer, EventArgs.Empty})
+        Assert.Single(meldingen)
+        Veld(Of Button)(lic, "cmd_Einde").PerformClick()
+        Dim regels = File.ReadAllLines(Path.Combine(pad, "licgeg.kop"))
+        Assert.Equal({"""Piet Jansen""", """1112.22.333.L.01"""}, {regels(2), regels(10)})
+        Dim opgeslagen As New objInstellingen : opgeslagen.ReadFile()
+        Assert.Equal("1112.22.333.L.01", opgeslagen.loonBelastingNummer)
+    End Sub
+
+    <Fact>
+    Public Sub ChosenPrinterIsSaved()
+        NieuwPad()
+        StartAltijd()
+        instellingen.printerNaam = "Oude printer"
+        Dim frm = Start(Of frm_PrinterInstellingen)()
+        Assert.Equal("Standaard printer = Oude printer", Veld(Of Label)(frm, "lbl_Printer").Text)
+        Veld(Of Button)(frm, "cmd_PrinterSelect").PerformClick()
+        Veld(Of Button)(frm, "cmd_Einde").PerformClick()
+        Dim opgeslagen As New objInstellingen : opgeslagen.ReadFile()
+        Assert.Equal(New Drawing.Printing.PrinterSettings().PrinterName, opgeslagen.printerNaam)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsLessClassWhenItIsThere()
+        Dim pad = NieuwPad()
+        StartAltijd()
+        Assert.NotEqual("LessClass.dll", Veld(Of Label)(Start(Of frm_About)(), "lbl_DllLess").Text)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LessClass.dll"), Path.Combine(pad, "LessClass.dll"))
+        Dim about = Start(Of frm_About)()
+        Assert.Equal("LessClass.dll", Veld(Of Label)(about, "lbl_DllLess").Text)
+        Assert.StartsWith("Versie ", Veld(Of Label)(about, "lbl_LessVersie").Text)
+    End Sub
+
+    <Fact>
+    Public Sub EindeEndsTheProgramAndClearsTheOpenModuleMarker()
+        Dim pad = NieuwPad()
+        StartAltijd()
+        SchrijfOpenModuleFix(True, "Hoofdmenu")
+        Dim menu As New frm_HoofdMenu
+        Dim venster = menu.Handle ' a window without Load's network checks
+        Try
+            Veld(Of ToolStripMenuItem)(menu, "EindeLogisalToolStripMenuItem").PerformClick()
+            Application.DoEvents()
+            Assert.True(quitingApplication)
+            Assert.True(menu.IsDisposed)
+        Finally
+            quitingApplication = False
+        End Try
+        Assert.Equal("", File.ReadAllText(Path.Combine(pad, "openmodu.fix")).Trim)
     End Sub
 End Class

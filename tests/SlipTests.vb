@@ -1,4 +1,4 @@
-Imports System.Reflection
+﻿Imports System.Reflection
 Imports BririLia
 Imports PdfSharp.Pdf.IO
 
@@ -10,8 +10,10 @@ Imports PdfSharp.Pdf.IO
 Public Class SlipTests
     Implements IDisposable
     Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
+    Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18768))
     Private ReadOnly meldingen As New List(Of String)
     Private antwoord As String = "1"
+    Private bestand As String = ""
     Private getoond As List(Of objSalarisSpecificatie)
     Private WithEvents beantwoord As New Timer With {.Interval = 50, .Enabled = True}
 
@@ -27,6 +29,16 @@ Public Class SlipTests
                     f.DialogResult = DialogResult.OK
                 Case "frm_01PrintSlipFile", "frm_01PrintKostPrijs"
                     If f.Modal Then getoond = Specificaties(f) : f.Close()
+                Case "frm_PdfWachtwoord"
+                    Veld(Of TextBox)(f, "txtWw").Text = "wgww"
+                    Veld(Of CheckBox)(f, "chkOpslaan").Checked = True
+                    Veld(Of Button)(f, "cmd_OkKlein").PerformClick()
+                Case Else
+                    Dim dialoog = TryCast(f.GetType.GetField("owner", Alles)?.GetValue(f), FileDialog)
+                    If dialoog Is Nothing OrElse Not f.Visible Then Continue For
+                    Dim velden = Onder(f)
+                    velden.OfType(Of ComboBox).First(Function(c) c.Text = dialoog.FileName).Text = bestand
+                    velden.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
             End Select
         Next
     End Sub
@@ -35,8 +47,13 @@ Public Class SlipTests
         quitingApplication = True
         For Each f In Application.OpenForms.Cast(Of Form).ToList : f.Close() : Next
         quitingApplication = False
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         beantwoord.Dispose()
     End Sub
+
+    Private Shared Function Onder(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
+    End Function
 
     Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
         Dim p = obj.GetType.GetProperty(naam, Alles)
@@ -58,18 +75,15 @@ Public Class SlipTests
         Boek("0002", "2", "29-02-2020 11:00:00", "2000.00", "300.00", "1700.00")
         WgNr = "001" : EmpNr = "0001"
         Printen("PrintenSlipsStart")                     ' what the picker's Load does after the key check
+        Printen("printVerschillendeWerkNemers", False)
         Return pad
     End Function
 
-    ''' <summary>
-    ''' Fills what the slip reads and the shipped records leave empty: Emp(11) (sex), e-mail, PDF
-    ''' password and the 119-position net-account records Emp(12/21/27/29/50).
-    ''' </summary>
+    ''' <summary>The employee's e-mail address and PDF password (Emp(26), Emp(38)).</summary>
     Private Shared Sub Werknemer(pad As String, nr As String, email As String, wachtwoord As String)
         Dim bestand = Path.Combine(pad, "001", "001EM" & nr & ".dat")
         Dim r = File.ReadAllLines(bestand)
-        r(10) = "0M0001 Nederlandse" : r(25) = email : r(37) = wachtwoord
-        For Each i In {12, 21, 27, 29, 50} : r(i - 1) = r(i - 1).PadRight(122) : Next
+        r(25) = email : r(37) = wachtwoord
         File.WriteAllLines(bestand, r)
     End Sub
 
@@ -122,7 +136,7 @@ Public Class SlipTests
         Dim spec = Specificaties(voorbeeld).Single
         Assert.Equal("2", spec.periodeNummer)
         Assert.Contains("|Salaris=3.100,00|Loonheffing tabel=-580,00|", Regels(spec))
-        Assert.EndsWith("Netto totaal in Euro=2.520,00", Regels(spec))
+        Assert.EndsWith("Netto NL91ABNA0417164300=2.520,00", Regels(spec))
         Assert.Equal("6.100,00", spec.heffingsLoonCum)
         Assert.Equal("1.130,00", spec.loonHeffingCum)
         Assert.Contains("Jansen, J.", spec.werkNemerNaam)
@@ -158,12 +172,7 @@ Public Class SlipTests
         Dim exe = Path.Combine(pad, "LogiMail.exe")
         File.WriteAllText(exe, "#!/bin/sh" & vbLf & "echo ""$*"" > """ & pad & "/gestart.txt""" & vbLf)
         Process.Start("chmod", "+x " & exe).WaitForExit()
-        Printen("GetAlgemeneGegevens")
-        Dim opties = Start(Of frm_01WerkgeverOpties)()
-        Veld(Of RadioButton)(opties, "rdb_EenPeriode").Checked = True
-        Veld(Of LogiSalNumberBox)(opties, "lgs_Periode").Text = "2"
-        Veld(Of Button)(opties, "cmd_SalarisSpecificatie").PerformClick()
-        Dim voorbeeld = Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single
+        Dim voorbeeld = Periode2()
         Assert.Equal({"0001", "0002"}, Specificaties(voorbeeld).Select(Function(s) s.werkNemerNummer))
 
         antwoord = "1"                                   ' to each employee; names by number
@@ -180,8 +189,35 @@ Public Class SlipTests
         Assert.Empty(meldingen)
     End Sub
 
+    ''' <summary>"Meer werkn.": period 2 for all employees, in the preview.</summary>
+    Private Shared Function Periode2() As frm_01PrintSlipFile
+        Printen("printVerschillendeWerkNemers", True)
+        Printen("GetAlgemeneGegevens")
+        Dim opties = Start(Of frm_01WerkgeverOpties)()
+        Veld(Of RadioButton)(opties, "rdb_EenPeriode").Checked = True
+        Veld(Of LogiSalNumberBox)(opties, "lgs_Periode").Text = "2"
+        Veld(Of Button)(opties, "cmd_SalarisSpecificatie").PerformClick()
+        Return Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single
+    End Function
+
+    <Fact>
+    Public Sub OnePdfGetsTheEmployerPasswordAskedFor()
+        Dim pad = Werkgever()
+        Dim voorbeeld = Periode2()
+        antwoord = "4"                                   ' one PDF with the employer's password
+        bestand = Path.Combine(pad, "001Salspecs.pdf")
+        Veld(Of Button)(voorbeeld, "cmd_PDF").PerformClick()
+        Assert.ThrowsAny(Of Exception)(Sub() PdfReader.Open(bestand, PdfDocumentOpenMode.Import).Dispose())
+        Using doc = PdfReader.Open(bestand, "wgww", PdfDocumentOpenMode.Import)
+            Assert.Equal(2, doc.PageCount)
+        End Using
+        Assert.Equal("""wgww""", File.ReadAllLines(Path.Combine(pad, "001", "001WG.dat"))(38))   ' kept: "Bewaren?"
+        Assert.StartsWith("Opgeslagen (met wachtwoord = wgww )", meldingen.Single)
+    End Sub
+
     ''' <summary>logisal2020.exe BoekenEnPrinten wg wn date time layout login, as 013's buttons start it.</summary>
     Private Sub BoekenEnPrinten(datum As String, tijd As String)
+        Printen("VanForm", "")                           ' a new process: no form to return to
         Dim start = GetType(frm_HoofdMenu).Assembly.GetType("BririLia.LogiSalStartGeneral")
         start.GetMethod("BoekenEnPrintenActies", Alles).Invoke(Nothing, {New String() {"logisal2020.exe", "BoekenEnPrinten", "001", "0001", datum, tijd, "101", "sup"}})
         ' The picker disposes itself inside its own ShowDialog (Jumpie); Mono then keeps it as the
@@ -196,7 +232,7 @@ Public Class SlipTests
         BoekenEnPrinten("31-01-2020", "10:00:00")
         Dim spec = getoond.Single
         Assert.Equal("1", spec.periodeNummer)
-        Assert.EndsWith("Netto totaal in Euro=2.450,00", Regels(spec))
+        Assert.EndsWith("Netto NL91ABNA0417164300=2.450,00", Regels(spec))
         Assert.Equal("", instellingen.SlipIDPrinten)
         Assert.Empty(meldingen)
     End Sub
@@ -212,5 +248,75 @@ Public Class SlipTests
         Assert.DoesNotContain("31-01-2020 10:00:00", slips)
         Assert.Contains("29-02-2020 10:00:00", slips)
         Assert.Empty(meldingen)
+    End Sub
+    <Fact>
+    Public Sub ProductionDatesGiveTheSlipsMadeThenAcrossEmployees()
+        Werkgever()
+        Printen("printVerschillendeWerkNemers", True)   ' what the picker's "Productiedatum" sets
+        Dim datum = Start(Of frm_01Datum)()
+        Veld(Of LogiSalDateBox)(datum, "lgs_ProductieDatum").AddValue(New Date(2020, 2, 1), False)
+        Veld(Of LogiSalDateBox)(datum, "lgs_ProductieDdTm").AddValue(New Date(2020, 2, 29), False)
+        Veld(Of Button)(datum, "cmd_Selecteer").PerformClick()
+        Dim lijst = Veld(Of ListView)(datum, "lvw_Slips")
+        Assert.Equal({"0001", "0002"}, lijst.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
+        For Each regel As ListViewItem In lijst.Items : regel.Selected = True : Next
+        Veld(Of Button)(datum, "cmd_SalarisSpecificatie").PerformClick()
+        Dim specs = Specificaties(Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single)
+        Assert.Equal({"0001 2", "0002 2"}, specs.Select(Function(s) s.werkNemerNummer & " " & s.periodeNummer))
+        Assert.EndsWith("Netto NL20INGB0001234567=1.700,00", Regels(specs(1)))
+        Assert.Empty(meldingen)
+    End Sub
+
+    ''' <summary>
+    ''' ESS (stand-in portal on 18768) for a period of all employees: WG(40) position 35 puts the
+    ''' employer on ESS, Less (Emp(41) field 10) 0001 only; their slips go zipped, the files go.
+    ''' </summary>
+    <Fact>
+    Public Sub EssSendsTheSlipsOfTheEmployeesOnEssAndRemovesTheFiles()
+        Dim pad = Werkgever()
+        Dim wgBestand = Path.Combine(pad, "001", "001WG.dat"), em = Path.Combine(pad, "001", "001EM0001.dat")
+        Dim r = File.ReadAllLines(wgBestand) : r(39) = r(39).Remove(34, 1).Insert(34, "1") : File.WriteAllLines(wgBestand, r)
+        r = File.ReadAllLines(em) : r(40) = "0;0;0;0;0;0;0;0;0;1;0" : File.WriteAllLines(em, r)
+        Assert.True(Portal.Value.IsListening)
+        Environment.SetEnvironmentVariable("ESS_URL", "http://127.0.0.1:18768/")
+        Dim api As New LessClass.Helpers.ApiHelpers
+        api.GetToken() : api.DeleteCompanyHard(LogiKlantnr & ".001", "")      ' one store for all tests of this run
+        Printen("printVerschillendeWerkNemers", True)      ' as the picker's "Werkgever" button sets it
+        Printen("GetAlgemeneGegevens")
+        Dim opties = Start(Of frm_01WerkgeverOpties)()
+        Veld(Of RadioButton)(opties, "rdb_EenPeriode").Checked = True
+        Veld(Of LogiSalNumberBox)(opties, "lgs_Periode").Text = "2"
+        Veld(Of Button)(opties, "cmd_SalarisSpecificatie").PerformClick()
+        Veld(Of Button)(Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single, "cmd_Ess").PerformClick()
+        Assert.Equal({"De salarisspecificaties van aangemelde werknemers zijn naar ESS verstuurd."}, meldingen)
+        api.CreateCompany(LogiKlantnr & ".001", "Demo BV", "loon@demo.nl")
+        api.InfoCompany(LogiKlantnr & ".001")
+        Assert.Contains("""documents"":[""" & LogiKlantnr & ".001_123456782_2020_2_""]", Oude)
+        Assert.False(Directory.Exists(Path.Combine(pad, "001", "ESStemp")))
+        Assert.False(File.Exists(Path.Combine(pad, "001", "EssZipfile.zip")))
+        api.DeleteCompanyHard(LogiKlantnr & ".001", "")
+        Environment.SetEnvironmentVariable("ESS_URL", Nothing)
+    End Sub
+    <Fact>
+    Public Sub BatchStartsTheCalculationAndThenMakesThePdfs()
+        Dim pad = Werkgever()
+        Dim wg = Path.Combine(pad, "001", "001WG.dat")
+        Dim r = File.ReadAllLines(wg)
+        r(35) = Path.Combine(pad, "pdf") & "/"           ' WG(36): the employer's PDF folder
+        File.WriteAllLines(wg, r)
+        Directory.CreateDirectory(r(35))
+        ' The calculation (a stand-in) books 0002's slip after a second: the PDFs wait for it.
+        Dim sl = Path.Combine(pad, "001", "001SL0002.dat")
+        File.Move(sl, sl & ".nieuw")
+        Dim exe = Path.Combine(pad, "jalleTo.exe")
+        File.WriteAllText(exe, "#!/bin/sh" & vbLf & "sleep 1; echo ""$*"" > """ & pad & "/gestart.txt""; mv """ & sl & ".nieuw"" """ & sl & """" & vbLf)
+        Process.Start("chmod", "+x " & exe).WaitForExit()
+        Environment.CurrentDirectory = pad               ' where the preview's own export lands
+        Dim kies As New frm_01EmployeeKies               ' "Start" of the picker in VBLdoen mode
+        Veld(Of LogiSalNumberBox)(kies, "GPeriode").Text = "2"
+        GetType(frm_01EmployeeKies).GetMethod("btn_VBLdoen_Click", Alles).Invoke(kies, {Nothing, EventArgs.Empty})
+        Assert.Equal("VBLDOEN 2 001", File.ReadAllText(Path.Combine(pad, "gestart.txt")).Trim)
+        Assert.Equal({"W001E0001P2.pdf", "W001E0002P2.pdf"}, Directory.GetFiles(r(35)).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal({"Klaar"}, meldingen)
     End Sub
 End Class

@@ -575,6 +575,44 @@ Partial Public Class frm_WerkNemer
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Sends this employee to ESS as WgMut's "Alle werknemers naar ESS" does for each one: create,
+    ''' and on "404" update; only for an employee on ESS (Less 1).
+    ''' </summary>
+    Private Sub btn_UpdateLess_Click(sender As Object, e As EventArgs) Handles btn_UpdateLess.Click
+        Try
+            ErBnaam = ""
+            Fase = 0
+            BewaarWerkNemer()
+            If sociaalInformatie.Less <> 1 Then
+                MessageBox.Show("LogiSal-ESS staat voor deze werknemer niet aan. Zie Werknemer tab Instelling", "LogiSal ESS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Exit Sub
+            End If
+            Dim Helper As New LessClass.Helpers.ApiHelpers()
+            Dim employee As New LessClass.Helpers.IEmployee()
+            Helper.GetToken()
+            employee.CompanyNumber = LogiKlantnr & "." & WgNr
+            employee.DateInService = New DateTime(ConvertToInt32(Emp(14).Substring(6)), ConvertToInt32(Emp(14).Substring(3, 2)), ConvertToInt32(Emp(14).Substring(0, 2))).ToString
+            employee.EmailAddress = Emp(26).Trim
+            employee.EmployeeNumber = Emp(9)
+            employee.FirstName = If(Emp(30).Trim.Length > 1, Emp(30).Trim, Emp(2).Substring(0, 9).Trim)
+            employee.LastName = Emp(1).Trim
+            employee.Insertion = Emp(2).Substring(9).Trim
+            If IsDatum(Emp(19)) Then employee.DateOutService = New DateTime(ConvertToInt32(Emp(19).Substring(6)), ConvertToInt32(Emp(19).Substring(3, 2)), ConvertToInt32(Emp(19).Substring(0, 2))).ToString
+            Fase = 557
+            Helper.CreateEmployee(employee)
+            If LessFoutMelding = "404" Then Helper.UpdateEmployee(employee)
+            If LessFoutMelding = "404" Or LessFoutnr = 999 Then
+                MessageBox.Show("SelnoDor-ESS meldt dat bijwerken is mislukt. " & LessFoutMelding, "LogiSal ESS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Else
+                MessageBox.Show("Werknemer is bijgewerkt in SelnoDor-ESS", "LogiSal ESS", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            ErModule = "Empl - frm_WerkNemer - btn_UpdateLess_Click"
+            ErPres()
+        End Try
+    End Sub
+
     ''' <summary>Opens the employee before (-1) or after (+1) this one in the index.</summary>
     Private Sub Verspring(stap As Integer)
         Try

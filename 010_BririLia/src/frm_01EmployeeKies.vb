@@ -747,9 +747,8 @@ Public Class frm_01EmployeeKies
             info.FileName = Pad & "jalleTo.exe"
             info.Arguments = "VBLDOEN " & periodeKeuze.ToString & " " & WgNr
             info.WindowStyle = ProcessWindowStyle.Hidden
-            ' Process.Start returns without waiting, so the steps below run while JALLETO.EXE may
-            ' still be working.
-            Process.Start(info)
+            ' The slips are read below only once JALLETO.EXE has booked them.
+            Process.Start(info).WaitForExit()
 
             Dim VBLzitOp As Integer
             LeesLayoutSlips()

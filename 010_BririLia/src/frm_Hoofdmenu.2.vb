@@ -200,7 +200,8 @@ Partial Public Class frm_HoofdMenu
         Try
             Fase = 860
             ErBnaam = ""   'eventueel een Fix/bestand
-            QuitApplication()
+            ' Closing runs FormClosed (marker cleared, then QuitApplication); Mono's Application.Exit skips it.
+            Me.Close()
         Catch ex As Exception
             ErModule = "LS_LogiSalStart - frm_HoofdMenu - EindeLogisalToolStripMenuItem_Click"
             ErPres()

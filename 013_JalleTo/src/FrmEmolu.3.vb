@@ -108,9 +108,9 @@ Partial Public Class frmEmolu
                 ' 23-8-2007 excepties voor boekingswijzigingen; 
                 If Not BoekWyz1 Then
                     Guren.AddValue(DoubleToString(UUvast + UUvari))
-                    AantalUrenGotFocus = Val(Guren.Text)
-                    UrenGotFocus = Val(Guren.Text)
-                    OudeUren = Val(Guren.Text)
+                    AantalUrenGotFocus = Guren.GetalAsDouble
+                    UrenGotFocus = Guren.GetalAsDouble
+                    OudeUren = Guren.GetalAsDouble
                     OudeUren = UUvast + UUvari
                     ' 15-04-2021 het is niet meer nodig de 162 uur te overschrijven.
                     ' vermoedelijk was de eerste car max 23 uur en de tweede max 120 uur en de derde max 40 uur
@@ -129,7 +129,7 @@ Partial Public Class frmEmolu
                 ' On a booking change, hours entered that differ from the booked hours set
                 ' UrenChanged. Otherwise the original hours are taken from the fixed plus variable
                 ' hours, and OorsprUrenTwee wins when it is positive.
-                If BoekWyz1 And (Val(Guren.Text) <> BLDuren) Then 'INVOER UREN IS GEAENDERD
+                If BoekWyz1 And (Guren.GetalAsDouble <> BLDuren) Then 'INVOER UREN IS GEAENDERD
                     UrenChanged = True
                 Else
                     OorsprUren = UUvast + UUvari
@@ -145,7 +145,7 @@ Partial Public Class frmEmolu
                     lblPijl.Visible = True
                     Guren.Visible = True
                     lblUren.Visible = True
-                    UrenGotFocus = Val(Guren.Text)
+                    UrenGotFocus = Guren.GetalAsDouble
                     Try
                         Guren.Focus()
                     Catch ex As Exception

@@ -733,9 +733,9 @@ Partial Public Class frmEmolu
                             Fase = 563
                             Guren.AddValue(Val(UI(i, 8)))
 
-                            AantalUrenGotFocus = Val(Guren.Text)
-                            UrenGotFocus = Val(Guren.Text)
-                            OudeUren = Val(Guren.Text)
+                            AantalUrenGotFocus = Guren.GetalAsDouble
+                            UrenGotFocus = Guren.GetalAsDouble
+                            OudeUren = Guren.GetalAsDouble
                         End If
 
                         Fase = 564
@@ -795,9 +795,9 @@ Partial Public Class frmEmolu
 
                 Fase = 701
 
-                AantalUrenGotFocus = Val(Guren.Text)
-                UrenGotFocus = Val(Guren.Text)
-                OudeUren = Val(Guren.Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
 
                 If Dmid Or Dmud Then
                     'Iets met uren in 2018!
@@ -1005,9 +1005,9 @@ Partial Public Class frmEmolu
                     Guren.AddValue(DoubleToString(UUvast + UUvari - LAcumul))
                 End If
 
-                AantalUrenGotFocus = Val(Guren.Text)
-                UrenGotFocus = Val(Guren.Text)
-                OudeUren = Val(Guren.Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
             End If
             'END UUR-INVULLEN
 

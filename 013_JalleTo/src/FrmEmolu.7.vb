@@ -9,7 +9,7 @@ Partial Public Class frmEmolu
 
         Try
             Fase = 0 : ErBnaam = ""
-            Lu2waarde = Val(GU2.Text) : lblLaagsteUurloon.Visible = False
+            Lu2waarde = GU2.GetalAsDouble : lblLaagsteUurloon.Visible = False
 
             Fase = 25
             If Not LKwijzig Then
@@ -18,7 +18,7 @@ Partial Public Class frmEmolu
                     MessageBox.Show(Oude, LI, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Me.Refresh() : lstLK.Focus() : Exit Sub
                 End If
-                If Val(GLK.Text) = 0 Then
+                If GLK.GetalAsDouble = 0 Then
                     Oude = "Vul eerst een waarde in"
                     MessageBox.Show(Oude, LI, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     GLK.Focus() : Exit Sub
@@ -38,7 +38,7 @@ Partial Public Class frmEmolu
                 Wlk(1, WlkLaatste) = DoubleToString(lstLK.SelectedIndex + 100)
                 k = lstLK.SelectedIndex + 100
 
-                Wlk(2, WlkLaatste) = GLK.Text
+                Wlk(2, WlkLaatste) = GLK.GetalAsFormatted
 
                 ''wil je nu gegevens per looncode bijhouden? ja, Dmv een zgn HYBRIDE ADMINISTRATIE.
                 Wlk(0, WlkLaatste) = ""
@@ -46,16 +46,16 @@ Partial Public Class frmEmolu
                 ' example 3 × 12.50 = 37.50, and "Z" gives (GLD − GZD) times rate, for example (20
                 ' − 2) × 10 = 180, both rounded to 2 decimals.
                 If Mid$(LK(4, ConvertToInt32(Wlk(1, WlkLaatste)) - 100), 30, 1) = "D" Then
-                    LkGd = Val(GLD.Text) * Val(GLK.Text)
+                    LkGd = GLD.GetalAsDouble * GLK.GetalAsDouble
                     LkGd = AfrondXDec(LkGd, 2)
-                    Wlk(3, WlkLaatste) = GLD.Text
-                    Wlk(4, WlkLaatste) = GLK.Text
+                    Wlk(3, WlkLaatste) = GLD.GetalAsFormatted
+                    Wlk(4, WlkLaatste) = GLK.GetalAsFormatted
                     Wlk(2, WlkLaatste) = DoubleToString(LkGd)
                 ElseIf Mid$(LK(4, ConvertToInt32(Wlk(1, WlkLaatste)) - 100), 30, 1) = "Z" Then
-                    LkGd = (Val(GLD.Text) - Val(GZD.Text)) * Val(GLK.Text)
+                    LkGd = (GLD.GetalAsDouble - GZD.GetalAsDouble) * GLK.GetalAsDouble
                     LkGd = AfrondXDec(LkGd, 2)
-                    Wlk(3, WlkLaatste) = DoubleToDecs(Val(GLD.Text) - Val(GZD.Text), 2)
-                    Wlk(4, WlkLaatste) = GLK.Text
+                    Wlk(3, WlkLaatste) = DoubleToDecs(GLD.GetalAsDouble - GZD.GetalAsDouble, 2)
+                    Wlk(4, WlkLaatste) = GLK.GetalAsFormatted
                     Wlk(2, WlkLaatste) = DoubleToString(LkGd)
                 End If
 
@@ -64,32 +64,32 @@ Partial Public Class frmEmolu
                 ' their order decides which calculation wins.
                 If Mid$(LK(4, lstLK.SelectedIndex), 12, 1) = "J" Or Mid$(LK(4, lstLK.SelectedIndex), 14, 1) = "J" Then
                     Fase = 57
-                    Wlk(2, WlkLaatste) = DoubleToDecs(Val(GU2.Text) * Val(GLK.Text), 2)
-                    Wlk(4, WlkLaatste) = GU2.Text
-                    Wlk(3, WlkLaatste) = GLK.Text
+                    Wlk(2, WlkLaatste) = DoubleToDecs(GU2.GetalAsDouble * GLK.GetalAsDouble, 2)
+                    Wlk(4, WlkLaatste) = GU2.GetalAsFormatted
+                    Wlk(3, WlkLaatste) = GLK.GetalAsFormatted
                     Guren.Visible = True : lblUren.Visible = True
                 End If
                 ''andere berekening van de looncode (BEZOLDINGSFOLGO) bestaande looncodes worden aangepast, niets nieuws
                 If Mid$(LK(4, lstLK.SelectedIndex), 15, 1) = "J" Or Mid$(LK(4, lstLK.SelectedIndex), 16, 1) = "J" Then
-                    Wlk(4, WlkLaatste) = GU2.Text
-                    Wlk(3, WlkLaatste) = GLK.Text
+                    Wlk(4, WlkLaatste) = GU2.GetalAsFormatted
+                    Wlk(3, WlkLaatste) = GLK.GetalAsFormatted
                     ' Adds the factor from LK(7) to the product, for example 2 × 10 × 1.5 = 30.00.
-                    Wlk(2, WlkLaatste) = rzDoubleToDecs(Val(GU2.Text) * Val(GLK.Text) * Val(LK(7, lstLK.SelectedIndex)), 2)
+                    Wlk(2, WlkLaatste) = rzDoubleToDecs(GU2.GetalAsDouble * GLK.GetalAsDouble * Val(LK(7, lstLK.SelectedIndex)), 2)
                     Oude = ""
                 End If
 
                 ''Terugwerkende Kracht Looncode 21 : oude Uwaarden afgewisseld met aangepaste waarden 'GLK'
                 If Val(LK(3, lstLK.SelectedIndex)) = 21 Then
-                    Wlk(4, WlkLaatste) = GU2.Text
-                    Wlk(3, WlkLaatste) = GLK.Text
-                    Wlk(2, WlkLaatste) = DoubleToString(Val(GU2.Text) * Val(GLK.Text))
+                    Wlk(4, WlkLaatste) = GU2.GetalAsFormatted
+                    Wlk(3, WlkLaatste) = GLK.GetalAsFormatted
+                    Wlk(2, WlkLaatste) = DoubleToString(GU2.GetalAsDouble * GLK.GetalAsDouble)
                     Oude = ""
                 End If
 
                 If Val(LK(3, lstLK.SelectedIndex)) = 20 Then                            '' Verrekening
-                    Wlk(4, WlkLaatste) = GU2.Text
-                    Wlk(3, WlkLaatste) = GLK.Text
-                    Wlk(2, WlkLaatste) = DoubleToString(Val(GU2.Text) * Val(GLK.Text))
+                    Wlk(4, WlkLaatste) = GU2.GetalAsFormatted
+                    Wlk(3, WlkLaatste) = GLK.GetalAsFormatted
+                    Wlk(2, WlkLaatste) = DoubleToString(GU2.GetalAsDouble * GLK.GetalAsDouble)
                     Oude = ""
                 End If
 
@@ -100,7 +100,7 @@ Partial Public Class frmEmolu
 
                 Fase = 131
                 Oude = ""
-                If Val(GLK.Text) = 0 Then
+                If GLK.GetalAsDouble = 0 Then
                     Oude = "U heeft geen bedrag of 0 ingevuld" & Environment.NewLine & _
                                         "Wilt u deze looncode verwijderen?"
                     Fx1a = MessageBox.Show(Oude, LI, MessageBoxButtons.YesNo, MessageBoxIcon.Question) : Me.Refresh()
@@ -142,14 +142,14 @@ Partial Public Class frmEmolu
                     Lu2waarde = Val(LK(7, Fx2))     ''conflikt loonuurwaarde
                     ''------bezolding  berekening nieuw
                     If Lu2waarde > 0 And Lu2waarde < 900 Then
-                        Fase = 143 : Wlk(4, Fx1) = GU2.Text
-                        Wlk(3, Fx1) = GLK.Text
-                        Wlk(2, Fx1) = rzDoubleToDecs(Val(GU2.Text) * Val(GLK.Text) * Val(LK(7, Fx2)), 2)
+                        Fase = 143 : Wlk(4, Fx1) = GU2.GetalAsFormatted
+                        Wlk(3, Fx1) = GLK.GetalAsFormatted
+                        Wlk(2, Fx1) = rzDoubleToDecs(GU2.GetalAsDouble * GLK.GetalAsDouble * Val(LK(7, Fx2)), 2)
                         Oude = ""
                     Else
                         ''------andere berekening nieuw
-                        Fase = 145 : Wlk(4, Fx1) = GU2.Text
-                        Wlk(3, Fx1) = GLK.Text : LkGd = AfrondXDec(Val(GU2.Text) * Val(GLK.Text), 2)
+                        Fase = 145 : Wlk(4, Fx1) = GU2.GetalAsFormatted
+                        Wlk(3, Fx1) = GLK.GetalAsFormatted : LkGd = AfrondXDec(GU2.GetalAsDouble * GLK.GetalAsDouble, 2)
                         Wlk(2, Fx1) = DoubleToString(LkGd)
                         Fase = 147 : Fx1 = ConvertToInt32(Fx1)
                         KmBelastOnbelast(Fx1)
@@ -157,7 +157,7 @@ Partial Public Class frmEmolu
 
                 Else
                     ' A plain amount entry: the new input replaces the amount as typed.
-                    Fase = 149 : Wlk(2, FG2.CurrentRow.Index + 1) = GLK.Text
+                    Fase = 149 : Wlk(2, FG2.CurrentRow.Index + 1) = GLK.GetalAsFormatted
 
                 End If  'einde else If Fout = 1 
 
@@ -165,7 +165,7 @@ Partial Public Class frmEmolu
 
 
             Fase = 150 : Fout = 0
-            If Val(GLK.Text) > 0 Then
+            If GLK.GetalAsDouble > 0 Then
                 ' When changing, check the edited grid row; when adding, check the slot just
                 ' filled.
                 If LKwijzig Then Tmp = FG2.CurrentRow.Index + 1 Else Tmp = WlkLaatste

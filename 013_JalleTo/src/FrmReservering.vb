@@ -278,7 +278,7 @@ Public Class FrmReservering
             Else
                 ' The entered amount or hours is stored as its negative with two decimals, so 12.5
                 ' becomes -12.50.
-                ResPay(RS) = DoubleToDecs(Val(GVrijval.Text) * (-1), 2)
+                ResPay(RS) = DoubleToDecs(GVrijval.GetalAsDouble * (-1), 2)
                 ' A partial payout clears VrijValAlles, so ChkVVAA will not pass this reserve on
                 ' to the following employees.
                 VrijValAlles(RS) = False

@@ -151,7 +151,7 @@ Partial Public Class FrmSlipZien
             CloseForm("FrmEmolu")
             CloseForm("FrmReservering")
             CloseForm("FrmBulk")
-            Application.OpenForms("FrmKies").Visible = True
+            Application.OpenForms("frmKies").Visible = True
             frmKies.BringToFront()
             quitingApplication = False
             Close()
@@ -172,7 +172,7 @@ Partial Public Class FrmSlipZien
             ' Val gives 0 for empty text and stops at the first character it cannot read, always
             ' using "." as the decimal point. Example: CumSn 10.5, auto 1.25, plus 2, minus 0.5
             ' gives 13.25.
-            Getal = CumSn(xWd) + Val(lblAutoPlus0.Text) + Val(GHandPlus0.Text) - Val(GHandMin0.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus0.Text) + GHandPlus0.GetalAsDouble - GHandMin0.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind0.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -184,7 +184,7 @@ Partial Public Class FrmSlipZien
                 ' updated. If none matches, the total label still changes but nothing is stored in
                 ' SL.
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 3) = GHandPlus0.Text
+                    SL(lyn, 3) = GHandPlus0.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -207,7 +207,7 @@ Partial Public Class FrmSlipZien
 
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm0.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus0.Text) + Val(GHandPlus0.Text) - Val(GHandMin0.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus0.Text) + GHandPlus0.GetalAsDouble - GHandMin0.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind0.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -215,7 +215,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 4) = GHandMin0.Text
+                    SL(lyn, 4) = GHandMin0.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -229,7 +229,7 @@ Partial Public Class FrmSlipZien
             Fase = 0 : ErBnaam = ""
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm1.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus1.Text) + Val(GhandPlus1.Text) - Val(GHandMin1.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus1.Text) + GhandPlus1.GetalAsDouble - GHandMin1.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind1.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -237,7 +237,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 3) = GhandPlus1.Text
+                    SL(lyn, 3) = GhandPlus1.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -251,7 +251,7 @@ Partial Public Class FrmSlipZien
             Fase = 0 : ErBnaam = ""
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm1.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus1.Text) + Val(GhandPlus1.Text) - Val(GHandMin1.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus1.Text) + GhandPlus1.GetalAsDouble - GHandMin1.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind1.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -259,7 +259,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 4) = GHandMin1.Text
+                    SL(lyn, 4) = GHandMin1.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -273,7 +273,7 @@ Partial Public Class FrmSlipZien
             Fase = 0 : ErBnaam = ""
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm2.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus2.Text) + Val(GHandPlus2.Text) - Val(GHandMin2.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus2.Text) + GHandPlus2.GetalAsDouble - GHandMin2.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind2.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -281,7 +281,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 3) = GHandPlus2.Text
+                    SL(lyn, 3) = GHandPlus2.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -295,7 +295,7 @@ Partial Public Class FrmSlipZien
             Fase = 0 : ErBnaam = ""
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm2.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus2.Text) + Val(GHandPlus2.Text) - Val(GHandMin2.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus2.Text) + GHandPlus2.GetalAsDouble - GHandMin2.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind2.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -303,7 +303,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 4) = GHandMin2.Text
+                    SL(lyn, 4) = GHandMin2.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -317,7 +317,7 @@ Partial Public Class FrmSlipZien
             Fase = 0 : ErBnaam = ""
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm3.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus3.Text) + Val(GHandPlus3.Text) - Val(GHandMin3.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus3.Text) + GHandPlus3.GetalAsDouble - GHandMin3.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind3.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -325,7 +325,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 3) = GHandPlus3.Text
+                    SL(lyn, 3) = GHandPlus3.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn
@@ -339,7 +339,7 @@ Partial Public Class FrmSlipZien
             Fase = 0 : ErBnaam = ""
             Dim xWd As Integer
             xWd = ConvertToInt32(Strings.Left(lblTvtOm3.Text, 1))
-            Getal = CumSn(xWd) + Val(lblAutoPlus3.Text) + Val(GHandPlus3.Text) - Val(GHandMin3.Text)
+            Getal = CumSn(xWd) + Val(lblAutoPlus3.Text) + GHandPlus3.GetalAsDouble - GHandMin3.GetalAsDouble
             Getal = AfrondXDec(Getal, 2)
             lblTvtEind3.Text = DoubleToString(Getal)
             Dim wd As Integer
@@ -347,7 +347,7 @@ Partial Public Class FrmSlipZien
             Dim lyn As Integer
             For lyn = 1 To SlLaatste
                 If SL(lyn, 1) = "95" & IntegerToString(wd) Then
-                    SL(lyn, 4) = GHandMin3.Text
+                    SL(lyn, 4) = GHandMin3.GetalAsFormatted
                     Exit Sub
                 End If
             Next lyn

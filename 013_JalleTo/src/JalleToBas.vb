@@ -326,7 +326,7 @@ Module JalleToBas
             End If
 
             ' Lees telkens de lookup file
-            Fase = 6 : ErBnaam = Pad + WgNr + "\" + WgNr + "LK" + EmpNr + ".DAT"
+            Fase = 6 : ErBnaam = Pad + WgNr + "\" + WgNr + "LK" + EmpNr + ".dat"
 
             If IO.File.Exists(ErBnaam) Then
 

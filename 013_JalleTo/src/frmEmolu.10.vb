@@ -145,10 +145,10 @@ Partial Public Class frmEmolu
                             ' The different hourly wage entered on the form replaces the computed
                             ' one only when the pay code's flag at position 15 (gross) or 16 (net)
                             ' is "J".
-                            If Val(GAfwBUL.Text()) > 0 And Mid(LK(4, CInt(ResStam(j, 15)) - 100), 15, 1) = "J" Then
-                                EmpUurL = Val(GAfwBUL.Text)
-                            ElseIf Val(GafwNUL.Text()) > 0 And Mid(LK(4, CInt(ResStam(j, 15)) - 100), 16, 1) = "J" Then
-                                EmpUurL = Val(GafwNUL.Text)
+                            If GAfwBUL.GetalAsDouble > 0 And Mid(LK(4, CInt(ResStam(j, 15)) - 100), 15, 1) = "J" Then
+                                EmpUurL = GAfwBUL.GetalAsDouble
+                            ElseIf GafwNUL.GetalAsDouble > 0 And Mid(LK(4, CInt(ResStam(j, 15)) - 100), 16, 1) = "J" Then
+                                EmpUurL = GafwNUL.GetalAsDouble
                             End If
                             EmpUurL = AfrondXDec(EmpUurL, 2)
                             Fase = 212
@@ -268,7 +268,7 @@ VolgReser:
                 Gkms.Text = "0"
             End If
             Fase = 4
-            If Val(Gkms.Text) > 0 Then
+            If Gkms.GetalAsDouble > 0 Then
                 Fase = 8
                 If FG2.SelectedRows.Count > 0 Then
                     ' Grid rows are zero-based and Wlk is one-based, hence the +1 and the bounds
@@ -284,15 +284,15 @@ VolgReser:
                                 ' and a new entry of 150 km gives 28.50.
                                 wEindBerek = Val(Wlk(2, FG2.CurrentRow.Index + 1)) / Val(Wlk(3, FG2.CurrentRow.Index + 1))
                                 wEindBerek = AfrondXDec(wEindBerek, 2)
-                                Wlk(3, FG2.CurrentRow.Index + 1) = CStr(Gkms.Text)
+                                Wlk(3, FG2.CurrentRow.Index + 1) = Gkms.GetalAsFormatted
                                 Wlk(4, FG2.CurrentRow.Index + 1) = DoubleToDecs(wEindBerek, 2)
-                                wEindBerek = AfrondXDec(Val(Gkms.Text) * wEindBerek, 2)
+                                wEindBerek = AfrondXDec(Gkms.GetalAsDouble * wEindBerek, 2)
                                 Wlk(2, FG2.CurrentRow.Index + 1) = DoubleToDecs(wEindBerek, 2)
                             Else
                                 Fase = 16
-                                Wlk(3, FG2.CurrentRow.Index + 1) = CStr(Gkms.Text)
+                                Wlk(3, FG2.CurrentRow.Index + 1) = Gkms.GetalAsFormatted
                                 Wlk(4, FG2.CurrentRow.Index + 1) = Wlk(2, FG2.CurrentRow.Index + 1)
-                                wEindBerek = AfrondXDec(Val(Gkms.Text) * Val(Wlk(2, FG2.CurrentRow.Index + 1)), 2)
+                                wEindBerek = AfrondXDec(Gkms.GetalAsDouble * Val(Wlk(2, FG2.CurrentRow.Index + 1)), 2)
                                 Wlk(2, FG2.CurrentRow.Index + 1) = DoubleToDecs(wEindBerek, 2)
                             End If
                             Fase = 18
@@ -324,15 +324,15 @@ VolgReser:
                             Fase = 46
                             wEindBerek = Val(Wlk(2, lknr)) / Val(Wlk(3, lknr))
                             wEindBerek = AfrondXDec(wEindBerek, 2)
-                            Wlk(3, lknr) = CStr(Gkms.Text)
+                            Wlk(3, lknr) = Gkms.GetalAsFormatted
                             Wlk(4, lknr) = DoubleToDecs(wEindBerek, 2)
-                            wEindBerek = AfrondXDec(Val(Gkms.Text) * wEindBerek, 2)
+                            wEindBerek = AfrondXDec(Gkms.GetalAsDouble * wEindBerek, 2)
                             Wlk(2, lknr) = DoubleToDecs(wEindBerek, 2)
                         Else
                             Fase = 48
-                            Wlk(3, lknr) = CStr(Gkms.Text)
+                            Wlk(3, lknr) = Gkms.GetalAsFormatted
                             Wlk(4, lknr) = CStr(Wlk(2, lknr))
-                            wEindBerek = AfrondXDec(Val(Gkms.Text) * Val(Wlk(2, lknr)), 2)
+                            wEindBerek = AfrondXDec(Gkms.GetalAsDouble * Val(Wlk(2, lknr)), 2)
                             Wlk(2, lknr) = DoubleToDecs(wEindBerek, 2)
                         End If
                         Fase = 52
@@ -380,9 +380,9 @@ VolgReser:
                     lknr = WlkLaatste
                 End If
                 Fase = 90
-                Wlk(3, WlkLaatste) = CStr(Gkms.Text)
+                Wlk(3, WlkLaatste) = Gkms.GetalAsFormatted
                 Wlk(4, WlkLaatste) = CStr(Wlk(2, WlkLaatste))
-                Wlk(2, WlkLaatste) = DoubleToDecs(Val(Gkms.Text) * Val(Wlk(2, WlkLaatste)), 2)
+                Wlk(2, WlkLaatste) = DoubleToDecs(Gkms.GetalAsDouble * Val(Wlk(2, WlkLaatste)), 2)
                 ' The new line was appended at the end, so the list is re-sorted before the grid
                 ' is refilled.
                 SorteerWlk()

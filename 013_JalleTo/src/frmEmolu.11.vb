@@ -36,7 +36,7 @@ Partial Public Class frmEmolu
             PfzwZiekProc = Val(InpBoxAntw)
             ' This check comes after the percentage is stored, so the value stays set even on this
             ' path.
-            If Val(Emp(57)) = 0.0 And Val(GZiekProcent.Text) <> 100.0 Then
+            If Val(Emp(57)) = 0.0 And GZiekProcent.GetalAsDouble <> 100.0 Then
                 Oude = "Er is nog geen Regelingloon berekend en dat kan LogiSal niet zelf doen in combinatie met " & GZiekProcent.Text & "% ziekengeld."
                 Oude &= Environment.NewLine
                 Oude &= "Sluit deze berekening en ga eerst naar Werknemer tab LoonED (linksonder) en klik daar op het uitroepteken."
@@ -86,13 +86,13 @@ Partial Public Class frmEmolu
                 boo = False
             ElseIf StatusKnoppenAan Then
                 boo = False
-            ElseIf Val(GLD.Text) = loonDagen Then
+            ElseIf GLD.GetalAsDouble = loonDagen Then
                 boo = False
             Else
                 Fase = 7
-                If Val(Emp(90)) = 4 And Val(GLD.Text) > 1.0 Then
+                If Val(Emp(90)) = 4 And GLD.GetalAsDouble > 1.0 Then
                     Fase = 6
-                ElseIf Val(Emp(90)) = 1 And Val(GLD.Text) > 5.0 Then
+                ElseIf Val(Emp(90)) = 1 And GLD.GetalAsDouble > 5.0 Then
                     Fase = 8
 
                     ZoekenNocht = True
@@ -112,10 +112,10 @@ Partial Public Class frmEmolu
                         GLD.Text = "5"
                         loonDagen = 5.0
                     ElseIf Antw = DialogResult.No Then
-                        loonDagen = Val(GLD.Text)
+                        loonDagen = GLD.GetalAsDouble
                     End If
 
-                ElseIf Val(Emp(90)) = 2 And Val(GLD.Text) > 20.0 And Val(lblNaam.Text) <> 1 And Val(lblNaam.Text) <> 13 Then
+                ElseIf Val(Emp(90)) = 2 And GLD.GetalAsDouble > 20.0 And Val(lblNaam.Text) <> 1 And Val(lblNaam.Text) <> 13 Then
                     Fase = 10
 
                     ZoekenNocht = True
@@ -132,7 +132,7 @@ Partial Public Class frmEmolu
                     If Antw = DialogResult.Yes Then
                         GLD.Text = "20"
                     Else
-                        loonDagen = Val(GLD.Text)
+                        loonDagen = GLD.GetalAsDouble
                     End If
                     Try
                         Me.BringToFront()
@@ -150,14 +150,14 @@ Partial Public Class frmEmolu
                         ' minus 100. Example: 18 days at rate 12.50 gives amount 225.00 in column
                         ' 2, with 18 as quantity in column 3.
                         If Mid(LK(4, ConvertToInt32(Wlk(1, Wi2)) - 100), 30, 1) = "D" Then
-                            NieuwBedrag = Val(GLD.Text) * Val(Wlk(4, Wi2))
+                            NieuwBedrag = GLD.GetalAsDouble * Val(Wlk(4, Wi2))
                             NieuwBedrag = AfrondXDec(NieuwBedrag, 2)
-                            Wlk(3, Wi2) = GLD.Text
+                            Wlk(3, Wi2) = GLD.GetalAsFormatted
                             Wlk(2, Wi2) = DoubleToString(NieuwBedrag)
                         ElseIf Mid(LK(4, ConvertToInt32(Wlk(1, Wi2)) - 100), 30, 1) = "Z" Then
-                            NieuwBedrag = (Val(GLD.Text) - Val(GZD.Text)) * Val(Wlk(4, Wi2))
+                            NieuwBedrag = (GLD.GetalAsDouble - GZD.GetalAsDouble) * Val(Wlk(4, Wi2))
                             NieuwBedrag = AfrondXDec(NieuwBedrag, 2)
-                            Wlk(3, Wi2) = GLD.Text
+                            Wlk(3, Wi2) = GLD.GetalAsFormatted
                             Wlk(2, Wi2) = DoubleToString(NieuwBedrag)
                         End If
                     Next
@@ -192,7 +192,7 @@ Partial Public Class frmEmolu
                     End If
 
                     Fase = 147
-                    If Val(GLD.Text) <> loonDagen And loonDagen <> 0.0 Then
+                    If GLD.GetalAsDouble <> loonDagen And loonDagen <> 0.0 Then
                         NieuwBedrag = 0.0
                         If WlkLaatste > 0 Then
                             For WkIx = 1 To WlkLaatste
@@ -212,13 +212,13 @@ Partial Public Class frmEmolu
                         Fase = 148
 
                         Fase = 149
-                        If Val(GLD.Text) <> 0.0 Then
+                        If GLD.GetalAsDouble <> 0.0 Then
                             If NieuwBedrag <> 0.0 Then
                                 ' Once a scaling has been accepted, later changes scale by new/old
                                 ' days. Example: 3000 at 20 days, changed to 10 days, gives
                                 ' 1500.00. The zero test on the old days avoids dividing by zero.
                                 If SalAanpasWyzDag And DagenGotFocus <> 0.0 Then
-                                    NieuwBedrag = Val(GLD.Text) / DagenGotFocus * NieuwBedrag
+                                    NieuwBedrag = GLD.GetalAsDouble / DagenGotFocus * NieuwBedrag
                                     NieuwBedrag = AfrondXDec(NieuwBedrag, 2)
                                 Else
                                     If Val(Emp(90)) = 0.0 Then
@@ -252,7 +252,7 @@ Partial Public Class frmEmolu
                                     If Val(Emp(92)) = 0.0 Then
                                         NieuwBedrag = 0.0
                                     Else
-                                        NieuwBedrag = NieuwBedrag / Val(Emp(92)) * Val(GLD.Text)
+                                        NieuwBedrag = NieuwBedrag / Val(Emp(92)) * GLD.GetalAsDouble
                                         NieuwBedrag = AfrondXDec(NieuwBedrag, 2)
                                     End If
                                 End If
@@ -271,15 +271,15 @@ Partial Public Class frmEmolu
                                     Fase = 157
                                     If Antw = DialogResult.Yes Then
                                         Wlk(2, WiHoogste) = DoubleToString(NieuwBedrag)
-                                        NieuwBedrag = Val(Guren.Text)
-                                        UrenVanGuren = Math.Round(Val(GLD.Text) / DagenGotFocus * NieuwBedrag, 2)
+                                        NieuwBedrag = Guren.GetalAsDouble
+                                        UrenVanGuren = Math.Round(GLD.GetalAsDouble / DagenGotFocus * NieuwBedrag, 2)
                                         Guren.AddValue(UrenVanGuren)
 
                                         ' The focus baselines are reset to the scaled hours, so
                                         ' later hour edits compare against the new value.
-                                        AantalUrenGotFocus = Val(Guren.Text)
-                                        UrenGotFocus = Val(Guren.Text)
-                                        OudeUren = Val(Guren.Text)
+                                        AantalUrenGotFocus = Guren.GetalAsDouble
+                                        UrenGotFocus = Guren.GetalAsDouble
+                                        OudeUren = Guren.GetalAsDouble
                                         FlexGridVul()
                                         SalAanpasWyzDag = True
                                     Else
@@ -342,7 +342,7 @@ Partial Public Class frmEmolu
                         Oude = ""
                     ElseIf Not uur Then
                         Fase = 183
-                        If loonDagen <> Val(GLD.Text) And Val(GLD.Text) <> 0.0 And
+                        If loonDagen <> GLD.GetalAsDouble And GLD.GetalAsDouble <> 0.0 And
                             Val(Emp(90)) <> 4 And Val(Emp(77)) <> 1 Then
                             Fase = 187
                             ZoekenNocht = True
@@ -365,7 +365,7 @@ Partial Public Class frmEmolu
 
             ' loonDagen always takes the entered value, even when recalculation was skipped, so an
             ' unchanged value is skipped next time.
-            loonDagen = Val(GLD.Text)
+            loonDagen = GLD.GetalAsDouble
             ' For a day period, more than one day always marks the table as changed.
             If loonDagen > 1.0 And lblTijdvak.Text = "Dag" Then
                 TabelChange = True

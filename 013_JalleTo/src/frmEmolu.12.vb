@@ -23,7 +23,7 @@ Partial Public Class frmEmolu
             UrenStab = 0
             ' OK leaves without recalculating so the user can retype; Cancel goes on with the
             ' value as entered.
-            If Val(Emp(90)) < 5 And Val((CType(Guren, TextBox)).Text) > 1000 Then
+            If Val(Emp(90)) < 5 And Guren.GetalAsDouble > 1000 Then
                 MessBody = "Deze hoeveelheid uren lijkt niet correct. Svp opnieuw invoeren."
                 MessKop = "Uren gewijzigd"
                 Antw = MessageBox.Show(MessBody, MessKop,
@@ -37,25 +37,25 @@ Partial Public Class frmEmolu
             ' recalculating.
             If StatusVan = "VanDoeLkToevoeg" Then
                 StatusVan = ""
-                AantalUrenGotFocus = Val((CType(Guren, TextBox)).Text)
-                UrenGotFocus = Val((CType(Guren, TextBox)).Text)
-                OudeUren = Val(CType(Guren, TextBox).Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
                 Exit Sub
             End If
 
             If StatusVan = "VanZdWijzig" Then
                 StatusVan = ""
-                AantalUrenGotFocus = Val(CType(Guren, TextBox).Text)
-                UrenGotFocus = Val(CType(Guren, TextBox).Text)
-                OudeUren = Val(CType(Guren, TextBox).Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
                 Exit Sub
             End If
 
             If StatusVan = "VanFrmEmoluFormClosed" Then
                 StatusVan = ""
-                AantalUrenGotFocus = Val(CType(Guren, TextBox).Text)
-                UrenGotFocus = Val(CType(Guren, TextBox).Text)
-                OudeUren = Val(CType(Guren, TextBox).Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
                 Exit Sub
             End If
             Fase = 0
@@ -64,9 +64,9 @@ Partial Public Class frmEmolu
             ' Same one-shot handling when period 1 was paid double.
             If PeriodeDubbel Then  'als periode 1 dubbel is uitbetaald
                 PeriodeDubbel = False
-                AantalUrenGotFocus = Val(CType(Guren, TextBox).Text)
-                UrenGotFocus = Val(CType(Guren, TextBox).Text)
-                OudeUren = Val(CType(Guren, TextBox).Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
                 Exit Sub
             End If
             ' Rows 1 to 30 are used, so this holds at most 30 entries.
@@ -79,7 +79,7 @@ Partial Public Class frmEmolu
             Fase = 11
             ' Hours cleared to zero via a key press while codes exist: drop every code with J at
             ' position 12 or 14, and keep the others in their order.
-            If Val(CType(Guren, TextBox).Text) = 0 And Oude = "VanGurenKeyPress" And WlkLaatste > 0 Then
+            If Guren.GetalAsDouble = 0 And Oude = "VanGurenKeyPress" And WlkLaatste > 0 Then
                 'Wlk2(looncode,aantal,bedrag,verhouding)
                 'Wlk(looncode,aantal,bedrag,verhouding)
                 Fase = 13
@@ -115,9 +115,9 @@ Partial Public Class frmEmolu
                 WlkLaatste = Ndx
                 FlexGridVul()
 
-                AantalUrenGotFocus = Val(CType(Guren, TextBox).Text)
-                UrenGotFocus = Val(CType(Guren, TextBox).Text)
-                OudeUren = Val(CType(Guren, TextBox).Text)
+                AantalUrenGotFocus = Guren.GetalAsDouble
+                UrenGotFocus = Guren.GetalAsDouble
+                OudeUren = Guren.GetalAsDouble
                 Exit Sub
             End If
             Fase = 32
@@ -135,7 +135,7 @@ Partial Public Class frmEmolu
                    Mid(LK(4, ConvertToInt32(Wlk(1, X)) - 100), 14, 1) = "J" Then
                     Fase = 45
                     If Val(Wlk(3, X)) = 0 Then
-                        If Val(CType(Guren, TextBox).Text) = 0 Then
+                        If Guren.GetalAsDouble = 0 Then
                             ' Grid rows count from 0 and Wlk entries from 1, so this removes the
                             ' entry under the selected grid row by shifting every later entry down
                             ' one place. It needs a current row in FG2.
@@ -152,29 +152,29 @@ Partial Public Class frmEmolu
                             Next Pos
                             WlkLaatste = WlkLaatste - 1
                         Else
-                            Wlk(3, X) = CType(Guren, TextBox).Text
+                            Wlk(3, X) = Guren.GetalAsFormatted
                             Wlk(4, X) = Wlk(2, X)
-                            Wlk(2, X) = Vermenigvuldig(CType(Guren, TextBox).Text, Wlk(2, X), 2)
+                            Wlk(2, X) = Vermenigvuldig(Guren.GetalAsFormatted, Wlk(2, X), 2)
                         End If
                     Else
                         ' Hour-based code with existing hours: column 2 divided by column 3 gives
                         ' a rate, rounded to 2 decimals before it is applied. Example: 1000 / 38 =
                         ' 26.3157 becomes 26.32, and 40 new hours give 1052.80.
                         Verhouding = AfrondXDec(Val(Wlk(2, X)) / Val(Wlk(3, X)), 2)
-                        Wlk(3, X) = CType(Guren, TextBox).Text
-                        Wlk(2, X) = DoubleToDecs(Val(CType(Guren, TextBox).Text) * Verhouding, 2)
+                        Wlk(3, X) = Guren.GetalAsFormatted
+                        Wlk(2, X) = DoubleToDecs(Guren.GetalAsDouble * Verhouding, 2)
                     End If
                 End If
 
             Next X
             Fase = 4922
             ' Compared with the hours at the previous recalculation, not with the value at focus.
-            If OudeUren <> Val(CType(Guren, TextBox).Text) Then
+            If OudeUren <> Guren.GetalAsDouble Then
                 UrenChanged = True
             End If
 
             Fase = 51
-            If AantalUrenGotFocus <> Val(CType(Guren, TextBox).Text) Then
+            If AantalUrenGotFocus <> Guren.GetalAsDouble Then
                 Fase = 52
                 ' Old hours must be above zero because they are the divisor. Example: old 40, new
                 ' 32 and an amount of 500 give 400 when the user answers Yes.
@@ -200,7 +200,7 @@ Partial Public Class frmEmolu
 
 
                                 If Antw = Windows.Forms.DialogResult.Yes Then
-                                    Wlk(2, X) = DoubleToDecs(Val(CType(Guren, TextBox).Text) / OudeUren * Val(Wlk(2, X)), 2)
+                                    Wlk(2, X) = DoubleToDecs(Guren.GetalAsDouble / OudeUren * Val(Wlk(2, X)), 2)
                                 End If
                                 ' In its own Try so that a failure here does not stop the loop
                                 ' over the remaining codes.
@@ -222,9 +222,9 @@ Partial Public Class frmEmolu
 
             Fase = 99
             ' Reset all three baselines so the next focus loss compares against these hours.
-            AantalUrenGotFocus = Val((CType(Guren, TextBox)).Text)
-            UrenGotFocus = Val(CType(Guren, TextBox).Text)
-            OudeUren = Val(CType(Guren, TextBox).Text)
+            AantalUrenGotFocus = Guren.GetalAsDouble
+            UrenGotFocus = Guren.GetalAsDouble
+            OudeUren = Guren.GetalAsDouble
         Catch ex As Exception
             ErModule = "JalleToN - FrmEmolu - Guren_Lostfocus"
             ErPres()

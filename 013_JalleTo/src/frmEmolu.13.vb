@@ -116,12 +116,12 @@ Partial Public Class frmEmolu
 							ElseIf Mid(WG(43) & "    ", 4, 1) = "2" Then
 								ZDVooreerste = ZDVooreerste * 12 / 260 * 5
 							Else
-								ZDVooreerste = ZDVooreerste / Val(GLD.Text) * Val(Emp(92))
+								ZDVooreerste = ZDVooreerste / GLD.GetalAsDouble * Val(Emp(92))
 							End If
 						ElseIf Val(Emp(90)) = 2 Then
 							' Annum
 							Fase = 415
-							ZDVooreerste = ZDVooreerste / Val(GLD.Text) * Val(Emp(92))
+							ZDVooreerste = ZDVooreerste / GLD.GetalAsDouble * Val(Emp(92))
 						ElseIf Val(Emp(90)) = 3 Then
 							' Week
 							Fase = 417
@@ -135,7 +135,7 @@ Partial Public Class frmEmolu
 							ElseIf Mid(WG(43) & "    ", 4, 1) = "2" Then
 								ZDVooreerste = ZDVooreerste * 4 / 260 * 5
 							Else
-								ZDVooreerste = ZDVooreerste / Val(GLD.Text) * Val(Emp(92))
+								ZDVooreerste = ZDVooreerste / GLD.GetalAsDouble * Val(Emp(92))
 							End If
 
 						ElseIf Val(Emp(90)) = 4 Then

@@ -37,9 +37,9 @@ Partial Public Class frmEmolu
                 If Mid$(LK(4, ConvertToInt32(Wlk(1, i)) - 100), 30, 1) = "D" Then
                     ' Amount is days times the line rate in Wlk(4), e.g. 21 days × 105.50 =
                     ' 2215.50.
-                    TeBetalen = Val(GLD.Text) * Val(Wlk(4, i))
+                    TeBetalen = GLD.GetalAsDouble * Val(Wlk(4, i))
                     TeBetalen = AfrondXDec(TeBetalen, 2)
-                    Wlk(3, i) = GLD.Text
+                    Wlk(3, i) = GLD.GetalAsFormatted
                     Wlk(2, i) = DoubleToDecs(TeBetalen, 2)
                 ElseIf Mid$(LK(4, ConvertToInt32(Wlk(1, i)) - 100), 30, 1) = "Z" Then
                     ' When the sick line has no rate in Wlk(4), its current amount in Wlk(2) is
@@ -49,9 +49,9 @@ Partial Public Class frmEmolu
                         ZiekteLoon = Val(Wlk(2, i))
                     End If
                     ' Days on the sick line are GLD minus GZD, e.g. (21 − 3) × 100 = 1800.00.
-                    TeBetalen = (Val(GLD.Text) - Val(GZD.Text)) * ZiekteLoon
+                    TeBetalen = (GLD.GetalAsDouble - GZD.GetalAsDouble) * ZiekteLoon
                     TeBetalen = AfrondXDec(TeBetalen, 2)
-                    Wlk(3, i) = DoubleToDecs(Val(GLD.Text) - Val(GZD.Text), 2)
+                    Wlk(3, i) = DoubleToDecs(GLD.GetalAsDouble - GZD.GetalAsDouble, 2)
                     Wlk(2, i) = DoubleToDecs(TeBetalen, 2)
 
                 End If
@@ -61,7 +61,7 @@ Partial Public Class frmEmolu
             Fase = 131
 
             ' With no sick days the stored percentage is reset to zero and no split is offered.
-            ZD = Val(GZD.Text)
+            ZD = GZD.GetalAsDouble
             If ZD = 0 Then
                 PfzwZiekProc = 0
                 Exit Sub
@@ -70,7 +70,7 @@ Partial Public Class frmEmolu
             ' The first three characters of WG(41) hold the sickness-benefit pay code; padding
             ' keeps Left from returning fewer than three characters. The split is offered only for
             ' a nonzero code, nonzero days, and a code not already in the list.
-            If Val(Strings.Left(WG(41) & "   ", 3)) <> 0 And Val(GLD.Text) <> 0 Then
+            If Val(Strings.Left(WG(41) & "   ", 3)) <> 0 And GLD.GetalAsDouble <> 0 Then
                 Found = False
                 For z = 1 To WlkLaatste
                     If Val(Wlk(1, z)) = Val(Strings.Left(WG(41) & "   ", 3)) Then

@@ -50,7 +50,7 @@ Partial Public Class frmEmolu
 
                 If VanForm = "Historie" Then
                     Fase = 604
-                    Application.OpenForms.Item("frmHistorie").Visible = True
+                    Application.OpenForms.Item("FrmHistorie").Visible = True
 
                 Else
                     Fase = 605

@@ -266,6 +266,7 @@ Partial Public Class frmEmolu
                     Wlk(Teb, Tel) = ""
                 Next
             Next
+            WlkLaatste = 0
             Fase = 310
             NulstellenCum()
             Fase = 400

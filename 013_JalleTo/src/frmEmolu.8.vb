@@ -157,7 +157,7 @@ Partial Public Class frmEmolu
 
             ' Char 15 of LK(4) set to J needs a bruto hourly wage. That wage must come from the
             ' deviating field or from a row whose code has J at char 11 or 12.
-            If Val(GAfwBUL.Text) = 0 AndAlso
+            If GAfwBUL.GetalAsDouble = 0 AndAlso
                 Mid(LK(4, lstLK.SelectedIndex), 15, 1) = "J" Then
                 'Afwijkend bruto uurloon
                 Fout = 1
@@ -180,7 +180,7 @@ Partial Public Class frmEmolu
 
             ' This is the netto counterpart, using char 16, with chars 13 and 14 on the existing
             ' rows.
-            If Val(GafwNUL.Text) = 0 AndAlso
+            If GafwNUL.GetalAsDouble = 0 AndAlso
                 Mid(LK(4, lstLK.SelectedIndex), 16, 1) = "J" Then
                 'Afwijkend netto uurloon
                 Fout = 1
@@ -219,12 +219,12 @@ Partial Public Class frmEmolu
                     BepaalEmpUurLoon(False)
                     ' A filled-in deviating bruto or netto wage overrides the computed rate only
                     ' for codes flagged at char 15 or 16.
-                    If Val(GAfwBUL.Text) > 0 And
+                    If GAfwBUL.GetalAsDouble > 0 And
                            Mid(LK(4, lstLK.SelectedIndex), 15, 1) = "J" Then
-                        EmpUurL = Val(GAfwBUL.Text)
-                    ElseIf Val(GafwNUL.Text) > 0 And
+                        EmpUurL = GAfwBUL.GetalAsDouble
+                    ElseIf GafwNUL.GetalAsDouble > 0 And
                         Mid(LK(4, lstLK.SelectedIndex), 16, 1) = "J" Then
-                        EmpUurL = Val(GafwNUL.Text)
+                        EmpUurL = GafwNUL.GetalAsDouble
                     End If
 
                     'zonder dit deel; ENKEL OVERUREN; laagset uurloon nemen i p p a dagenloon
@@ -294,7 +294,7 @@ Partial Public Class frmEmolu
             End If
             ' The LK(8) default is used only while GLK is zero. For codes with LK(3) > 0 it
             ' overwrites the rate just placed in GU2.
-            If Val(GLK.Text) = 0 AndAlso
+            If GLK.GetalAsDouble = 0 AndAlso
                 Val(LK(8, lstLK.SelectedIndex)) <> 0 Then
                 If Val(LK(3, lstLK.SelectedIndex)) > 0 Then
                     GU2.Text = LK(8, lstLK.SelectedIndex)
@@ -450,9 +450,9 @@ Partial Public Class frmEmolu
 
             ' The hours are captured three times on entry so they can be compared once the field
             ' loses focus.
-            AantalUrenGotFocus = Val(Guren.Text)   'zie detail bij guren_ lostfocus
-            UrenGotFocus = Val(Guren.Text)
-            OudeUren = Val(Guren.Text)
+            AantalUrenGotFocus = Guren.GetalAsDouble   'zie detail bij guren_ lostfocus
+            UrenGotFocus = Guren.GetalAsDouble
+            OudeUren = Guren.GetalAsDouble
         Catch ex As Exception
             ErModule = "JalleToN - FrmEmolu - Guren_GotFocus"
             ErPres()

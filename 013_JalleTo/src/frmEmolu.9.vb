@@ -35,7 +35,7 @@ Partial Public Class frmEmolu
             CodIncLL = lstIncLL.SelectedIndex
             ' Val reads only a leading number, so empty or non-numeric hour text gives 0 here and
             ' in the checks below.
-            UrenVanGuren = Val(Guren.Text)
+            UrenVanGuren = Guren.GetalAsDouble
             Fase = 1
             NetNul = False
             AfwijkendBrutoUurloon = GAfwBUL.GetalAsDouble  'Jaarloonberekening
@@ -51,9 +51,9 @@ Partial Public Class frmEmolu
             Fout = 3
             Fase = 5
             If WlkLaatste = 0 Then Fout = 0
-            If Val(Guren.Text) = 0 Then Fout = 0
+            If Guren.GetalAsDouble = 0 Then Fout = 0
             'eerst controleren of dit niet om een verloonsurensalaris gaat
-            If Val(Guren.Text) > 0 Then
+            If Guren.GetalAsDouble > 0 Then
                 For WlkVanaf = 1 To WlkLaatste
                     ' The LK row is the wage code minus 100, so code 119 reads row 19. A code
                     ' below 100 gives a negative index and ends in the Catch.
@@ -245,7 +245,7 @@ Partial Public Class frmEmolu
             Fase = 33
 
             ' Empty day fields count as 0 days.
-            If Val(GLD.Text) + Val(GZD.Text) = 0 Then
+            If GLD.GetalAsDouble + GZD.GetalAsDouble = 0 Then
                 MessKop = "Let op!"
                 MessBody = "U gaat berekenen met NUL loondagen."
                 Antw = MessageBox.Show(MessBody, MessKop, MessageBoxButtons.OKCancel, MessageBoxIcon.Information)

@@ -103,6 +103,7 @@ Public Class FrmNweWg
         File.Copy(Pad & "masgrt.fix", map & "grt.dat", True)
         If File.Exists(Pad & "masgrt2.fix") Then File.Copy(Pad & "masgrt2.fix", map & "grt2.dat", True)
         File.Copy(Pad & "GRONDSLAGEN.FIX", map & "GRSL.DAT", True)
+        File.WriteAllText(map & "emdex.dat", "")   ' no employees yet: EmplMut, jalleTo and the Layout button read this index
         Fase = 520
         Array.Clear(Afd, 0, Afd.Length)
         Array.Clear(BHP, 0, BHP.Length)

@@ -71,8 +71,8 @@ Partial Public Class frmWgMut
             Else
                 ' WG(38) holds the full path of the last chosen file. The dialog reopens in its
                 ' folder with that file preselected.
-                ofd_Import.InitialDirectory = imp.Substring(0, imp.LastIndexOf("\"))
-                ofd_Import.FileName = imp.Substring(imp.LastIndexOf("\") + 1)
+                ofd_Import.InitialDirectory = imp.Substring(0, imp.LastIndexOfAny("\/".ToCharArray))
+                ofd_Import.FileName = imp.Substring(imp.LastIndexOfAny("\/".ToCharArray) + 1)
             End If
             If Not (ofd_Import.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then Exit Sub
 

@@ -156,7 +156,7 @@ Partial Public Class frmWgMut
     Private SluitCancel As Boolean
     Private NweImp As String
     Private CloseKomtVan As String
-    Private ZendEmail As String
+    Private ZendEmail As String = ""
     ''' <summary>
     ''' Holds Nothing until an instance is assigned, so any member access before that raises a
     ''' NullReferenceException.
