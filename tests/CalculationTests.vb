@@ -20,13 +20,14 @@ Public Class CalculationTests
     End Sub
 
     ''' <summary>frmEmolu and its Bereken, as FrmBulk drives them; the slip lines by code.</summary>
-    Private Function Bereken(nummer As String) As Dictionary(Of String, Double)
+    Private Function Bereken(nummer As String, Optional voor As Action = Nothing) As Dictionary(Of String, Double)
         EmpNr = nummer
         LeesReserveringen(WgNr) : LeesLoonKode(WgNr) : BoekingLeeg()
         Array.Clear(Wlk, 0, 155)
         VanForm = "Kies"
         Dim f As New frmEmolu
         f.Show()
+        voor?.Invoke()
         f.CmdBereken.PerformClick()
         Application.DoEvents()
         Assert.NotNull(Application.OpenForms("frmSlipZien"))
@@ -198,13 +199,13 @@ Public Class CalculationTests
         Environment.SetEnvironmentVariable("ESS_URL", Nothing)
     End Sub
 
-    ''' <summary>The cost price (SL(4,1), which PROFORMA's specification shows) counts the wage codes flagged for it.</summary>
+    ''' <summary>The cost price (SL(4,1), which PROFORMA's specification shows) counts the wage codes flagged for it and the employer's reservation (3500 + 8 % = 3780).</summary>
     <Fact>
     Public Sub ProformaCostPriceCountsTheSalary()
         Begin()
         Bereken("0001")
         Sluit()
-        Assert.Equal("3500", SL(4, 1))
+        Assert.Equal("3780", SL(4, 1))
     End Sub
 
     ''' <summary>Hours shown with a decimal comma ("104,40") reach the calculation whole.</summary>
@@ -257,5 +258,26 @@ Public Class CalculationTests
         Assert.Equal({"frmBoodschap"}, meldingen)
         Assert.True(h.Visible)
         h.Dispose() : VanForm = ""
+    End Sub
+
+    ''' <summary>Reservation 1 (Vakantiegeld, 8 % of the gross wage) builds up on 951; FrmReservering pays the balance out on 120.</summary>
+    <Fact>
+    Public Sub ReservationBuildsUpAndIsPaidOut()
+        Begin()
+        Dim s = Bereken("0001")
+        Boekschijf() : Sluit()
+        Assert.Equal(280.0, s("951"))
+        Periode = "02" : WG(27) = "2" : PerDatum = "29/02/2020" : WG(28) = PerDatum
+        Dim saldo As Object = Nothing
+        s = Bereken("0001", Sub()
+                                Dim r As New FrmReservering
+                                r.Show()
+                                saldo = r.FG4.Rows(0).Cells(3).Value
+                                r.DeHeleReserveringUitkereninclusiefDeOpbouwVanDezePeriodeToolStripMenuItem.PerformClick()
+                                r.cmdOK.PerformClick()
+                            End Sub)
+        Sluit()
+        Assert.Equal(280.0, Val(saldo.ToString.Replace(",", ".")))
+        Assert.Equal(560.0, s("120"))
     End Sub
 End Class

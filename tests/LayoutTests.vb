@@ -63,4 +63,39 @@ Public Class LayoutTests
         Assert.Equal("001", instellingen.werkGeverLaatstGeopend)
         Assert.DoesNotContain("LAYOUT", File.ReadAllText(Path.Combine(pad, "openmodu.fix")).ToUpper)
     End Sub
+
+    ''' <summary>
+    ''' A layout changed in the editor gives the printed slip: employer 001 on layout 103 (WG(17)),
+    ''' the Basisgegevens block moved and its title font changed, then a slip previewed as SlipTests does.
+    ''' </summary>
+    <Fact>
+    Public Sub ChangedLayoutIsUsedByThePrintedSlip()
+        Dim pad = NieuwPad()
+        StartAltijd()
+        Dim wg = Path.Combine(pad, "001", "001WG.dat")
+        Dim r = File.ReadAllLines(wg) : r(16) = "103" : File.WriteAllLines(wg, r)
+        instellingen.layOutCode = "103"
+        Dim editor As New frm_LayoutOptions
+        editor.Show() : Application.DoEvents()
+        Veld(Of TextBox)(editor, "lgs_BasisPosLeft").Text = "33"
+        Veld(Of TextBox)(editor, "txt_KopRegelFontName").Text = "Courier New"
+        Veld(Of Button)(editor, "cmd_Aanpassen").PerformClick()
+        editor.Close()
+
+        Dim slips = GetType(SlipTests), printen = slips.GetMethod("Printen", Alles)
+        slips.GetMethod("Boek", Alles).Invoke(Nothing, {"0001", "2", "29-02-2020 10:00:00", "3100.00", "580.00", "2520.00"})
+        WgNr = "001" : EmpNr = "0001"
+        printen.Invoke(Nothing, {"PrintenSlipsStart", New Object() {}})
+        printen.Invoke(Nothing, {"printVerschillendeWerkNemers", New Object() {False}})
+        printen.Invoke(Nothing, {"GetAlgemeneGegevens", New Object() {}})
+        Dim keuze As New frm_01Keuze
+        keuze.Show() : Application.DoEvents()
+        Veld(Of ListView)(keuze, "lvw_Slips").Items(0).Selected = True
+        Veld(Of Button)(keuze, "cmd_SalarisSpecificatie").PerformClick()
+        Dim voorbeeld = Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single
+        Dim titel = Veld(Of C1.Win.C1Preview.C1PrintPreviewControl)(voorbeeld, "cpp_PrintPreview").Document.Body.Children _
+            .OfType(Of C1.C1Preview.RenderTable).Single(Function(t) t.Cells(0, 0).Text = "Basisgegevens")
+        Assert.Equal("33mm", titel.X.ToString)
+        Assert.Equal("Courier New", titel.Style.FontName)
+    End Sub
 End Class

@@ -213,8 +213,8 @@ Public Class LedgerTests
         Dim preview = Loonstaat(True, zetModus:=Sub()
                                                     alleenReserveringen = True : blokReserveringen = True : blokLoonStaatWettelijk = False
                                                 End Sub)
-        Assert.Equal("736,00", Cel(Tabellen(preview, "0")(0), "Totaal", 1))
-        Assert.Equal("1.064,00", Cel(Tabellen(preview, "0").Last, "Totaal", 1))
+        Assert.Equal("736,00", Cel(Tabellen(preview, "Vakantiegeld")(0), "Totaal", 1))
+        Assert.Equal("1.064,00", Cel(Tabellen(preview, "Vakantiegeld").Last, "Totaal", 1))
     End Sub
 
     <Fact>

@@ -38,9 +38,9 @@ Public Class FrmReservering
                     ' Types 16, 17 and 18 are kept in hours, so the grid shows CumSn instead of
                     ' ResC. The entry label checks the same three types.
                     If Val(ResStam(tR, 9)) = 16 Or Val(ResStam(tR, 9)) = 17 Or Val(ResStam(tR, 9)) = 18 Then
-                        FG4.Rows.Add(IntegerToString(tR), ResStam(tR, 2), "E", DoubleToDecs(CumSn(tR), 2), ResStam(tR, 15), ResPay(tR), "")
+                        FG4.Rows.Add(IntegerToString(tR), ResStam(tR, 2), "E", DoubleToDecs(CumSn(tR), 2), ResStam(tR, 15), ResPay(tR))
                     Else
-                        FG4.Rows.Add(IntegerToString(tR), ResStam(tR, 2), "E", DoubleToDecs(ResC(tR), 2), ResStam(tR, 15), ResPay(tR), "")
+                        FG4.Rows.Add(IntegerToString(tR), ResStam(tR, 2), "E", DoubleToDecs(ResC(tR), 2), ResStam(tR, 15), ResPay(tR))
                     End If
                 End If
             Next tR
