@@ -11,9 +11,10 @@ Public Class MainProgramTests
     Private ReadOnly meldingen As New List(Of String)
     Private antwoord As String = ""
     Private wachtwoord As String = ""
+    Private getoond As String = ""
     Private WithEvents beantwoord As New Timer With {.Interval = 50, .Enabled = True}
 
-    ''' <summary>Message boxes are kept and answered Yes; the InputBox gets antwoord, frm_Gebruiker wachtwoord,
+    ''' <summary>Message boxes are kept and answered Yes; the InputBox gets antwoord, frm_Gebruiker wachtwoord when empty (getoond keeps what it showed),
     ''' Mono's print dialog OK (its default printer).</summary>
     Private Sub beantwoord_Tick(sender As Object, e As EventArgs) Handles beantwoord.Tick
         For Each f In Application.OpenForms.Cast(Of Form).ToList
@@ -25,10 +26,9 @@ Public Class MainProgramTests
                     Veld(Of TextBox)(f, "txtAntwoord").Text = antwoord
                     f.DialogResult = DialogResult.OK
                 Case "frm_Gebruiker"
-                    If Veld(Of TextBox)(f, "txt_Wachtwoord").Text = "" Then
-                        Veld(Of TextBox)(f, "txt_Wachtwoord").Text = wachtwoord
-                        Veld(Of Button)(f, "cmd_Ok").PerformClick()
-                    End If
+                    getoond = Veld(Of TextBox)(f, "txt_Wachtwoord").Text
+                    If getoond = "" Then Veld(Of TextBox)(f, "txt_Wachtwoord").Text = wachtwoord
+                    Veld(Of Button)(f, "cmd_Ok").PerformClick()
                 Case "DialogForm"
                     Veld(Of Button)(Veld(Of PrintDialog)(f, "owner"), "accept_button").PerformClick()
             End Select
@@ -109,6 +109,25 @@ Public Class MainProgramTests
         Veld(Of Button)(lijst, "cmd_Verwijderen").PerformClick()
         Assert.False(File.Exists(Path.Combine(pad, "userABC.kop")))
         Assert.DoesNotContain("""ABC""", File.ReadAllLines(Path.Combine(pad, "userlist.kop")))
+    End Sub
+
+    <Fact>
+    Public Sub SupervisorSeesAndKeepsAnotherUsersPassword()
+        NieuwPad()
+        StartAltijd()
+        gebruiker.ReadFile(instellingen, "SUP")
+        instellingen.multiUser = "199959"
+        Startmodule.GetMethod("LeesUserList").Invoke(Nothing, Nothing)
+        Dim lijst = Start(Of frm_LijstGebruikers)()
+        antwoord = "ABC" : wachtwoord = "pw1"
+        Veld(Of Button)(lijst, "cmd_Toevoegen").PerformClick()
+        wachtwoord = "nieuw"
+        Veld(Of ListBox)(lijst, "lst_Users").SelectedItem = "ABC"
+        Veld(Of Button)(lijst, "cmd_Bewerken").PerformClick()
+        Assert.Equal("pw1", getoond)
+        Dim gelezen As New objUser
+        gelezen.ReadFile(instellingen, "ABC")
+        Assert.Equal("pw1", New frm_Gebruiker().GetWachtWoord(gelezen.wachtWoord))
     End Sub
 
     <Fact>

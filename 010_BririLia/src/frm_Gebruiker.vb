@@ -293,7 +293,7 @@ Public Class frm_Gebruiker
       key(9) = 9
       key(10) = 10
 
-      If gebruiker.wachtWoord.Length = 0 Then
+      If wachtwoordGecodeerd.Length = 0 Then
         Return ""
       End If
       lengte = ConvertToInt32(wachtwoordGecodeerd.Substring(0, 1))
