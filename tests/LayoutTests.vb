@@ -40,6 +40,21 @@ Public Class LayoutTests
         editor.Close()
     End Sub
 
+    ''' <summary>Line 6000 of layout.kop, the last value of layout 130 (its message in italics), survives a save.</summary>
+    <Fact>
+    Public Sub LastValueOfLayout130IsKeptThroughASave()
+        Dim pad = NieuwPad()
+        StartAltijd()
+        Dim kop = Path.Combine(pad, "layout.kop")
+        Dim r = File.ReadAllLines(kop) : r(5999) = """1""" : File.WriteAllLines(kop, r)
+        instellingen.layOutCode = "130"
+        Dim editor As New frm_LayoutOptions
+        editor.Show() : Application.DoEvents()
+        Veld(Of Button)(editor, "cmd_Aanpassen").PerformClick()
+        editor.Close()
+        Assert.Equal("""1""", File.ReadAllLines(kop)(5999))
+    End Sub
+
     <Fact>
     Public Sub CommandLineOpensTheEditorOnItsLayout()
         Dim pad = NieuwPad()

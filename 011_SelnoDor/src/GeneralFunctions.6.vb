@@ -14,10 +14,10 @@ Partial Public Class GeneralFunctions
             Fase = 203
             ErBnaam = Pad & "layout.kop"
             Using lees As StreamReader = New StreamReader(ErBnaam)
-                ' LO must be sized to at least 5999, and index 0 is left alone. A file with fewer
-                ' than 5999 lines makes ReadLine return Nothing, so Replace throws and the catch
+                ' LO must be sized to at least 6000, and index 0 is left alone. A file with fewer
+                ' than 6000 lines makes ReadLine return Nothing, so Replace throws and the catch
                 ' reports it through ErPres. Double quotes are stripped from every line.
-                For i As Integer = 1 To 5999
+                For i As Integer = 1 To 6000
                     LO(i) = lees.ReadLine().Replace("""", "")
                 Next
 
