@@ -144,6 +144,37 @@ Public Class SlipTests
         Assert.Empty(meldingen)
     End Sub
 
+    ''' <summary>
+    ''' The preview's Print button on the default printer: the PDF printer of the README (cups-pdf) writes
+    ''' the slip to its Out folder (cups-pdf.conf; ${HOME} is the job owner's home in /etc/passwd, not $HOME).
+    ''' </summary>
+    <Fact>
+    Public Sub PrintButtonPrintsTheSlip()
+        Assert.True(Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "No printer installed: add the PDF printer as the README says (cups, cups-pdf, lpadmin)")
+        Dim uit = File.ReadLines("/etc/cups/cups-pdf.conf").LastOrDefault(Function(r) r.StartsWith("Out "))
+        Dim thuis = File.ReadLines("/etc/passwd").Select(Function(r) r.Split(":"c)).First(Function(v) v(0) = Environment.UserName)(5)
+        Dim map = If(uit?.Substring(4).Trim, "${HOME}/PDF").Replace("${HOME}", thuis).Replace("${USER}", Environment.UserName)
+        Dim eerder = If(Directory.Exists(map), Directory.GetFiles(map), {})
+        Werkgever()
+        Printen("GetAlgemeneGegevens")
+        Dim keuze = Start(Of frm_01Keuze)()
+        Veld(Of ListView)(keuze, "lvw_Slips").Items(1).Selected = True
+        Veld(Of Button)(keuze, "cmd_SalarisSpecificatie").PerformClick()
+        Veld(Of Button)(Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single, "cmd_Print").PerformClick()
+        Assert.Empty(meldingen)
+        Dim tekst = ""
+        For i = 1 To 120
+            For Each pdf In If(Directory.Exists(map), Directory.GetFiles(map, "*.pdf").Except(eerder), {})
+                Using p = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    tekst = p.StandardOutput.ReadToEnd
+                End Using
+            Next
+            If tekst.Contains("2.520,00") Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.True(tekst.Contains("3.100,00") AndAlso tekst.Contains("2.520,00"), "No printed slip in " & map & ": " & tekst)
+    End Sub
+
     <Fact>
     Public Sub PdfPerEmployeeIsLockedWithTheEmployeesPassword()
         Dim pad = Werkgever("geheim")
