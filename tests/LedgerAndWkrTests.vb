@@ -191,8 +191,8 @@ Public Class LedgerAndWkrTests
     End Sub
 
     <Fact>
-    Public Sub FreeSpaceIsThreePercentUpTo400000And1Point2Above()
+    Public Sub FreeSpaceIsThreePercentUpTo400000And1Point18Above()
         Start()
-        Assert.Equal({2160.0, 12000, 13200}, {WkrMod.VrijeRuimte(72000), WkrMod.VrijeRuimte(400000), WkrMod.VrijeRuimte(500000)})
+        Assert.Equal({2160.0, 12000, 13180}, {WkrMod.VrijeRuimte(72000), WkrMod.VrijeRuimte(400000), WkrMod.VrijeRuimte(500000)})
     End Sub
 End Class
