@@ -181,6 +181,29 @@ Public Class LedgerTests
         File.Delete(bestand)
     End Sub
 
+    ''' <summary>
+    ''' Periods 2-3, all employees, reservations block and CSV: Pietersen (0002) builds up no
+    ''' reservation, so he has no reservation rows; the CSV goes on with the totals row (Jansen's
+    ''' 8 % of 3000 + 3200 = 496) after the statutory rows of both employees.
+    ''' </summary>
+    <Fact>
+    Public Sub ReservationsCsvGoesOnPastAnEmployeeWithoutReservations()
+        bestand = Path.Combine(Path.GetTempPath(), "Loonstaat" & Guid.NewGuid.ToString("N") & ".csv")
+        Loonstaat(True, Sub(k)
+                            Dim sl = Path.Combine(pad, "001", "001SL0002.dat")
+                            File.WriteAllLines(sl, File.ReadAllLines(sl).Where(Function(r) Not r.StartsWith("""951""")))
+                            Veld(Of CheckBox)(k, "chk_AllePeriodes").Checked = False
+                            Veld(Of SelnoDor.LogiSalNumberBox)(k, "lgs_PeriodeVan").AddValue(2)
+                            Veld(Of SelnoDor.LogiSalNumberBox)(k, "lgs_PeriodeTM").AddValue(3)
+                            Vink(k, "chk_Reserveringen", "chk_AsciiBestand")
+                        End Sub)
+        Dim regels = File.ReadAllLines(bestand)
+        Assert.Contains(regels, Function(r) r.StartsWith("0002;2100;"))
+        Assert.Equal({"0001;496;0;0;0;0;0;0;0;0", "Totalen;496;0;0;0;0;0;0;0;0"}, regels.Skip(regels.Length - 2))
+        Assert.Empty(meldingen)
+        File.Delete(bestand)
+    End Sub
+
     <Fact>
     Public Sub Mode73ListsTheMutations()
         Dim preview = Loonstaat(True, zetModus:=Sub()

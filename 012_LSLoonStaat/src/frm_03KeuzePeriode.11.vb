@@ -163,8 +163,8 @@ Partial Public Class frm_03KeuzePeriode
 
             For Each werkNemer As objWerkNemer In loonStaatPrint.listLoonStaatWerknemer
                 ' Only the last entry of listReserveringenVrijval is used as the end balance. An
-                ' employee with an empty list gives index -1, which throws and lands in the Catch,
-                ' so later employees and the totals row are not written.
+                ' employee with an empty list is passed over, as the printed table does.
+                If werkNemer.listReserveringenVrijval.Count = 0 Then Continue For
                 reserveringenVrijval = werkNemer.listReserveringenVrijval(werkNemer.listReserveringenVrijval.Count - 1)
                 data = data _
                        & werkNemer.nummer _
