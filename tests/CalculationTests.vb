@@ -199,13 +199,53 @@ Public Class CalculationTests
         Environment.SetEnvironmentVariable("ESS_URL", Nothing)
     End Sub
 
-    ''' <summary>The cost price (SL(4,1), which PROFORMA's specification shows) counts the wage codes flagged for it and the employer's reservation (3500 + 8 % = 3780).</summary>
+    ''' <summary>
+    ''' The cost price (SL(4,1), which PROFORMA's specification shows) counts the wage codes flagged
+    ''' for it, the employer's reservation and premiums: 3500 + 8 % 280 + 277.90 + 234.50 + 234.50.
+    ''' </summary>
     <Fact>
     Public Sub ProformaCostPriceCountsTheSalary()
         Begin()
         Bereken("0001")
         Sluit()
-        Assert.Equal("3780", SL(4, 1))
+        Assert.Equal("4526.9", SL(4, 1))
+    End Sub
+
+    ''' <summary>
+    ''' Employer 001's 2020 premium blocks (11 AWf, 12 Aof, 13 Zvw), both employees taking part:
+    ''' 3500 at AWf 7.94 % (the high rate: no written contract) = 277.90, Aof and Zvw 6.70 % = 234.50.
+    ''' </summary>
+    <Fact>
+    Public Sub SlipCarriesTheEmployerPremiums()
+        Begin()
+        Dim s = Bereken("0001")
+        Sluit()
+        Assert.Equal({277.9, 234.5, 234.5}, {s("711"), s("712"), s("713")})
+    End Sub
+
+    ''' <summary>
+    ''' The bases and premiums overview (grondies) after periods 1 and 2 booked for both employees:
+    ''' the AWf, Aof and Zvw bases of the slips (2 x 3500, 2 x 1440) and the employer premiums,
+    ''' AWf 2 x (277.90 + 114.33) = 784.46, Aof and Zvw 2 x (234.50 + 96.48) = 661.96.
+    ''' </summary>
+    <Fact>
+    Public Sub BasesOverviewShowsTheBookedPremiums()
+        Begin()
+        For Each p In {"1", "2"}
+            Periode = "0" & p : WG(27) = p : PerDatum = If(p = "1", "31/01/2020", "29/02/2020") : WG(28) = PerDatum
+            For Each nr In {"0001", "0002"}
+                Bereken(nr) : Boekschijf() : Sluit()
+            Next
+        Next
+        StarterAlGedaan = False
+        Dim kies = LedgerTotalsTests.GrondslagenForm("frm_KiesWerkGever")
+        kies.Show()
+        LedgerTotalsTests.Klik(kies, "cmd_Ok")
+        LedgerTotalsTests.Klik(LedgerTotalsTests.GrondslagenForm("frm_KeuzePeriode"), "cmd_Printen")
+        Dim preview = Application.OpenForms.OfType(Of LS_GrondSlagen.frm_PrintGrondSlag).Last
+        Dim cel = Function(tabel As String, r As Integer, k As Integer) LedgerTotalsTests.Cel(preview, tabel, r, k)
+        Assert.Equal({"7.000,00", "7.000,00", "7.000,00", "2.880,00", "2.880,00", "2.880,00"}, {1, 2}.SelectMany(Function(r) {1, 2, 3}.Select(Function(k) cel("Grondslagen", r, k))))
+        Assert.Equal({"784,46", "661,96", "661,96"}, {11, 12, 13}.Select(Function(j) cel("TotalenWerkgever", j, 5)))
     End Sub
 
     ''' <summary>Hours shown with a decimal comma ("104,40") reach the calculation whole.</summary>

@@ -51,7 +51,7 @@ Public Class LedgerTotalsTests
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
     End Function
 
-    Private Shared Sub Klik(frm As Form, knop As String)
+    Friend Shared Sub Klik(frm As Form, knop As String)
         Veld(Of Button)(frm, knop).PerformClick()
         Application.DoEvents()
     End Sub
@@ -61,7 +61,7 @@ Public Class LedgerTotalsTests
     End Function
 
     ''' <summary>Text of a cell of a table in the previewed document.</summary>
-    Private Shared Function Cel(preview As Form, tabel As String, rij As Integer, kolom As Integer) As String
+    Friend Shared Function Cel(preview As Form, tabel As String, rij As Integer, kolom As Integer) As String
         Return New ReportFunctions().FindTable(Veld(Of C1PrintDocument)(preview, "report"), tabel).Cells(rij, kolom).Text
     End Function
 
@@ -194,7 +194,7 @@ Public Class LedgerTotalsTests
     ' ---------- 003 grondies (Grondslagen en premies) ----------
 
     ''' <summary>A default form instance of grondies.exe (My.Forms), which its forms show and close.</summary>
-    Private Shared Function GrondslagenForm(naam As String) As Form
+    Friend Shared Function GrondslagenForm(naam As String) As Form
         Dim forms = GetType(LS_GrondSlagen.frm_PrintGrondSlag).Assembly.GetType("LS_GrondSlagen.My.MyProject").GetProperty("Forms", Alles).GetValue(Nothing)
         Return CType(forms.GetType.GetProperty(naam, Alles).GetValue(forms), Form)
     End Function
