@@ -109,19 +109,89 @@ Public Class CalculationTests
         Assert.Equal(1440 + 500 - 111.92 - 42.7, s("netto"), 2)
     End Sub
 
+    ''' <summary>The batch books both employees; their ESS numbers go on from the counter file 001\EssVolgnr.kop, which keeps the last.</summary>
     <Fact>
     Public Sub BatchBooksBothEmployees()
         Begin()
+        Dim teller = Path.Combine(Pad, "001", "EssVolgnr.kop")
+        File.WriteAllText(teller, "41")
         VBLdoen = True
         Dim b As New FrmBulk
         b.Show()
         Application.DoEvents()
         VBLdoen = False : quitingApplication = False
         Assert.True(LeesSlipFile("001", "0001"))
-        Assert.Equal("-897.08", lsf(Regel("410"), 3))
+        Assert.Equal({"-897.08", "42"}, {lsf(Regel("410"), 3), lsf(1, 9)})
         Assert.True(LeesSlipFile("001", "0002"))
-        Assert.Equal("-111.92", lsf(Regel("410"), 3))
+        Assert.Equal({"-111.92", "43"}, {lsf(Regel("410"), 3), lsf(1, 9)})
+        Assert.Equal("43", File.ReadAllText(teller))
     End Sub
+
+    ''' <summary>
+    ''' jalleTo VBLDOEN 02 001 after period 1 was booked by hand: frmKies starts the batch in
+    ''' period 2, which books both employees there and shows nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub BatchStartBooksTheGivenPeriodUnasked()
+        Begin()
+        Bereken("0001") : Boekschijf() : Sluit()
+        Bereken("0002") : Boekschijf() : Sluit()
+        Opdrachtregel("VBLDOEN", "02", "001")
+        Dim meldingen As New List(Of String), ja = Beantwoord(DialogResult.Yes, meldingen)
+        StarterAlGedaan = True
+        Dim kies As New frmKies
+        kies.Show()
+        Application.DoEvents()
+        ja.Dispose() : kies.Dispose() : Opdrachtregel()
+        StarterAlGedaan = False : VBLdoen = False : quitingApplication = False
+        Assert.Empty(meldingen)
+        For Each nummer In {"0001", "0002"}
+            LeesSlipFile("001", nummer)
+            Dim slips = Enumerable.Range(1, lsfLaatste).Where(Function(r) lsf(r, 1) = "STARTSLIP").Select(Function(r) lsf(r, 2) & " " & lsf(r, 3))
+            Assert.Equal({"01 31/01/2020", "02 29/02/2020"}, slips)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A batch from the hidden frmKies in period 4, which the demo refuses: the refusal is shown
+    ''' and no slip is booked.
+    ''' </summary>
+    <Fact>
+    Public Sub BatchInARefusedPeriodBooksNothing()
+        Begin()
+        Opdrachtregel()
+        StarterAlGedaan = True
+        Dim kies = JalleTo.My.MyProject.Forms.frmKies
+        kies.Show() : kies.Hide()
+        Periode = "04" : WG(27) = "4" : PerDatum = "30/04/2020" : WG(28) = PerDatum
+        Dim meldingen As New List(Of String), ok = Beantwoord(DialogResult.OK, meldingen)
+        VBLdoen = True
+        Dim b As New FrmBulk
+        b.Show()
+        Application.DoEvents()
+        ok.Dispose() : kies.Dispose()
+        VBLdoen = False : quitingApplication = False : StarterAlGedaan = False
+        Assert.Equal({"LogiSal Demonstratie", "LogiSal Demonstratie"}, meldingen)
+        Assert.False(File.Exists(Path.Combine(Pad, "001", "001SL0001.dat")))
+        Assert.False(File.Exists(Path.Combine(Pad, "001", "001SL0002.dat")))
+    End Sub
+
+    ''' <summary>The command line frmKies reads (My.Application.CommandLineArgs) in place of the test runner's.</summary>
+    Private Shared Sub Opdrachtregel(ParamArray delen As String())
+        Dim regel = GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        regel.SetValue(JalleTo.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(delen))
+    End Sub
+
+    ''' <summary>A timer that answers each message box with antwoord and notes its title.</summary>
+    Private Shared Function Beantwoord(antwoord As DialogResult, koppen As List(Of String)) As Timer
+        Dim t As New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler t.Tick, Sub()
+                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
+                                   koppen.Add(f.Text) : f.DialogResult = antwoord
+                               Next
+                           End Sub
+        Return t
+    End Function
 
     <Fact>
     Public Sub TaxTableFollowsThePayDate()
@@ -180,12 +250,7 @@ Public Class CalculationTests
         api.UploadDoc(New LessClass.Helpers.IDocuments(bestand, "123456782", bedrijf, 2020, 1, lsf(1, 9), LessClass.EnumDocType.Salaris))
         api.InfoCompany(bedrijf)
         Assert.Contains("""documents"":[""" & bedrijf & "_123456782_2020_1_" & lsf(1, 9) & """]", Oude)
-        Dim ja As New Timer With {.Interval = 50, .Enabled = True}, koppen As New List(Of String)
-        AddHandler ja.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
-                                    koppen.Add(f.Text) : f.DialogResult = DialogResult.Yes
-                                Next
-                            End Sub
+        Dim koppen As New List(Of String), ja = Beantwoord(DialogResult.Yes, koppen)
         Dim h As New FrmHistorie
         h.Show()
         h.LstSL.SelectedIndex = 0

@@ -126,7 +126,9 @@ Public Class FrmBulk
             Scherm.Show()
             Application.DoEvents()
             Fase = 34
-            Scherm.CmdBereken.PerformClick()
+            ' A calculation that refuses the period (the demo's periods 4, 7 and 10) has closed
+            ' its form already: nothing is calculated or booked then.
+            If Not Scherm.IsDisposed Then Scherm.CmdBereken.PerformClick()
             Application.DoEvents()
             Fase = 36
             If Application.OpenForms("frmSlipZien") IsNot Nothing Then

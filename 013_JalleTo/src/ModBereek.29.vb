@@ -314,33 +314,27 @@ Partial Module ModBereek
 
             ' ESSVolgnr uitlezen en updaten. Wordt nu op bedrijfsniveau gevolgd.
             Fase = 356
-            If Bulken = False Then
-                ' A rebooked slip keeps its earlier number from BW(1,9) when there is one, and the
-                ' counter file is not advanced.
-                If DubbeleSlipMarker = False Then
-                    Dim FileNm As String = Pad & WgNr & "\" & "EssVolgnr.kop"
-                    Dim NewEssVolgNR As String = ""
-                    Dim filecontent As String
-                    ErBnaam = FileNm
-                    Fase = 367
-                    ' If the counter file is missing, EssNr keeps its current value in this module
-                    ' and is written as the new start value.
-                    If File.Exists(FileNm) Then
-                        filecontent = My.Computer.FileSystem.ReadAllText(FileNm)
-                        EssNr = ConvertToInt32(filecontent) + 1
-                    End If
-                    Fase = 368
-                    SL(1, 9) = EssNr.ToString
-                    Pause(0.5)
-                    Fase = 369
-                    My.Computer.FileSystem.WriteAllText(FileNm, SL(1, 9), False)
-                Else
-                    If BW(1, 9).Trim <> "" Then SL(1, 9) = BW(1, 9)
+            ' A rebooked slip keeps its earlier number from BW(1,9) when there is one, and the
+            ' counter file is not advanced.
+            If DubbeleSlipMarker = False Then
+                Dim FileNm As String = Pad & WgNr & "\" & "EssVolgnr.kop"
+                Dim NewEssVolgNR As String = ""
+                Dim filecontent As String
+                ErBnaam = FileNm
+                Fase = 367
+                ' If the counter file is missing, EssNr keeps its current value in this module
+                ' and is written as the new start value.
+                If File.Exists(FileNm) Then
+                    filecontent = My.Computer.FileSystem.ReadAllText(FileNm)
+                    EssNr = ConvertToInt32(filecontent) + 1
                 End If
-            Else
-                ' Bulken
-                EssNr = EssNr + 1
+                Fase = 368
                 SL(1, 9) = EssNr.ToString
+                Pause(0.5)
+                Fase = 369
+                My.Computer.FileSystem.WriteAllText(FileNm, SL(1, 9), False)
+            Else
+                If BW(1, 9).Trim <> "" Then SL(1, 9) = BW(1, 9)
             End If
             Fase = 291
             ModWijzig.ToevoegenCodeGrondslagen()
