@@ -144,10 +144,25 @@ Public Class frmKies
                 Periode = VBLperiode
                 LeesWgStam()
                 Fase = 28
-                ' The period is taken as when the user leaves the period field: the period date
-                ' from the date table, and WG(27) and WG(28) saved to the employer file.
-                GPeriode.Text = VBLperiode
-                GPeriode_LostFocus(GPeriode, EventArgs.Empty)
+                ' Per-period date table: only when character 6 of WG(43) is "1" and WG(21) is
+                ' longer than 130 characters. Period n reads 5 characters at 7 + (n - 1) * 10;
+                ' period 3 reads characters 27 to 31. A slot starting "00" falls back to 31/12.
+                If Mid(WG(43), 6, 1) = "1" Then
+                    If Len(WG(21)) > 130 Then
+                        Dim VBLgetal As Integer
+                        VBLgetal = ConvertToInt32(VBLperiode) - 1
+                        Oude = Mid(WG(21), 7 + (VBLgetal * 10), 5)
+                        If Strings.Left(Oude, 2) <> "00" Then
+                            PerDatum = Oude & "/" & ditJaar.ToString
+                        Else
+                            PerDatum = "31/12" & "/" & ditJaar.ToString
+                        End If
+                        WG(28) = PerDatum
+                    End If
+                End If
+                ' The chosen period is the employer's current one, as when it is typed in the period field.
+                WG(27) = VBLperiode
+                SchrijfWgStam()
                 Fase = 30
                 Dim BULK As New FrmBulk
                 BULK.Show()
