@@ -160,6 +160,9 @@ Public Class frmKies
                         WG(28) = PerDatum
                     End If
                 End If
+                ' The chosen period is the employer's current one, as when it is typed in the period field.
+                WG(27) = VBLperiode
+                SchrijfWgStam()
                 Fase = 30
                 Dim BULK As New FrmBulk
                 BULK.Show()
