@@ -146,6 +146,36 @@ Public Class EmployeeTests
         Assert.Equal("2500.00", wn.dgv_LoonCodes.Rows(0).Cells(2).Value)
     End Sub
 
+    ''' <summary>A wage code added, then selected in the grid, changed and deleted; the LK file follows each save.</summary>
+    <Fact>
+    Public Sub WageCodeIsAddedChangedAndDeleted()
+        NieuwPad() : StarterAlGedaan = False
+        Dim stap = Function(kies As Boolean, actie As Action(Of frm_WerkNemer))
+                       Kiezer("0001").cmd_Openen.PerformClick()
+                       Dim wn = Open(Of frm_WerkNemer)()
+                       wn.tbc_WerkNemer.SelectedTab = wn.tpg_LoonED
+                       If kies Then wn.dgv_LoonCodes.CurrentCell = wn.dgv_LoonCodes.Rows(0).Cells(0)
+                       Assert.Equal(kies, wn.cmd_LoonCodeWijzigen.Enabled And wn.cmd_LoonCodeVerwijderen.Enabled)
+                       actie(wn)
+                       wn.cmd_Einde.PerformClick()
+                       Return Regels("001LK0001.dat").Take(2).ToArray
+                   End Function
+        Dim bedrag = Sub(wn As frm_WerkNemer, b As Double)
+                         wn.lgs_LoonCodeBedrag.AddValue(b)
+                         wn.cmd_LoonCodeUitvoeren.PerformClick()
+                     End Sub
+        Assert.Equal({"100", "2500.00"}, stap(False, Sub(wn)
+                                                         wn.cmd_LoonCodeToevoegen.PerformClick()
+                                                         wn.lst_LoonCodes.SelectedIndex = 0
+                                                         bedrag(wn, 2500)
+                                                     End Sub))
+        Assert.Equal({"100", "2750.50"}, stap(True, Sub(wn)
+                                                        wn.cmd_LoonCodeWijzigen.PerformClick()
+                                                        bedrag(wn, 2750.5)
+                                                    End Sub))
+        Assert.Equal({"", ""}, stap(True, Sub(wn) wn.cmd_LoonCodeVerwijderen.PerformClick()))
+    End Sub
+
     <Fact>
     Public Sub CumulativesShowAndKeepTheirOwnFields()
         NieuwPad()

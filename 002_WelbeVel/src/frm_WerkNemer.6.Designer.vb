@@ -688,6 +688,7 @@ Partial Class frm_WerkNemer
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.dgv_LoonCodes.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle1
         Me.dgv_LoonCodes.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgv_LoonCodes.ContextMenuStrip = Me.cms_SubMenu
         Me.dgv_LoonCodes.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.col_LoonCodeNr, Me.col_Omschrijving, Me.col_Bedrag, Me.dummy})
         Me.dgv_LoonCodes.Location = New System.Drawing.Point(393, 43)
         Me.dgv_LoonCodes.MultiSelect = False

@@ -470,6 +470,12 @@ Partial Public Class frm_WerkNemer
         Next
     End Sub
 
+    ' A wage code selected in the grid can be changed and deleted.
+    Private Sub dgv_LoonCodes_SelectionChanged(sender As Object, e As EventArgs) Handles dgv_LoonCodes.SelectionChanged
+        cmd_LoonCodeWijzigen.Enabled = dgv_LoonCodes.CurrentRow IsNot Nothing
+        cmd_LoonCodeVerwijderen.Enabled = cmd_LoonCodeWijzigen.Enabled
+    End Sub
+
     Private Sub cmd_LoonCodeToevoegen_Click(sender As Object, e As EventArgs) Handles cmd_LoonCodeToevoegen.Click, ToevoegenToolStripMenuItem.Click
         lst_LoonCodes.Enabled = True
         lgs_LoonCodeBedrag.AddValue("0")
