@@ -9,8 +9,8 @@ Imports JalleTo
 Public Class CalculationTests
     Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18769))
 
-    Private Sub Begin()
-        NieuwPad()
+    Private Sub Begin(Optional nieuw As Boolean = True)
+        If nieuw Then NieuwPad()
         StartAltijd()
         StartDezeModule()
         WgNr = "001"
@@ -279,5 +279,42 @@ Public Class CalculationTests
         Sluit()
         Assert.Equal(280.0, Val(saldo.ToString.Replace(",", ".")))
         Assert.Equal(560.0, s("120"))
+    End Sub
+
+    ''' <summary>
+    ''' A deduction slot set in WgMut as 2,94 (employer) / 1,5 (employee) reaches the calculation and
+    ''' is shown again as typed: on the gross wage 3500, 1.5 % = 52.50 withheld (201), 2.94 % = 102.90
+    ''' employer part (701).
+    ''' </summary>
+    <Fact>
+    Public Sub DeductionPercentageSetInWgMutIsCalculated()
+        NieuwPad() : StartAltijd() : Wgmut.ModWg.StartDezeModule()
+        WgNr = "001" : LeesWgStam()
+        Wgmut.ModWg.InhNr = 0
+        Dim ja As New Timer With {.Interval = 50, .Enabled = True}, koppen As New List(Of String)
+        AddHandler ja.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
+                                    koppen.Add(f.Text) : f.DialogResult = DialogResult.OK
+                                Next
+                            End Sub
+        Dim inh As New Wgmut.frmAdvanced
+        inh.Show()
+        inh.txtInhNaam.Text = "Pensioen" : inh.ChkAktief.Checked = True
+        inh.lstGrondslag.SelectedIndex = 1
+        inh.GPrWg1.Text = "2,94" : inh.GPrEmp1.Text = "1,5"
+        inh.Close()
+        SchrijfWgStam()
+        inh = New Wgmut.frmAdvanced
+        inh.Show()
+        Assert.Equal({"2,94", "1,5"}, {inh.GPrWg1.Text, inh.GPrEmp1.Text})
+        inh.Close()
+        Dim em = Path.Combine(Pad, "001", "001EM0001.dat"), r = File.ReadAllLines(em)
+        r(93) = "1".PadRight(30, "0"c) : r(94) = r(93) : File.WriteAllLines(em, r)
+        Begin(False)
+        Dim s = Bereken("0001")
+        Sluit()
+        ja.Dispose()
+        Assert.Empty(koppen)
+        Assert.Equal({-52.5, 102.9}, {s("201"), s("701")})
     End Sub
 End Class

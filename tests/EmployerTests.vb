@@ -74,7 +74,7 @@ Public Class EmployerTests
                        f.LstWnsSrt.SelectedIndex = 0
                        f.Close()
                    End Sub)
-        Assert.Equal({"J", "WNSWE*", "2,64"}, {WG(351), WG(352), WG(355)})
+        Assert.Equal({"J", "WNSWE*", "2.6400"}, {WG(351), WG(352), WG(355)})
     End Sub
 
     <Fact>

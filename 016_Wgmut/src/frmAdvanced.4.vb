@@ -50,8 +50,8 @@ Partial Public Class frmAdvanced
             ' The first tier reuses amount slots 55 and 56 as percentages. Codes starting with "P"
             ' match none of the LstBP tests above, so LstBP stays at index 0 for them.
             If Strings.Left(WG(57 + InhNr * 30), 1) = "P" Then  'Alleen bij premiepercentage
-                GPrWg1.Text = WG(55 + InhNr * 30)
-                GPrEmp1.Text = WG(56 + InhNr * 30)
+                GPrWg1.Text = SelnoDor.GeneralFunctions.FormatNumber(WG(55 + InhNr * 30), 4, False, True, True)
+                GPrEmp1.Text = SelnoDor.GeneralFunctions.FormatNumber(WG(56 + InhNr * 30), 4, False, True, True)
                 ' WG(76) and WG(77) hold the second and third rate tiers. Each has a day-month
                 ' start in the first five characters, the employee rate in characters 9 to 15 and
                 ' the employer rate in 19 to 25. The start is checked as a date in BoekJaar, and

@@ -51,8 +51,8 @@ Partial Public Class frmAdvanced
             ' personal-percentage branch.
             If VB.Left(WG((57 + (InhNr * 30))), 1) = "P" Then
                 'Persoonlijke loon berekening
-                WG((55 + (InhNr * 30))) = GPrWg1.Text 'verdiensten werknemer
-                WG((56 + (InhNr * 30))) = GPrEmp1.Text 'verdiensten werkgever
+                WG((55 + (InhNr * 30))) = GPrWg1.GetalAsFormatted 'verdiensten werknemer
+                WG((56 + (InhNr * 30))) = GPrEmp1.GetalAsFormatted 'verdiensten werkgever
 
                 'VanafDatum
                 Fase = 61
