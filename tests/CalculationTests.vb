@@ -51,6 +51,17 @@ Public Class CalculationTests
         Return 0
     End Function
 
+    ''' <summary>A timer that answers message boxes Yes and keeps their captions in koppen.</summary>
+    Private Shared Function Beantwoord(koppen As List(Of String)) As Timer
+        Dim ja As New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler ja.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
+                                    koppen.Add(f.Text) : f.DialogResult = DialogResult.Yes
+                                Next
+                            End Sub
+        Return ja
+    End Function
+
     <Fact>
     Public Sub CalculatesGrossTaxAndNet()
         ' 3500 a month: annual 42000 -> 41958 (multiple of 54); tax (41958-34712)*37.35% + 12964 =
@@ -180,12 +191,7 @@ Public Class CalculationTests
         api.UploadDoc(New LessClass.Helpers.IDocuments(bestand, "123456782", bedrijf, 2020, 1, lsf(1, 9), LessClass.EnumDocType.Salaris))
         api.InfoCompany(bedrijf)
         Assert.Contains("""documents"":[""" & bedrijf & "_123456782_2020_1_" & lsf(1, 9) & """]", Oude)
-        Dim ja As New Timer With {.Interval = 50, .Enabled = True}, koppen As New List(Of String)
-        AddHandler ja.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
-                                    koppen.Add(f.Text) : f.DialogResult = DialogResult.Yes
-                                Next
-                            End Sub
+        Dim koppen As New List(Of String), ja = Beantwoord(koppen)
         Dim h As New FrmHistorie
         h.Show()
         h.LstSL.SelectedIndex = 0
@@ -291,12 +297,7 @@ Public Class CalculationTests
         NieuwPad() : StartAltijd() : Wgmut.ModWg.StartDezeModule()
         WgNr = "001" : LeesWgStam()
         Wgmut.ModWg.InhNr = 0
-        Dim ja As New Timer With {.Interval = 50, .Enabled = True}, koppen As New List(Of String)
-        AddHandler ja.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm" AndAlso x.DialogResult = DialogResult.None).ToList
-                                    koppen.Add(f.Text) : f.DialogResult = DialogResult.OK
-                                Next
-                            End Sub
+        Dim koppen As New List(Of String), ja = Beantwoord(koppen)
         Dim inh As New Wgmut.frmAdvanced
         inh.Show()
         inh.txtInhNaam.Text = "Pensioen" : inh.ChkAktief.Checked = True
