@@ -127,6 +127,7 @@ Public Class EmployeeTests
         Assert.StartsWith("NL91ABNA0417164300", rec(15))
         Assert.Equal("S12", rec(42).Split(";"c)(0))
         Assert.Equal({"2", "1", "38.5"}, {rec(70), rec(86), rec(92)})
+        Assert.Equal("00/00/0000", rec(18))      ' the empty out-of-service date, as its readers test it
         Assert.Equal("JNN0000000       001250-", rec(111))
         Assert.Equal({"100", "2500.00"}, Regels("001LK0001.dat").Take(2).ToArray)
 

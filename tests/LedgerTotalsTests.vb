@@ -66,7 +66,7 @@ Public Class LedgerTotalsTests
     End Function
 
     ''' <summary>
-    ''' Employer 001 with its two employees completed (gender, start and end date) and, as the
+    ''' Employer 001 with its two employees as shipped and, as the
     ''' calculation program books them, one slip per period: wage, days, hours, pension basis (PI0 and
     ''' code 201), deduction and employer part (code 801). Code 100 counts as wage in money.
     ''' </summary>
@@ -77,9 +77,6 @@ Public Class LedgerTotalsTests
         WgNr = "001"
         For Each boeking In {({"0001", 3000, 2500, 3100, 2600}), ({"0002", 2000.5, 1500, 2000.5, 1500})}
             EmpNr = CStr(boeking(0))
-            LeesEmpStam()
-            Emp(11) = "0M" : Emp(14) = "01/01/2020" : Emp(19) = "00/00/0000"
-            SchrijfEmpStam()
             Array.Clear(lsf, 0, lsf.Length)
             lsfLaatste = 0
             For periode = 1 To 2

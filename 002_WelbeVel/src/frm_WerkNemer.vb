@@ -325,7 +325,8 @@ Partial Public Class frm_WerkNemer
             Dim v = TekstVelden()
             For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = v(i).Text.Trim : Next
             v = DatumVelden()
-            For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = If(v(i).IsEmpty, "", v(i).Text) : Next
+            ' An empty date is kept as "00/00/0000", the form its readers test for.
+            For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = If(v(i).IsEmpty, "00/00/0000", v(i).Text) : Next
             Emp(9) = If(lgs_BsnNummer.TextNotFormatted = "", "", lgs_BsnNummer.TextAsFormatted.Replace(",", "."))
             v = GetalVelden()
             ' Amounts are stored as the calculation writes and reads them (Val): "1234.5".
