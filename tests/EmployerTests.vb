@@ -169,6 +169,10 @@ Public Class EmployerTests
                        Assert.Contains("""name"":""Demo BV Utrecht""", info())
                        klik("btn_LessEmps_Click")
                        Assert.Contains("0002 FOUT. E-mailadres niet goed.", f.Lst_Less.Items.Cast(Of String))
+                       f.SStab1.SelectedTab = f.TabExport : f.SStabExport.SelectedTab = f.SubTabEss
+                       Assert.True(f.Lst_Less.Visible)
+                       GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.Lst_Less, {EventArgs.Empty})
+                       Assert.False(f.Lst_Less.Visible)      ' a click in the log closes it
                        Assert.Contains("""employees"":[""123456782 J. Jansen, J. jan@example.nl 2015-01-01", info())
                        Assert.DoesNotContain("111222333", info())
                        klik("btnInfoESS_Click")

@@ -210,7 +210,7 @@ Partial Public Class frmWgMut
         End Try
     End Function
 
-    Private Sub Lst_Less_Click(sender As Object, e As EventArgs)
+    Private Sub Lst_Less_Click(sender As Object, e As EventArgs) Handles Lst_Less.Click
         Try
             Lst_Less.Visible = False
             Lst_Less.Items.Clear()
