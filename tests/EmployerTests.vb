@@ -74,7 +74,7 @@ Public Class EmployerTests
                        f.LstWnsSrt.SelectedIndex = 0
                        f.Close()
                    End Sub)
-        Assert.Equal({"J", "WNSWE*", "2,64"}, {WG(351), WG(352), WG(355)})
+        Assert.Equal({"J", "WNSWE*", "2.6400"}, {WG(351), WG(352), WG(355)})
     End Sub
 
     <Fact>
@@ -169,6 +169,10 @@ Public Class EmployerTests
                        Assert.Contains("""name"":""Demo BV Utrecht""", info())
                        klik("btn_LessEmps_Click")
                        Assert.Contains("0002 FOUT. E-mailadres niet goed.", f.Lst_Less.Items.Cast(Of String))
+                       f.SStab1.SelectedTab = f.TabExport : f.SStabExport.SelectedTab = f.SubTabEss
+                       Assert.True(f.Lst_Less.Visible)
+                       GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.Lst_Less, {EventArgs.Empty})
+                       Assert.False(f.Lst_Less.Visible)      ' a click in the log closes it
                        Assert.Contains("""employees"":[""123456782 J. Jansen, J. jan@example.nl 2015-01-01", info())
                        Assert.DoesNotContain("111222333", info())
                        klik("btnInfoESS_Click")

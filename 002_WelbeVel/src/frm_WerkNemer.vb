@@ -325,7 +325,8 @@ Partial Public Class frm_WerkNemer
             Dim v = TekstVelden()
             For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = v(i).Text.Trim : Next
             v = DatumVelden()
-            For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = If(v(i).IsEmpty, "", v(i).Text) : Next
+            ' An empty date is kept as "00/00/0000", the form its readers test for.
+            For i = 0 To v.Length - 1 Step 2 : Emp(v(i + 1)) = If(v(i).IsEmpty, "00/00/0000", v(i).Text) : Next
             Emp(9) = If(lgs_BsnNummer.TextNotFormatted = "", "", lgs_BsnNummer.TextAsFormatted.Replace(",", "."))
             v = GetalVelden()
             ' Amounts are stored as the calculation writes and reads them (Val): "1234.5".
@@ -468,6 +469,12 @@ Partial Public Class frm_WerkNemer
                 dgv_LoonCodes.Rows.Add(Wlk(1, i), If(k >= 0 And k <= 99, LK(2, k), ""), Wlk(2, i))
             End If
         Next
+    End Sub
+
+    ' A wage code selected in the grid can be changed and deleted.
+    Private Sub dgv_LoonCodes_SelectionChanged(sender As Object, e As EventArgs) Handles dgv_LoonCodes.SelectionChanged
+        cmd_LoonCodeWijzigen.Enabled = dgv_LoonCodes.CurrentRow IsNot Nothing
+        cmd_LoonCodeVerwijderen.Enabled = cmd_LoonCodeWijzigen.Enabled
     End Sub
 
     Private Sub cmd_LoonCodeToevoegen_Click(sender As Object, e As EventArgs) Handles cmd_LoonCodeToevoegen.Click, ToevoegenToolStripMenuItem.Click
