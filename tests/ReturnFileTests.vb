@@ -61,10 +61,8 @@ Public Class ReturnFileTests
         Dim bron = Path.Combine(Path.GetTempPath(), "la-" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(bron)
         For Each f In Directory.GetFiles(Aangiften, "*.xml") : File.Copy(f, Path.Combine(bron, Path.GetFileName(f))) : Next
-        Directory.CreateDirectory(Pad & "002")
-        File.Copy(Pad & "001/001WG.dat", Pad & "002/002WG.dat")
-        File.WriteAllText(Pad & "002/002emdex.dat", "")
-        File.AppendAllText(Pad & "DEXWG.KOP", "002 Leeg BV" & vbCrLf)
+        ' A new empty employer 002, made as WgMut makes it.
+        Wgmut.ModWg.StartDezeModule() : WgNr = "002" : Wgmut.FrmNweWg.MaakWerkgever("algemeen.bra")
         Beantwoord(Sub()
                        ImpDerden.ImpDerdenStart()
                        LeesWgDex()
@@ -92,6 +90,66 @@ Public Class ReturnFileTests
         Assert.Equal({"Pietersen", "1112.22.333", "40"}, {Regel(pietersen, 1), Regel(pietersen, 9), Regel(pietersen, 93)})
         Assert.StartsWith("0V", Regel(pietersen, 11))
         Assert.Equal("1234.56.789.L.01", Regel(Pad & "002/002WG.dat", 12))
+        ' EmplMut lists them for employer 002 from its index, with no further message.
+        StarterAlGedaan = False
+        Dim kies As New WelbeVel.frm_KiesWerknemer
+        Beantwoord(Sub()
+                       kies.Show() : kies.lst_WerkGevers.SelectedIndex = kies.lst_WerkGevers.FindString("002")
+                   End Sub)
+        Assert.Equal({"SelnoDor Import"}, meldingen)
+        Assert.Equal({"0001 Jansen", "0002 Pietersen"}, kies.lst_WerkNemers.Items.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub MonthChosenInTheWizardGivesTheMonthTable()
+        NieuwPad()
+        StartAltijd()
+        ImpDerden.ImpDerdenStart()
+        WgNr = "001" : LeesWgStam()
+        Dim maanden = WG(21)
+        Dim f2 As New ImpDerden.Frm2Tijdvak
+        f2.Show() : f2.lstLaTv.SelectedIndex = 1 : f2.cmd_Volgende.PerformClick()
+        Assert.Equal(maanden, WG(21))
+        ' Four weeks: 1 to 26 January, then 28 days each, the 13th to 31 December.
+        f2.Show() : f2.lstLaTv.SelectedIndex = 2 : f2.cmd_Volgende.PerformClick()
+        Assert.Equal("101/0126/0127/0123/0224/0222/0323/0319/0420/0417/0518/0514/0615/0612/0713/0709/0810/0806/0907/0904/1005/1001/1102/1129/1130/1131/12", WG(21))
+    End Sub
+
+    <Fact>
+    Public Sub ReturnFilesAreListedByName()
+        NieuwPad()
+        Dim bron = Path.Combine(Path.GetTempPath(), "la-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(bron)
+        Dim namen = {"08", "06", "05", "12", "01", "11", "03", "10", "02", "09", "04", "07"}.Select(Function(m) "002LA123456789L01_20" & m & ".xml").ToList
+        For Each n In namen : File.Copy(Path.Combine(Aangiften, "001LA123456789L01_2001.xml"), Path.Combine(bron, n)) : Next
+        namen.Sort()
+        ImpDerden.Bron = bron
+        Dim f4 As New ImpDerden.Frm4Las
+        f4.Show()
+        Assert.Equal(namen, f4.LstLas.Items.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub WabCheckFinishesOnAReturnWithALeaver()
+        PadMetAangiften()
+        ' January also holds Bakker, who left on 20-01 and is no longer an employee of 001.
+        Dim jan = Pad & "001/001LA123456789L01_2001.xml", x = File.ReadAllText(jan)
+        Dim p = x.LastIndexOf("<InkomstenverhoudingInitieel>")
+        Dim bakker = x.Substring(p, x.IndexOf("</TijdvakAangifte>") - p).Replace("111222333", "444555666").Replace("<PersNr>0002</PersNr>", "<DatEind>2020-01-20</DatEind>" & vbLf & "<PersNr>0003</PersNr>")
+        File.WriteAllText(jan, x.Replace("</TijdvakAangifte>", bakker & "</TijdvakAangifte>"))
+        Dim f3 As New Wabjaar.Frm3Log2, f6 As Wabjaar.Frm6PrLA = Nothing
+        Beantwoord(Sub()
+                       Wabjaar.wgT = 1 : Wabjaar.wgLst(1) = "001 Demo BV"
+                       Wabjaar.bsnL = 0 : Wabjaar.CumulatiefLA = True
+                       f3.Log2Actief()
+                       f6 = New Wabjaar.Frm6PrLA
+                       f6.Show()
+                   End Sub)
+        Assert.Empty(meldingen)
+        Assert.Contains("GEEN LOGISAL WERKNEMER 0003 GEZET OP 9998", f3.LL.Items.Cast(Of String))
+        Assert.Equal("Klaar. Klik op Volgende.", f3.LL.Items(f3.LL.Items.Count - 1))
+        Dim tbl = f6.CP.Body.Children.OfType(Of RenderTable).Single
+        Assert.Equal({"111222333", "123456782"}, {1, 2}.Select(Function(r) tbl.Cells(r, 0).Text))
     End Sub
 
     <Fact>

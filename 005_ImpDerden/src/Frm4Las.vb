@@ -56,6 +56,8 @@ Public Class Frm4Las
                 ' more entries remain, which ends the loop.
                 Leg = Dir()
             Loop
+            ' Dir gives the folder's own order; the files are listed by name, as Windows lists them.
+            Array.Sort(Best, 1, LaatstMap, StringComparer.OrdinalIgnoreCase)
             BestLaatste = LaatstMap
             For Nummer = 1 To BestLaatste
                 LstLas.Items.Add(Best(Nummer))

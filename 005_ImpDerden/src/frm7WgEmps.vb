@@ -418,7 +418,7 @@ Verderlezn0:
                             ErBnaam = Pad & WgNr & "\" & WgNr & "EM" & Emp(0) & ".dat"
                             ' The employee number is part of the file name, so two employees with
                             ' the same Emp(0) write to the same file.
-                            SchrijfImportEmp(ErBnaam) : EmpLaatste = EmpLaatste + 1 : EmpDex(EmpLaatste) = Emp(0)
+                            SchrijfImportEmp(ErBnaam) : EmpLaatste = EmpLaatste + 1 : EmpDex(EmpLaatste) = Emp(0) & " " & Emp(1).Trim
                             ' Wegschrijven wn looncodes
                             Fase = 720 : Oude = "" : iVoorloop = "" : If Klk = True Then
                                 Z3 = ZoekInX("<LnInGld>", Z1, Z2)
@@ -435,8 +435,8 @@ Verderlezn1:
             Next nEm
             ' The employer record is written once, after all files. WG fields set per file are
             ' overwritten by each later file, so the values from the last file read are the ones
-            ' stored.
-            Fase = 795 : SchrijfWgStam()
+            ' stored. The employee index ("nnnn name", as EmplMut keeps it) follows.
+            Fase = 795 : SchrijfWgStam() : SchrijfEmpDex()
             ' Warning lines in the log are written in capitals.
             If Waarschuwing = True Then MessKop = "SelnoDor Import Derden" : MessBody = "Er zijn meldingen. Lees het logboek op regels met hoofdletters." : _
             Antw = MessageBox.Show(MessBody, MessKop, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)

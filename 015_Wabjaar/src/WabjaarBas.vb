@@ -82,6 +82,10 @@ Module WabjaarBas
                     IntrekTeller, IntrekN, IntrekS, IntrekP, ATotTeBet, ATotGen, Acorr, BetaaldPP, XLHs, LaTV}
                 Array.Clear(A, 0, A.Length)
             Next
+            ' The text per employee is read as "" (DidDex(EmpX).Replace also for slot 9998), not Nothing.
+            For Each A As String() In New String()() {SofiDex, NumIvDex, NaamDex, GebDatDex, DidDex, WgBetDex, DatAanvDex, DatEindDex, CdAardDex, XLHs}
+                For i As Integer = 0 To A.Length - 1 : A(i) = "" : Next
+            Next
             GCtel = New DagTellers : GCNoe = New DagTellers
             XLHlaatste = 0 : FataalFout = False : JaarKlaar = False
         Catch ex As Exception
