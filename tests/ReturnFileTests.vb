@@ -192,6 +192,27 @@ Public Class ReturnFileTests
     End Sub
 
     <Fact>
+    Public Sub WabCheckCountsAStarterFromHisFirstDay()
+        PadMetAangiften()
+        For Each x In Directory.GetFiles(Pad & "001", "*.xml")
+            File.WriteAllText(x, File.ReadAllText(x).Replace("2015-01-01", "2020-01-16"))
+        Next
+        Dim f6 As Wabjaar.Frm6PrLA = Nothing
+        Beantwoord(Sub()
+                       Wabjaar.wgT = 1 : Wabjaar.wgLst(1) = "001 Demo BV"
+                       Wabjaar.bsnL = 0 : Wabjaar.CumulatiefLA = True
+                       Dim f3 As New Wabjaar.Frm3Log2
+                       f3.Log2Actief()
+                       f6 = New Wabjaar.Frm6PrLA
+                       f6.Show()
+                   End Sub)
+        ' Jansen starts 16-01: January 16 days, 24 × 16/7 = 54,86 h; February the whole month,
+        ' 24 × 13/3 = 104 h; 158,86 h over 45 days (6 3/7 weeks) is 24,7, so 25 a week.
+        Dim tbl = f6.CP.Body.Children.OfType(Of RenderTable).Single
+        Assert.Equal({"123456782", "158,86", "45", "25"}, {0, 3, 8, 9}.Select(Function(k) tbl.Cells(2, k).Text))
+    End Sub
+
+    <Fact>
     Public Sub LivOverviewGivesLkvAndLivByHand()
         PadMetAangiften()
         Dim f As LIV.FrmPrLiv = Nothing

@@ -327,7 +327,7 @@ Public Class Frm3Log2
             If EmpX = 10 Then Fase = 126
             Fase = 205
             ' For the day count, the start is taken again from the DatAanv inside Inkomstenperiode
-            ' and the end from this period.
+            ' when it lies inside this period, and the end from this period.
             MemDatiAanv = LaTV(PerX, 0)
             MemDatiEind = LaTV(PerX, 1)
             Dim I2 As Integer = 0
@@ -339,7 +339,7 @@ Public Class Frm3Log2
                     Dim DiD As String = Mid(Ber(Z3), P1, P2 - P1)
                     DiD = DiD.Substring(8, 2) & "-" & DiD.Substring(5, 2) & "-" & DiD.Substring(0, 4)
                     Dim TestDif As Long
-                    TestDif = DateDiff(DateInterval.Day, CDatum(LaTV(0, 0), "00/00/0000"), CDatum(DiD, "00/00/0000"))
+                    TestDif = DateDiff(DateInterval.Day, CDatum(LaTV(PerX, 0), "00/00/0000"), CDatum(DiD, "00/00/0000"))
                     If TestDif > 0 Then
                         MemDatiAanv = DiD
                     End If
