@@ -129,6 +129,19 @@ Public Class ReturnFileTests
         Assert.Equal(namen, f4.LstLas.Items.Cast(Of String))
     End Sub
 
+    ''' <summary>wabjaar's check of employer 001 over all its returns, then its report; messages answered.</summary>
+    Private Function WabControle(f3 As Wabjaar.Frm3Log2) As Wabjaar.Frm6PrLA
+        Dim f6 As Wabjaar.Frm6PrLA = Nothing
+        Beantwoord(Sub()
+                       Wabjaar.wgT = 1 : Wabjaar.wgLst(1) = "001 Demo BV"
+                       Wabjaar.bsnL = 0 : Wabjaar.CumulatiefLA = True
+                       f3.Log2Actief()
+                       f6 = New Wabjaar.Frm6PrLA
+                       f6.Show()
+                   End Sub)
+        Return f6
+    End Function
+
     <Fact>
     Public Sub WabCheckFinishesOnAReturnWithALeaver()
         PadMetAangiften()
@@ -137,14 +150,7 @@ Public Class ReturnFileTests
         Dim p = x.LastIndexOf("<InkomstenverhoudingInitieel>")
         Dim bakker = x.Substring(p, x.IndexOf("</TijdvakAangifte>") - p).Replace("111222333", "444555666").Replace("<PersNr>0002</PersNr>", "<DatEind>2020-01-20</DatEind>" & vbLf & "<PersNr>0003</PersNr>")
         File.WriteAllText(jan, x.Replace("</TijdvakAangifte>", bakker & "</TijdvakAangifte>"))
-        Dim f3 As New Wabjaar.Frm3Log2, f6 As Wabjaar.Frm6PrLA = Nothing
-        Beantwoord(Sub()
-                       Wabjaar.wgT = 1 : Wabjaar.wgLst(1) = "001 Demo BV"
-                       Wabjaar.bsnL = 0 : Wabjaar.CumulatiefLA = True
-                       f3.Log2Actief()
-                       f6 = New Wabjaar.Frm6PrLA
-                       f6.Show()
-                   End Sub)
+        Dim f3 As New Wabjaar.Frm3Log2, f6 = WabControle(f3)
         Assert.Empty(meldingen)
         Assert.Contains("GEEN LOGISAL WERKNEMER 0003 GEZET OP 9998", f3.LL.Items.Cast(Of String))
         Assert.Equal("Klaar. Klik op Volgende.", f3.LL.Items(f3.LL.Items.Count - 1))
@@ -170,15 +176,7 @@ Public Class ReturnFileTests
     <Fact>
     Public Sub WabCheckGivesWeeklyHoursAndExcessByHand()
         PadMetAangiften()
-        Dim f6 As Wabjaar.Frm6PrLA = Nothing
-        Beantwoord(Sub()
-                       Wabjaar.wgT = 1 : Wabjaar.wgLst(1) = "001 Demo BV"
-                       Wabjaar.bsnL = 0 : Wabjaar.CumulatiefLA = True
-                       Dim f3 As New Wabjaar.Frm3Log2
-                       f3.Log2Actief()
-                       f6 = New Wabjaar.Frm6PrLA
-                       f6.Show()
-                   End Sub)
+        Dim f6 = WabControle(New Wabjaar.Frm3Log2)
         Assert.Empty(meldingen)
         ' Jansen: 24 h × 13/3 a month = 104, two months 208 contract hours over 60 days (8 4/7
         ' weeks): 24,27 rounded up to 25 h/week; paid 150 + 130 = 280, 280/208 = 134,6% so 34% over.
@@ -197,15 +195,7 @@ Public Class ReturnFileTests
         For Each x In Directory.GetFiles(Pad & "001", "*.xml")
             File.WriteAllText(x, File.ReadAllText(x).Replace("2015-01-01", "2020-01-16"))
         Next
-        Dim f6 As Wabjaar.Frm6PrLA = Nothing
-        Beantwoord(Sub()
-                       Wabjaar.wgT = 1 : Wabjaar.wgLst(1) = "001 Demo BV"
-                       Wabjaar.bsnL = 0 : Wabjaar.CumulatiefLA = True
-                       Dim f3 As New Wabjaar.Frm3Log2
-                       f3.Log2Actief()
-                       f6 = New Wabjaar.Frm6PrLA
-                       f6.Show()
-                   End Sub)
+        Dim f6 = WabControle(New Wabjaar.Frm3Log2)
         ' Jansen starts 16-01: January 16 days, 24 × 16/7 = 54,86 h; February the whole month,
         ' 24 × 13/3 = 104 h; 158,86 h over 45 days (6 3/7 weeks) is 24,7, so 25 a week.
         Dim tbl = f6.CP.Body.Children.OfType(Of RenderTable).Single
