@@ -144,4 +144,45 @@ Public Class IEmployee
         End Set
     End Property
 
+    ''' <summary>
+    ''' The employee in Emp() as the portal takes it: WgMut's "Alle werknemers naar ESS" and
+    ''' EmplMut's Update ESS send it so.
+    ''' </summary>
+    Public Shared Function UitEmp(company As String) As IEmployee
+        Dim Emp = SelnoDor.GeneralFunctions.Emp
+        Dim DatumDienst As Date = New DateTime(ConvertToInt32(Emp(14).Substring(6)), ConvertToInt32(Emp(14).Substring(3, 2)), ConvertToInt32(Emp(14).Substring(0, 2)))
+        ' Emp(2) must be at least 9 characters long. The first 9 hold the given
+        ' name and the rest holds the insertion. A shorter value raises an
+        ' exception, and in WgMut the outer Catch then ends the whole run for all remaining
+        ' employees.
+        Dim Voornaam As String = Emp(2).Substring(0, 9).Trim
+        ' A value in Emp(30) replaces the given name only when it is longer than
+        ' one character after trimming, so a single initial does not override it.
+        If Emp(30).Trim.Length > 1 Then Voornaam = Emp(30).Trim
+        Dim employee As New IEmployee()
+
+        employee.CompanyNumber = company
+        ' ToString without a format follows the current culture, so the text sent
+        ' depends on the machine's regional settings.
+        employee.DateInService = DatumDienst.ToString
+        employee.EmailAddress = Emp(26).Trim
+        ' The portal's employee number is the value WgMut checks as BSN, not
+        ' EmpNr.
+        employee.EmployeeNumber = Emp(9)
+        employee.FirstName = Voornaam
+        employee.LastName = Emp(1).Trim
+        employee.Insertion = Emp(2).Substring(9).Trim
+
+        Fase = 91
+
+        If IsDatum(Emp(19)) Then
+            Dim DatumUit As Date = New DateTime(ConvertToInt32(Emp(19).Substring(6)), ConvertToInt32(Emp(19).Substring(3, 2)), ConvertToInt32(Emp(19).Substring(0, 2)))
+            employee.DateOutService = DatumUit.ToString
+        Else
+            Fase = 92
+            employee.DateOutService = Nothing
+        End If
+        Return employee
+    End Function
+
 End Class

@@ -596,16 +596,8 @@ Partial Public Class frm_WerkNemer
                 Exit Sub
             End If
             Dim Helper As New LessClass.Helpers.ApiHelpers()
-            Dim employee As New LessClass.Helpers.IEmployee()
+            Dim employee = LessClass.Helpers.IEmployee.UitEmp(LogiKlantnr & "." & WgNr)
             Helper.GetToken()
-            employee.CompanyNumber = LogiKlantnr & "." & WgNr
-            employee.DateInService = New DateTime(ConvertToInt32(Emp(14).Substring(6)), ConvertToInt32(Emp(14).Substring(3, 2)), ConvertToInt32(Emp(14).Substring(0, 2))).ToString
-            employee.EmailAddress = Emp(26).Trim
-            employee.EmployeeNumber = Emp(9)
-            employee.FirstName = If(Emp(30).Trim.Length > 1, Emp(30).Trim, Emp(2).Substring(0, 9).Trim)
-            employee.LastName = Emp(1).Trim
-            employee.Insertion = Emp(2).Substring(9).Trim
-            If IsDatum(Emp(19)) Then employee.DateOutService = New DateTime(ConvertToInt32(Emp(19).Substring(6)), ConvertToInt32(Emp(19).Substring(3, 2)), ConvertToInt32(Emp(19).Substring(0, 2))).ToString
             Fase = 557
             Helper.CreateEmployee(employee)
             If LessFoutMelding = "404" Then Helper.UpdateEmployee(employee)
