@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports C1.C1Preview
 Imports LS_JaarOpgaaf
 Imports PdfSharp.Pdf.IO
@@ -12,7 +11,6 @@ Imports PdfSharp.Pdf.IO
 ''' </summary>
 Public Class AnnualStatementTests
     Implements IDisposable
-    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18766))
     Private ReadOnly meldingen As New List(Of String)
     Private ReadOnly antwoorden As New Queue(Of String)
@@ -61,15 +59,6 @@ Public Class AnnualStatementTests
         klok.Dispose()
         Environment.SetEnvironmentVariable("ESS_URL", Nothing)
     End Sub
-
-    Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
-        Dim p = obj.GetType.GetProperty(naam, Alles)
-        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
-    End Function
-
-    Private Shared Function Onder(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
-    End Function
 
     ''' <summary>
     ''' Employer 001 (WG(10) an address, WG(36) its PDF folder, ESS on in WG(40)) with wage codes 101

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports BririLia
 
 ''' <summary>
@@ -6,11 +5,6 @@ Imports BririLia
 ''' layout.kop, and the command line "Layout wg wn datum tijd nr" opening it on that layout.
 ''' </summary>
 Public Class LayoutTests
-    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
-
-    Private Shared Function Veld(Of T)(frm As Form, naam As String) As T
-        Return CType(frm.GetType.GetProperty(naam, Alles).GetValue(frm), T)
-    End Function
 
     <Fact>
     Public Sub LayoutIsLoadedChangedSavedAndReadBack()

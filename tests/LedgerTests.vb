@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports C1.C1Preview
 Imports LS_LoonStaat
 
@@ -10,7 +9,6 @@ Imports LS_LoonStaat
 ''' </summary>
 Public Class LedgerTests
     Implements IDisposable
-    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Private ReadOnly meldingen As New List(Of String)
     Private bestand As String = ""
     Private pad As String
@@ -42,15 +40,6 @@ Public Class LedgerTests
         Next
         beantwoord.Dispose()
     End Sub
-
-    Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
-        Dim p = obj.GetType.GetProperty(naam, Alles)
-        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
-    End Function
-
-    Private Shared Function Onder(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
-    End Function
 
     ''' <summary>The slips of one employee, as the calculation program books them, written by SchrijfSlipFile.</summary>
     Private Shared Sub Boek(emp As String, ParamArray salaris As Double())

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports C1.C1Preview
 
 ''' <summary>
@@ -9,7 +8,6 @@ Imports C1.C1Preview
 ''' </summary>
 Public Class LedgerTotalsTests
     Implements IDisposable
-    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Private ReadOnly meldingen As New List(Of String)
     Private bestand As String = ""
     Private wachtwoord As String = ""
@@ -41,15 +39,6 @@ Public Class LedgerTotalsTests
         Next
         beantwoord.Dispose()
     End Sub
-
-    Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
-        Dim p = obj.GetType.GetProperty(naam, Alles)
-        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
-    End Function
-
-    Private Shared Function Onder(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
-    End Function
 
     Friend Shared Sub Klik(frm As Form, knop As String)
         Veld(Of Button)(frm, knop).PerformClick()

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports BririLia
 
 ''' <summary>
@@ -7,7 +6,6 @@ Imports BririLia
 ''' </summary>
 Public Class MainProgramTests
     Implements IDisposable
-    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Private ReadOnly meldingen As New List(Of String)
     Private antwoord As String = ""
     Private wachtwoord As String = ""
@@ -39,11 +37,6 @@ Public Class MainProgramTests
         beantwoord.Dispose()
         For Each f In Application.OpenForms.Cast(Of Form).ToList : f.Close() : Next
     End Sub
-
-    Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
-        Dim p = obj.GetType.GetProperty(naam, Alles)
-        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
-    End Function
 
     Private Shared Function Start(Of T As {Form, New})() As T
         Dim frm As New T

@@ -1,5 +1,4 @@
-﻿Imports System.Reflection
-Imports BririLia
+﻿Imports BririLia
 Imports PdfSharp.Pdf.IO
 
 ''' <summary>
@@ -9,7 +8,6 @@ Imports PdfSharp.Pdf.IO
 ''' </summary>
 Public Class SlipTests
     Implements IDisposable
-    Private Const Alles As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Static
     Private Shared ReadOnly Portal As New Lazy(Of Net.HttpListener)(Function() EssPortal.Portal.Start(18768))
     Private ReadOnly meldingen As New List(Of String)
     Private antwoord As String = "1"
@@ -50,15 +48,6 @@ Public Class SlipTests
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         beantwoord.Dispose()
     End Sub
-
-    Private Shared Function Onder(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
-    End Function
-
-    Private Shared Function Veld(Of T)(obj As Object, naam As String) As T
-        Dim p = obj.GetType.GetProperty(naam, Alles)
-        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
-    End Function
 
     Private Shared Function Specificaties(f As Form) As List(Of objSalarisSpecificatie)
         Return Veld(Of List(Of objSalarisSpecificatie))(f, If(TypeOf f Is frm_01PrintSlipFile, "salarisSpecificaties", "kostPrijsSpecificaties"))

@@ -21,4 +21,17 @@ Public Module TestPad
         gebruiker = New objUser
         Return doel
     End Function
+
+    Public Const Alles As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static
+
+    ''' <summary>A property or field of a form or object, also a private one.</summary>
+    Public Function Veld(Of T)(obj As Object, naam As String) As T
+        Dim p = obj.GetType.GetProperty(naam, Alles)
+        Return CType(If(p IsNot Nothing, p.GetValue(obj), obj.GetType.GetField(naam, Alles).GetValue(obj)), T)
+    End Function
+
+    ''' <summary>Every control under c, at any depth.</summary>
+    Public Function Onder(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Onder(x)))
+    End Function
 End Module
