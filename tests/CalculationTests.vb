@@ -387,34 +387,82 @@ Public Class CalculationTests
     End Sub
 
     ''' <summary>
+    ''' Deduction slot 1 of employer 001 filled by vul in WgMut's frmAdvanced and saved, 0001 taking
+    ''' part; what lees reads from the reopened slot comes back, and the calculation is begun.
+    ''' </summary>
+    Private Function InhoudingInWgMut(vul As Action(Of Wgmut.frmAdvanced), lees As Func(Of Wgmut.frmAdvanced, String())) As String()
+        NieuwPad() : StartAltijd() : Wgmut.ModWg.StartDezeModule()
+        WgNr = "001" : LeesWgStam()
+        Wgmut.ModWg.InhNr = 0
+        Dim inh As New Wgmut.frmAdvanced
+        inh.Show()
+        inh.txtInhNaam.Text = "Pensioen" : inh.ChkAktief.Checked = True
+        inh.lstGrondslag.SelectedIndex = 1
+        vul(inh)
+        inh.Close()
+        SchrijfWgStam()
+        Dim em = Path.Combine(Pad, "001", "001EM0001.dat"), r = File.ReadAllLines(em)
+        r(93) = "1".PadRight(30, "0"c) : r(94) = r(93) : File.WriteAllLines(em, r)
+        inh = New Wgmut.frmAdvanced
+        inh.Show()
+        Dim getoond = lees(inh)
+        inh.Close()
+        Begin(False)
+        Return getoond
+    End Function
+
+    ''' <summary>
     ''' A deduction slot set in WgMut as 2,94 (employer) / 1,5 (employee) reaches the calculation and
     ''' is shown again as typed: on the gross wage 3500, 1.5 % = 52.50 withheld (201), 2.94 % = 102.90
     ''' employer part (701).
     ''' </summary>
     <Fact>
     Public Sub DeductionPercentageSetInWgMutIsCalculated()
-        NieuwPad() : StartAltijd() : Wgmut.ModWg.StartDezeModule()
-        WgNr = "001" : LeesWgStam()
-        Wgmut.ModWg.InhNr = 0
         Dim koppen As New List(Of String), ja = Beantwoord(DialogResult.Yes, koppen)
-        Dim inh As New Wgmut.frmAdvanced
-        inh.Show()
-        inh.txtInhNaam.Text = "Pensioen" : inh.ChkAktief.Checked = True
-        inh.lstGrondslag.SelectedIndex = 1
-        inh.GPrWg1.Text = "2,94" : inh.GPrEmp1.Text = "1,5"
-        inh.Close()
-        SchrijfWgStam()
-        inh = New Wgmut.frmAdvanced
-        inh.Show()
-        Assert.Equal({"2,94", "1,5"}, {inh.GPrWg1.Text, inh.GPrEmp1.Text})
-        inh.Close()
-        Dim em = Path.Combine(Pad, "001", "001EM0001.dat"), r = File.ReadAllLines(em)
-        r(93) = "1".PadRight(30, "0"c) : r(94) = r(93) : File.WriteAllLines(em, r)
-        Begin(False)
+        Dim getoond = InhoudingInWgMut(Sub(f)
+                                           f.GPrWg1.Text = "2,94" : f.GPrEmp1.Text = "1,5"
+                                       End Sub, Function(f) {f.GPrWg1.Text, f.GPrEmp1.Text})
         Dim s = Bereken("0001")
         Sluit()
         ja.Dispose()
         Assert.Empty(koppen)
+        Assert.Equal({"2,94", "1,5"}, getoond)
         Assert.Equal({-52.5, 102.9}, {s("201"), s("701")})
+    End Sub
+
+    ''' <summary>
+    ''' A rate change typed with a decimal comma, 3,5 / 1,5 from 01/02 after 2 / 1, is shown again
+    ''' as typed; on 3500 period 1 books 70.00 / 35.00 withheld and period 2 122.50 / 52.50.
+    ''' </summary>
+    <Fact>
+    Public Sub DeductionRateChangeWithinTheYearIsCalculated()
+        Dim ja = Beantwoord(DialogResult.Yes, New List(Of String))
+        Dim getoond = InhoudingInWgMut(Sub(f)
+                                           f.GPrWg1.Text = "2" : f.GPrEmp1.Text = "1"
+                                           f.MebPrDD2.Text = "01/02" : f.GPrWg2.Text = "3,5" : f.GPrEmp2.Text = "1,5"
+                                       End Sub, Function(f) {f.GPrWg2.Text, f.GPrEmp2.Text})
+        Dim s1 = Bereken("0001")
+        Sluit()
+        Periode = "02" : WG(27) = "2" : PerDatum = "29/02/2020" : WG(28) = PerDatum
+        Dim s2 = Bereken("0001")
+        Sluit()
+        ja.Dispose()
+        Assert.Equal({"3,5", "1,5"}, getoond)
+        Assert.Equal({-35.0, 70.0, -52.5, 122.5}, {s1("201"), s1("701"), s2("201"), s2("701")})
+    End Sub
+
+    ''' <summary>An amount per time typed with a decimal comma, 12,50 / 7,25, is booked whole and shown again as typed.</summary>
+    <Fact>
+    Public Sub DeductionAmountPerTimeIsCalculatedWhole()
+        Dim ja = Beantwoord(DialogResult.Yes, New List(Of String))
+        Dim getoond = InhoudingInWgMut(Sub(f)
+                                           f.LstBP.SelectedIndex = 1
+                                           f.GInhBedragWg.Text = "12,50" : f.GInhBedragEmp.Text = "7,25"
+                                       End Sub, Function(f) {f.GInhBedragWg.Text, f.GInhBedragEmp.Text})
+        Dim s = Bereken("0001")
+        Sluit()
+        ja.Dispose()
+        Assert.Equal({"12,50", "7,25"}, getoond)
+        Assert.Equal({-7.25, 12.5}, {s("201"), s("701")})
     End Sub
 End Class

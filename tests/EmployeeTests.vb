@@ -73,6 +73,8 @@ Public Class EmployeeTests
         Dim kies = Kiezer()
         kies.cmd_Nieuw.PerformClick()
         Assert.Equal("Werknemer 0003", Open(Of frm_WerkNemer).lbl_WerkNemerNummer.Text)
+        Assert.Equal("0", Open(Of frm_WerkNemer).lblLeeftijd.Text)
+        Assert.Empty(meldingen)     ' no birth date yet is no error
         Assert.Equal(File.ReadAllText(Path.Combine(Pad, "masEmp.fix")), File.ReadAllText(Path.Combine(Pad, "001", "001EM0003.dat")))
         Assert.Equal(File.ReadAllText(Path.Combine(Pad, "masRTB.fix")), File.ReadAllText(Path.Combine(Pad, "001", "001TE0003.dat")))
         Assert.Equal(0L, New FileInfo(Path.Combine(Pad, "001", "001LK0003.dat")).Length)
@@ -134,6 +136,7 @@ Public Class EmployeeTests
         Kiezer("0001").cmd_Openen.PerformClick()
         wn = Open(Of frm_WerkNemer)()
         Assert.Equal("Visser", wn.txt_AchterNaam.Text)
+        Assert.NotEqual("0", wn.lblLeeftijd.Text)     ' born 15/03/1980
         Assert.Equal("S12", wn.cbo_BouwCao.Text)
         Assert.Equal(1, wn.cboContractDuur.SelectedIndex)
         Assert.Equal(2, wn.lst_BijzondereCategorien.SelectedIndex)

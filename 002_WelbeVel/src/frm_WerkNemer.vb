@@ -219,7 +219,7 @@ Partial Public Class frm_WerkNemer
             lst_Ontslag.SelectedIndex = Index(lst_Ontslag, Val(Emp(18)))
             cbo_Cao.Text = Emp(45)
             Dim jaren As Integer
-            If Emp(10).Trim.Length = 10 AndAlso BerekenLeefTijd(Emp(10), Now, jaren) Then lblLeeftijd.Text = jaren.ToString Else lblLeeftijd.Text = "0"
+            If Emp(10).Trim.Length = 10 AndAlso Emp(10) <> "00/00/0000" AndAlso BerekenLeefTijd(Emp(10), Now, jaren) Then lblLeeftijd.Text = jaren.ToString Else lblLeeftijd.Text = "0"
             Fase = 6
             For Each nr In bankVelden
                 Dim c = Bank(nr)

@@ -43,8 +43,8 @@ Partial Public Class frmAdvanced
             End If
             TabProcentVisibles()
             Fase = 6 'Bedrag en premiepercentages
-            GInhBedragWg.Text = WG(55 + InhNr * 30)
-            GInhBedragEmp.Text = WG(56 + InhNr * 30)
+            GInhBedragWg.Text = SelnoDor.GeneralFunctions.FormatNumber(WG(55 + InhNr * 30), 2, False, True)
+            GInhBedragEmp.Text = SelnoDor.GeneralFunctions.FormatNumber(WG(56 + InhNr * 30), 2, False, True)
 
             Fase = 8 'RvMStabel
             ' The first tier reuses amount slots 55 and 56 as percentages. Codes starting with "P"
@@ -58,12 +58,12 @@ Partial Public Class frmAdvanced
                 ' the third tier is read only when the second has a valid date.
                 If IsDatum(Strings.Left(WG(76 + InhNr * 30), 5) & "/" & BoekJaar) = True Then
                     MebPrDD2.Text = Strings.Left(WG(76 + InhNr * 30), 5)
-                    GPrWg2.Text = Mid(WG(76 + InhNr * 30), 9, 7)
-                    GPrEmp2.Text = Mid(WG(76 + InhNr * 30), 19, 7)
+                    GPrWg2.Text = SelnoDor.GeneralFunctions.FormatNumber(Mid(WG(76 + InhNr * 30), 9, 7), 4, False, True, True)
+                    GPrEmp2.Text = SelnoDor.GeneralFunctions.FormatNumber(Mid(WG(76 + InhNr * 30), 19, 7), 4, False, True, True)
                     If IsDatum(Strings.Left(WG(77 + InhNr * 30), 5) & "/" & BoekJaar) = True Then
                         MebPrDd3.Text = Strings.Left(WG(77 + InhNr * 30), 5)
-                        GPrWg3.Text = Mid(WG(77 + InhNr * 30), 9, 7)
-                        GPrEmp3.Text = Mid(WG(77 + InhNr * 30), 19, 7)
+                        GPrWg3.Text = SelnoDor.GeneralFunctions.FormatNumber(Mid(WG(77 + InhNr * 30), 9, 7), 4, False, True, True)
+                        GPrEmp3.Text = SelnoDor.GeneralFunctions.FormatNumber(Mid(WG(77 + InhNr * 30), 19, 7), 4, False, True, True)
                     Else
                         MebPrDd3.Text = "" : GPrWg3.Text = "" : GPrEmp3.Text = "" : MebPrDd3.Text = ""
                     End If

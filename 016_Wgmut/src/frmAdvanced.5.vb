@@ -70,14 +70,14 @@ Partial Public Class frmAdvanced
                     End If
                     Fase = 631
                     WG((76 + (InhNr * 30))) = VervangDeelString(WG((76 + (InhNr * 30))), 1, MebPrDD2.Text.Replace("-", "/")) 'Van Datum
-                    Oude = GPrWg2.Text 'WG1
+                    Oude = GPrWg2.GetalAsFormatted 'WG1
                     ' Values are padded to the 7-character "00.0000" layout, so "5.1234" is stored
                     ' as "05.1234" and keeps the EM field at position 19.
                     If Len(Oude) = 6 Then Oude = "0" + Oude
                     WG((76 + (InhNr * 30))) = VervangDeelString(WG((76 + (InhNr * 30))), 9, Oude)
 
                     Fase = 632
-                    Oude = GPrEmp2.Text 'EM1
+                    Oude = GPrEmp2.GetalAsFormatted 'EM1
                     If Len(Oude) = 6 Then Oude = "0" + Oude
                     WG((76 + (InhNr * 30))) = VervangDeelString(WG((76 + (InhNr * 30))), 19, Oude)
 
@@ -92,11 +92,11 @@ Partial Public Class frmAdvanced
                         WG((77 + (InhNr * 30))) = MebPrDd3.Text + VB.Right(WG((77 + (InhNr * 30))), Len(WG((77 + (InhNr * 30)))) - 5)
 
                         Fase = 636
-                        Oude = GPrWg3.Text 'WG2
+                        Oude = GPrWg3.GetalAsFormatted 'WG2
                         If Len(Oude) = 6 Then Oude = "0" + Oude
                         WG((77 + (InhNr * 30))) = VervangDeelString(WG((77 + (InhNr * 30))), 9, Oude)
                         Fase = 637
-                        Oude = GPrEmp3.Text 'EM2
+                        Oude = GPrEmp3.GetalAsFormatted 'EM2
                         If Len(Oude) = 6 Then Oude = "0" + Oude
                         WG((77 + (InhNr * 30))) = VervangDeelString(WG((77 + (InhNr * 30))), 19, Oude)
                         Fase = 638
@@ -112,8 +112,8 @@ Partial Public Class frmAdvanced
 
             Else
                 Fase = 640
-                WG((55 + (InhNr * 30))) = GInhBedragWg.Text 'Verdiensten werknemer
-                WG((56 + (InhNr * 30))) = GInhBedragEmp.Text 'Verdiensten werkgever 
+                WG((55 + (InhNr * 30))) = GInhBedragWg.GetalAsFormatted 'Verdiensten werknemer
+                WG((56 + (InhNr * 30))) = GInhBedragEmp.GetalAsFormatted 'Verdiensten werkgever 
 
             End If
 
