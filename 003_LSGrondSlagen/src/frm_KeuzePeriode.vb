@@ -60,8 +60,12 @@ Public Class frm_KeuzePeriode
                     Exit Sub
                 Else
                     ' Both dates get the current year, so the range cannot cross a year end.
-                    ConvertToDate(lgs_TijdvakVan.DatumAsDagMaand & "/" & ditJaar, tijdvakVan, "00/00/0000", False, "")
-                    ConvertToDate(lgs_TijdvakTM.DatumAsDagMaand & "/" & ditJaar, tijdvakTM, "00/00/0000", False, "")
+                    ' A day such as 29/02 may not exist in that year.
+                    If Not ConvertToDate(lgs_TijdvakVan.DatumAsDagMaand & "/" & ditJaar, tijdvakVan, "00/00/0000", False, "") Or
+                       Not ConvertToDate(lgs_TijdvakTM.DatumAsDagMaand & "/" & ditJaar, tijdvakTM, "00/00/0000", False, "") Then
+                        MessageBox.Show("Veld 'Datum van' of 'Datum tot en met' is geen geldige datum.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        Exit Sub
+                    End If
                 End If
             End If
 
@@ -258,7 +262,7 @@ Public Class frm_KeuzePeriode
 
             Fase = 56
             'Totalen bepalen: VAK T2-
-            For i = 1 To 30
+            For i = 1 To 40
                 For j = 1 To EmpLaatste
                     grondslagen(i, EmpLaatste + 1, 100, 1) += grondslagen(i, j, 100, 1)
                     grondslagen(i, EmpLaatste + 1, 100, 4) += grondslagen(i, j, 100, 4)
@@ -317,7 +321,7 @@ Public Class frm_KeuzePeriode
                 ' after it.
                 If SL(1, 1) = "LEEG" Then
                     BoeknEind = True
-                    Skip = True
+                    Skip = (j = 1)
                 Else
                     Skip = False
                     ' Records are filtered only when a range was chosen. With all periods every
