@@ -231,7 +231,7 @@ Public Class frm_PrintGrondSlag
                 Else
                     reportItems.backColor = Color.LightGray
                 End If
-                reportItems.tableColumnHeaders = {"Werknemer", WG(350), WG(380), WG(410), WG(440), WG(470), WG(500), WG(530), WG(560), WG(590), WG(620), WG(650)}
+                reportItems.tableColumnHeaders = {"Werknemer", WG(350), WG(380), WG(410), WG(440), WG(470), WG(500), WG(530), WG(560), WG(590), WG(620)}
                 reportItems.tableColumnWidths = {"25mm", "15mm", "15mm", "15mm", "15mm", "15mm", "15mm", "15mm", "15mm", "15mm", "15mm"}
                 reportItems.alignment = {AlignHorzEnum.Left, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right, AlignHorzEnum.Right}
                 reportFunctions.AddTable(report, reportItems)
