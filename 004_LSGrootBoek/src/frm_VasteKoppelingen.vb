@@ -47,7 +47,7 @@ Public Class frm_VasteKoppelingen
         Try
             Fase = 0
             ErBnaam = ""
-            ' Only a debit or credit click sets gewijzigd, so without one the window closes
+            ' Only a debit or credit choice by the user sets gewijzigd, so without one the window closes
             ' without asking.
             If gewijzigd Then
                 If MessageBox.Show("Gegevens zijn gewijzigd. Opslaan?", "LogiSal", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.Yes Then
@@ -84,7 +84,7 @@ Public Class frm_VasteKoppelingen
     ''' Click is handled rather than SelectedIndexChanged, so the selections set in code when
     ''' switching topics neither write back nor mark the form as changed.
     ''' </summary>
-    Private Sub lst_Debet_Click(sender As Object, e As System.EventArgs) Handles lst_Debet.Click
+    Private Sub lst_Debet_Click(sender As Object, e As System.EventArgs) Handles lst_Debet.Click, lst_Debet.KeyUp
         Try
             Fase = 0
             ErBnaam = ""
@@ -99,7 +99,7 @@ Public Class frm_VasteKoppelingen
         End Try
     End Sub
 
-    Private Sub lst_Credit_Click(sender As Object, e As System.EventArgs) Handles lst_Credit.Click
+    Private Sub lst_Credit_Click(sender As Object, e As System.EventArgs) Handles lst_Credit.Click, lst_Credit.KeyUp
         Try
             Fase = 0
             ErBnaam = ""
