@@ -132,9 +132,10 @@ Public Class Frm5LAcontr
                             Fase = 707
                             Fase = 708
                             ErBnaam = P & "  =  "
-                            kix = InStr(P, u4File, "</") : Fase = 709 : If kix < 0 Then kix = 0
+                            kix = InStr(P, u4File, "</") : Fase = 709 : If kix = 0 Then kix = P - 1
                             Fase = 710
                             Dim kix2 As Integer = InStr(kix + 1, u4File, ">")
+                            If kix2 = 0 Then kix2 = u4Len
                             Fase = 711
                             ' A "><" before the closing '>' splits adjacent elements instead.
                             ' Example: "<A><B>1</B>" gives "<A>", then "<B>1</B>".
