@@ -17,6 +17,7 @@ Public Class Frm6Opties
         Try
             ' Restores the wage-code choice from Klk, which cmd_Volgende_Click sets.
             If Klk = True Then ChkLK.Checked = True Else ChkLK.Checked = False
+            TxtLk.Enabled = ChkLK.Checked
             Oude = "Bepaal hieronder uw keuze voor de verschillende mogelijkheden"
             Oude &= vbCr : Oude &= vbCr
             Oude &= "Er kunnen tijdens het importeren meldingen komen."
