@@ -80,8 +80,8 @@ Public Class Frm7WgEmps
                 If TA1 > 0 Then Oude = Mid(Ber(TA1), P1, P2 - P1) : WG(7) = Oude
                 Fase = 35 : TA1 = ZoekInX("<TelNr>", 1, BerLaatste)
                 If TA1 > 0 Then WG(8) = Mid(Ber(TA1), P1, P2 - P1)
-                ' Fallback numbers restart at 9001 for every file read.
-                VolgNr = 9000
+                ' Fallback numbers start at 9001 and continue across all files read.
+                If nEm = 1 Then VolgNr = 9000
 
                 ' RUNS
                 Fase = 40 : TA1 = ZoekInX("<TijdvakAangifte>", 1, BerLaatste) : TA2 = ZoekInX("</TijdvakAangifte>", TA1, BerLaatste)
@@ -94,16 +94,17 @@ Public Class Frm7WgEmps
                     Z1 = ZoekInX("<InkomstenverhoudingInitieel>", Z2, TA2)
                     If Z1 > 0 Then
                         Z2 = ZoekInX("</InkomstenverhoudingInitieel>", Z1, TA2)
+                        If Z2 = 0 Then LL.Items.Add("GEEN AFSLUITING INKOMSTENVERHOUDINGINITIEEL GEVONDEN.") : Waarschuwing = True : Exit Do
                         If Z2 > 0 Then
                             Fase = 55 : Oude = Emp(32) : Fase = 60
 
                             ' Persnr
                             Z3 = ZoekInX("<PersNr>", Z1, Z2) : If Z3 > 0 Then EmpNmr = Mid(Ber(Z3), P1, P2 - P1)
                             ' NumIV
-                            Fase = 61 : Z3 = ZoekInX("<NumIV>", Z1, Z2) : If Z3 > 0 Then LstPrd = Mid(Ber(Z3), P1, P2 - P1)
+                            Fase = 61 : LstPrd = "" : Z3 = ZoekInX("<NumIV>", Z1, Z2) : If Z3 > 0 Then LstPrd = Mid(Ber(Z3), P1, P2 - P1)
 
                             ' Sofinr
-                            Fase = 70 : Z3 = ZoekInX("<SofiNr>", Z1, Z2)
+                            Fase = 70 : Sofinr = "" : Z3 = ZoekInX("<SofiNr>", Z1, Z2)
                             If Z3 > 0 Then
                                 Oude = Mid(Ber(Z3), P1, P2 - P1) : If Len(Oude) = 8 Then Oude = "0" & Oude
                                 ' Eight digits get a leading zero, and "123456782" becomes
@@ -369,7 +370,7 @@ Verderlezn0:
                                 ' code must lead the entry. WG(25) is set only from the CAO tag,
                                 ' not from the CAO inlening tag below. When no entry matches, the
                                 ' bare code or "9999" is stored.
-                                If Strings.Left(Cao(i), Len(Oude)) = Oude Then Oude = Cao(i) : WG(25) = Cao(i) : Exit For
+                                If Val(Strings.Left(Cao(i), 4)) = Val(Oude) Then Oude = Cao(i) : WG(25) = Cao(i) : Exit For
                             Next i
                             Emp(45) = Oude
                             ' CAO invlening
@@ -378,7 +379,7 @@ Verderlezn0:
                                 iVoorloop = Mid(Ber(Z3), P1, P2 - P1) : iVoorloop = Strings.Left(iVoorloop, 4)
                                 If Val(iVoorloop) < 10000 And Val(iVoorloop) <> 0 Then Oude = iVoorloop
                             End If
-                            For i = 1 To CaoLaatste : If Strings.Left(Cao(i), Len(Oude)) = Oude Then Oude = Cao(i) : Exit For
+                            For i = 1 To CaoLaatste : If Val(Strings.Left(Cao(i), 4)) = Val(Oude) Then Oude = Cao(i) : Exit For
                             Next i : Emp(46) = Oude
 
                             ' def loonbestanddeel
