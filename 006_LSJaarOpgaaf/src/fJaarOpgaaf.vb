@@ -175,9 +175,11 @@ Module JaarOpgaafGeneral
             Fase = 2
 
             Image = Drawing.Image.FromFile(Locatie)
-            ' Pixels to millimetres at 96 DPI (25.4 / 96 ≈ 0.2646), so a 378-pixel-wide image
-            ' gives "100". A missing file or any error gives "0".
-            Return (Math.Round(Image.Width * 0.2646)).ToString
+            Using Image
+                ' Pixels to millimetres at 96 DPI (25.4 / 96 ≈ 0.2646), so a 378-pixel-wide image
+                ' gives "100". A missing file or any error gives "0".
+                Return (Math.Round(Image.Width * 0.2646)).ToString
+            End Using
 
         Catch ex As Exception
             ErModule = "Jaaropgaaf - General - GetBreedteImage"
