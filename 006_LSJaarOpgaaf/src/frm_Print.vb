@@ -595,6 +595,7 @@ Public Class frm_Print
             ErModule = "Jaaropgaaf - frm_Print - cmd_Print_Click"
             ErPres()
             Cursor = Cursors.Default
+            cmd_Print.Enabled = True
         End Try
     End Sub
     Private Sub cmd_Setup_Click(sender As Object, e As EventArgs) Handles cmd_Setup.Click
@@ -611,6 +612,7 @@ Public Class frm_Print
             ErModule = "Jaaropgaaf - frm_Print - cmd_Setup_Click"
             ErPres()
             Cursor = Cursors.Default
+            cmd_Setup.Enabled = True
         End Try
     End Sub
 
@@ -984,6 +986,7 @@ Public Class frm_Print
             End If
 
             report.Export(bestandsNaam)
+            MessageBox.Show("Jaaropgaven opgeslagen in één PDF zonder wachtwoord." & Environment.NewLine & bestandsNaam, "LogiSal PDF Jaaropgaaf", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
             ErModule = "Jaaropgaaf - frm_Print - AlleJopgNaarPDFzonderWW"
@@ -1476,6 +1479,7 @@ Public Class frm_Print
         ' is raised before each store, so entries 1 to index are filled.
         Dim tijdelijkeBestanden(9999) As String
         Dim index As Integer
+        Dim pdfBestand As String = ""
         Try
             Fase = 0
             ErBnaam = ""
@@ -1586,7 +1590,7 @@ Public Class frm_Print
 
 
                     Fase = 1113
-                    Dim pdfBestand As String = pad & WgNr & "\" & LogiKlantnr & "." & WgNr & "_" & Emp(9).Trim & "_A_" & ditJaar.ToString & "_01_01.pdf"
+                    pdfBestand = pad & WgNr & "\" & LogiKlantnr & "." & WgNr & "_" & Emp(9).Trim & "_A_" & ditJaar.ToString & "_01_01.pdf"
                     ErBnaam = pdfBestand
                     Fase = 1115
                     Fase = 1116
@@ -1617,7 +1621,7 @@ Public Class frm_Print
                 msgS &= Chr(13)
                 msgS &= "Deze fout komt van de server van ESS en dat kan tijdelijk zijn. Levering van deze specificatie aan ESS is niet gelukt. U kunt wel doorwerken. "
                 MessageBox.Show(msgS, "Server ESS melding")
-                If Fase > 1113 Then Kill(Bnaam)
+                If Fase > 1113 AndAlso pdfBestand <> "" AndAlso File.Exists(pdfBestand) Then File.Delete(pdfBestand)
                 lblLess.Visible = False
                 cmd_Ess.Enabled = True
             Else
