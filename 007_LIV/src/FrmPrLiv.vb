@@ -201,10 +201,11 @@ Public Class FrmPrLiv
             ErBnaam = ""
             Cursor = Cursors.WaitCursor : cmdPrint.Enabled = False : Refresh()
             CP.Print()
-            Cursor = Cursors.Default : cmdPrint.Enabled = True
         Catch ex As Exception
             ErModule = "Liv - FrmPrLiv - CmdPrint_Click"
             ErPres()
+        Finally
+            Cursor = Cursors.Default : cmdPrint.Enabled = True
         End Try
     End Sub
 
@@ -212,10 +213,11 @@ Public Class FrmPrLiv
         Try
             Cursor = Cursors.WaitCursor : cmdSetup.Enabled = False : Refresh()
             CP.PrintDialog()
-            Cursor = Cursors.Default : cmdSetup.Enabled = True
         Catch ex As Exception
             ErModule = "Liv - FrmPrLiv - CmdSetup_Click"
             ErPres()
+        Finally
+            Cursor = Cursors.Default : cmdSetup.Enabled = True
         End Try
     End Sub
 
