@@ -76,33 +76,35 @@ Partial Public Class frm_Mail
             ' A CC or BCC of four characters or fewer after trimming is treated as empty. The same
             ' rule applies in MailViaOutlook.
             If Len(Trim(txt_CC.Text)) > 4 Then
-                pmailText = pmailText & "&cc="
+                pmailText = pmailText & "?cc="
                 pmailText = pmailText & txt_CC.Text
             End If
 
             Fase = 20
             If Len(Trim(txt_BCC.Text)) > 4 Then
-                pmailText = pmailText & "&bcc="
+                pmailText = pmailText & If(pmailText.Contains("?"), "&bcc=", "?bcc=")
                 pmailText = pmailText & txt_BCC.Text
             End If
 
             Fase = 30
-            pmailText = pmailText & "?subject="
-            pmailText = pmailText & txt_Onderwerp.Text
+            pmailText = pmailText & If(pmailText.Contains("?"), "&subject=", "?subject=")
+            pmailText = pmailText & Uri.EscapeDataString(txt_Onderwerp.Text)
 
             Fase = 40
             pmailText = pmailText & "&body="
-            pmailText = pmailText & txt_Body.Text
+            pmailText = pmailText & Uri.EscapeDataString(txt_Body.Text)
 
             Fase = 50
-            ' Only the first item's attachments are used. An empty listMailGegevens throws here
-            ' and ends in the Catch.
-            For Each l As String In listMailGegevens(0).listAttachments
+            ' Only the first item's attachments are used. An empty listMailGegevens adds no
+            ' attachments.
+            If listMailGegevens.Count > 0 Then
+                For Each l As String In listMailGegevens(0).listAttachments
 
-                Fase = 51
-                pmailText = pmailText & "&attachment="
-                pmailText = pmailText & l
-            Next
+                    Fase = 51
+                    pmailText = pmailText & "&attachment="
+                    pmailText = pmailText & l
+                Next
+            End If
 
             Fase = 60
             MsgBox(pmailText)
@@ -180,9 +182,11 @@ Partial Public Class frm_Mail
             Fase = 90
             ' Fase stays at 90 while attachments are added, and the Catch uses that value to tell
             ' attachment failures apart.
-            For Each strAttachment In listMailGegevens(0).listAttachments
-                lnewMail.Attachments.Add(strAttachment)
-            Next
+            If listMailGegevens.Count > 0 Then
+                For Each strAttachment In listMailGegevens(0).listAttachments
+                    lnewMail.Attachments.Add(strAttachment)
+                Next
+            End If
 
             Fase = 100
             lnewMail.Send()
@@ -229,10 +233,10 @@ Partial Public Class frm_Mail
     ''' <summary>
     ''' Gmail expects the raw message in base64url: padding is trimmed and "+" and "/" become "-"
     ''' and "_". For example "?&gt;?" gives "Pz4/" and then "Pz4_", and "a" gives "YQ==" and then
-    ''' "YQ". The string is turned back into bytes as ASCII.
+    ''' "YQ". The string is turned back into bytes as UTF-8.
     ''' </summary>
     Private Shared Function StringToBase64url(ByVal data As String) As String
-        Return Convert.ToBase64String(System.Text.Encoding.ASCII.GetBytes(data)).TrimEnd("="c).Replace("+"c, "-"c).Replace("/"c, "_"c)
+        Return Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(data)).TrimEnd("="c).Replace("+"c, "-"c).Replace("/"c, "_"c)
     End Function
 
     Private Function CreateAndSendMail(ByVal optie As String, ByVal item As SelnoDor.objMailGegevens) As Boolean
@@ -281,8 +285,7 @@ Partial Public Class frm_Mail
                     ' SetOAuth2GmailSettings.
                     service.Users.Messages.Send(GM_message, "me").Execute()
 
-                    ' The attachment streams kept in lstStreams are released only after a
-                    ' successful send.
+                    ' The attachment streams kept in lstStreams are released after the send.
                     For Each fs As IO.FileStream In lstStreams
                         fs.Dispose()
                     Next
@@ -292,6 +295,9 @@ Partial Public Class frm_Mail
                 Catch ex As Exception
                     ' A failure on the Gmail path is reported only through the False return and
                     ' Fase 199. No message is shown.
+                    For Each fs As IO.FileStream In lstStreams
+                        fs.Dispose()
+                    Next
                     Fase = 199
                     Return False
                 End Try
