@@ -338,10 +338,11 @@ Partial Public Class frm_Mail
     ''' rules as the Gmail version, so both paths report in the same way.
     ''' </summary>
     Private Sub VerzendEenMailVanSerie(mailItem As objMailGegevens, frm As frm_MailLog, optie As String, ByRef tellerSuccesvol As Integer, ByRef tellerFailed As Integer)
+        Dim objMailsender As Smtp = Nothing
         Try
             Dim mailServer = New SmtpServer()
             mailServer = SetSMTPSettings()
-            Dim objMailsender As New Smtp()
+            objMailsender = New Smtp()
             objMailsender.SmtpServers.Add(mailServer)
             'Afzender
             objMailsender.From.AsString = mailInstellingen.afzender
@@ -414,6 +415,7 @@ Partial Public Class frm_Mail
             End If
             objMailsender.Dispose()
         Catch ex As Exception
+            If objMailsender IsNot Nothing Then objMailsender.Dispose()
             ErModule = "LogiMail - frm_Mail - VerzendEenMailVanSerie"
             ErPres()
         End Try
