@@ -113,11 +113,14 @@ Module LogiSalStartGeneral
 
             Fase = 51
             current_user = root
-            current_user.CreateSubKey("LogiSal2019", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None)
+            current_user.CreateSubKey("LogiSal2019", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None).Close()
             current_user = current_user.OpenSubKey("LogiSal2019", True)
-            current_user.CreateSubKey("Settings", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None)
-            current_user = current_user.OpenSubKey("Settings", True)
+            current_user.CreateSubKey("Settings", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None).Close()
+            Dim settings_key As Microsoft.Win32.RegistryKey = current_user.OpenSubKey("Settings", True)
+            current_user.Close()
+            current_user = settings_key
             current_user.SetValue("OpgestartIn", ConvertToUncPath(Pad))
+            current_user.Close()
             Fase = 52
         Catch ex As Exception
             ErModule = "LS_LogiSalStart - LogiSalStartGeneral - Starter"
@@ -327,8 +330,8 @@ Module LogiSalStartGeneral
     Public Sub GebruikerNaarInstelling()
         Try
             If instellingen.multiUser = "199959" Then
-                If instellingen.KnoppenHoofdmenu.Length > 50 Then instellingen.KnoppenHoofdmenu = gebruiker.knoppenHoofdmenu
-                If instellingen.StartSchermInstelling.Length() > 15 Then instellingen.StartSchermInstelling = gebruiker.startschermInstelling
+                If gebruiker.knoppenHoofdmenu.Length > 50 Then instellingen.KnoppenHoofdmenu = gebruiker.knoppenHoofdmenu
+                If gebruiker.startschermInstelling.Length() > 15 Then instellingen.StartSchermInstelling = gebruiker.startschermInstelling
             End If
 
         Catch ex As Exception
