@@ -169,7 +169,7 @@ Module LogiSalStartGeneral
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub Starter()
-        Dim key As Microsoft.Win32.RegistryKey
+        Dim key As Microsoft.Win32.RegistryKey = Nothing
         ' The key goes under HKEY_CURRENT_USER, so each Windows user keeps their own start path.
         Dim regLocalMachine As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
         Try
@@ -183,15 +183,21 @@ Module LogiSalStartGeneral
             key = regLocalMachine
             ' CreateSubKey opens the key if it already exists. It runs first because OpenSubKey
             ' returns Nothing for a missing key.
-            key.CreateSubKey("BririLia", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None)
+            key.CreateSubKey("BririLia", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None).Close()
             key = key.OpenSubKey("BririLia", True)
-            key.CreateSubKey("Settings", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None)
-            key = key.OpenSubKey("Settings", True)
+            key.CreateSubKey("Settings", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, Microsoft.Win32.RegistryOptions.None).Close()
+            Dim settingsKey As Microsoft.Win32.RegistryKey = key.OpenSubKey("Settings", True)
+            key.Close()
+            key = settingsKey
             key.SetValue("OpgestartIn", ConvertToUncPath(Pad))
             Fase = 52
         Catch ex As Exception
             ErModule = "LS_LogiSalStart - LogiSalStartGeneral - Starter"
             ErPres()
+        Finally
+            If key IsNot Nothing AndAlso key IsNot regLocalMachine Then
+                key.Close()
+            End If
         End Try
     End Sub
 #End Region 'Starter()
@@ -331,6 +337,8 @@ Module LogiSalStartGeneral
         Catch ex As Exception
             Err.Clear()
             Return False
+        Finally
+            WebClientVersion.Dispose()
         End Try
     End Function
     Private Function LeesUpdateFile() As String
@@ -464,12 +472,12 @@ Module LogiSalStartGeneral
     Public Sub GebruikerNaarInstelling()
         Try
             If instellingen.multiUser = "199959" Then
-                ' The user's own values replace the settings only when the current strings are
-                ' longer than 50 and 15 characters.
-                If instellingen.KnoppenHoofdmenu.Length > 50 Then
+                ' The user's own values replace the settings only when they are longer than 50 and
+                ' 15 characters, so an empty user value keeps the setting.
+                If gebruiker.knoppenHoofdmenu.Length > 50 Then
                     instellingen.KnoppenHoofdmenu = gebruiker.knoppenHoofdmenu
                 End If
-                If instellingen.StartSchermInstelling.Length > 15 Then
+                If gebruiker.startschermInstelling.Length > 15 Then
                     instellingen.StartSchermInstelling = gebruiker.startschermInstelling
                 End If
             End If
