@@ -403,7 +403,10 @@ Partial Module PrintenSlipsGeneral
             While Not BoeknEind
                 j += 1
                 LeesBoeking(j)
-                If SL(1, 1) = "LEEG" Then BoeknEind = True
+                If SL(1, 1) = "LEEG" Then
+                    BoeknEind = True
+                    Continue While
+                End If
                 DSteller = DSteller + 1
                 DS(DSteller, 1) = WgNr + "EM" + EmpNr + ".dat"
                 DS(DSteller, 2) = SL(1, 4)
