@@ -160,9 +160,9 @@ Partial Module PrintenSlipsGeneral
                 salarisSpecificatie.aantalZiekteDagen = FormatNumber(SL(3, 4), 2, , False)
                 salarisSpecificatie.basisGegevensAantalRegels += 1
             End If
-            ' Unlike the padded reads further on, this needs wg(40) to hold at least 44
-            ' characters. A shorter value goes to the catch, and the fields after it stay unset.
-            If wg(40).Substring(43, 1) = "1" Then
+            ' Like the padded reads further on, wg(40) is padded here, so a value shorter than
+            ' 44 characters reads as a blank and the hours line is not shown.
+            If (wg(40) & Space(44)).Substring(43, 1) = "1" Then
                 salarisSpecificatie.aantalUrenHeader = If(Engels, "Hours", "Aantal verloonde uren")
                 salarisSpecificatie.aantalUren = FormatNumber(SL(5, 4), 2, , False)
                 salarisSpecificatie.basisGegevensAantalRegels += 1
