@@ -212,7 +212,7 @@ Partial Module PrintenSlipsGeneral
                     End If
                 End If
                 Fase = 25
-                If Mid(SL(slipTeller, 5), 5, 1) = "1" Then
+                If PrintInhoudingAanhef AndAlso Mid(SL(slipTeller, 5), 5, 1) = "1" Then
                     PR(printTeller, 3) = FormatNumber(Val(SL(slipTeller, 3).Replace(",", ".")), 2, False, False, False, 0)
                 End If
             End If
@@ -266,19 +266,19 @@ Partial Module PrintenSlipsGeneral
             ' and slipTeller.
             If SamenVoegen And Val(SL(slipTeller, 1)) - 100 = inhNr Then
                 Fase = 21
-                Getal = Val(SL(slipTeller - 1, 2)) + Val(SL(slipTeller, 2))
+                Getal = Val(SL(slipTeller - 1, 2).Replace(",", ".")) + Val(SL(slipTeller, 2).Replace(",", "."))
                 Getal = Math.Round(Getal, 2)
                 PR(printTeller, 4) = FormatNumber(Getal, 2, False, False, False, 0)
-                Getal = Val(SL(slipTeller - 1, 3)) + Val(SL(slipTeller, 3))
+                Getal = Val(SL(slipTeller - 1, 3).Replace(",", ".")) + Val(SL(slipTeller, 3).Replace(",", "."))
                 Getal = Math.Round(Getal, 2)
                 PR(printTeller, 6) = FormatNumber(Getal, 2, False, False, False, 0)
                 Fase = 23
                 If Mid(SL(slipTeller, 5), 5, 1) = "1" Then
-                    Getal = Val(SL(slipTeller - 1, 3)) + Val(SL(slipTeller, 3))
+                    Getal = Val(SL(slipTeller - 1, 3).Replace(",", ".")) + Val(SL(slipTeller, 3).Replace(",", "."))
                     Getal = Math.Round(Getal, 2)
                     PR(printTeller, 3) = FormatNumber(Getal, 2, False, False, False, 0)
                 ElseIf Mid(SL(slipTeller, 5), 5, 1) = "5" Then
-                    Getal = Val(SL(slipTeller - 1, 3)) + Val(SL(slipTeller, 3))
+                    Getal = Val(SL(slipTeller - 1, 3).Replace(",", ".")) + Val(SL(slipTeller, 3).Replace(",", "."))
                     Getal = Math.Round(Getal * 0.5, 2)
                     PR(printTeller, 3) = FormatNumber(Getal, 2, False, False, False, 0)
                 End If
