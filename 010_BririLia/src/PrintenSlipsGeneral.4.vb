@@ -35,7 +35,7 @@ Partial Module PrintenSlipsGeneral
             ' This runs after the 410 label is chosen, so the suffix sticks to it, but codes 411
             ' and 499 replace the label below and drop the suffix. PadRight(16) makes a short
             ' WG(40) read as blank, which Val turns into 0.
-            If Val(WG(40).PadRight(16).Substring(15, 1)) = 1 AndAlso Val(SL(3, 2)) = 10 Then
+            If Val((WG(40) & "").PadRight(16).Substring(15, 1)) = 1 AndAlso Val(SL(3, 2)) = 10 Then
                 PR(printTeller, 1) = String.Concat(PR(printTeller, 1), " (voordeelregel)")
             End If
             Fase = 24
@@ -116,16 +116,16 @@ Partial Module PrintenSlipsGeneral
                 Fase = 23
                 If SL(slipTeller, 5).PadRight(5).Substring(4, 1) = "1" Then
                     Getal = 1
-                    Dim som As Double = Val(SL(slipTeller, 3)) + Val(SL(slipTeller - 1, 3))
+                    Dim som As Double = Val(SL(slipTeller, 3).Replace(",", ".")) + Val(SL(slipTeller - 1, 3).Replace(",", "."))
                     ' Rounding to two decimals drops floating point noise from the addition, e.g.
                     ' 0.1 + 0.2.
                     som = Math.Round(som, 2)
                     PR(printTeller, 3) = FormatNumber(som, 2, False, False, False, 0)
-                    som = Val(SL(slipTeller, 2)) + Val(SL(slipTeller - 1, 2))
+                    som = Val(SL(slipTeller, 2).Replace(",", ".")) + Val(SL(slipTeller - 1, 2).Replace(",", "."))
                     som = Math.Round(som, 2)
                     PR(printTeller, 4) = FormatNumber(som, 2, False, False, False, 0)
                     If SL(slipTeller, 5).IndexOf("WNSZVW*") <> -1 Then  'Werkgeversbijdrage toemaken
-                        som = Val(SL(slipTeller - 1, 3)) + Val(SL(slipTeller, 3))
+                        som = Val(SL(slipTeller - 1, 3).Replace(",", ".")) + Val(SL(slipTeller, 3).Replace(",", "."))
                         PR(printTeller, 6) = FormatNumber(som, 2, False, False, False, 0)
                     End If
                 End If
@@ -302,17 +302,18 @@ Partial Module PrintenSlipsGeneral
             Dim empId As Integer = 0
             For slipTeller As Integer = 20 To SlLaatste
                 ErBnaam = Emp(50)
-                ' Three spaces are appended before the 3-character cut at index 119. Entries are
-                ' tried in the order 27, 50, 29, 21, 12, and the first match wins.
-                If SL(slipTeller, 1) = (Emp(27) & "   ").Substring(119, 3) Then
+                ' Each entry is padded to 122 characters before the 3-character cut at index 119,
+                ' so a short entry reads as blank. Entries are tried in the order 27, 50, 29, 21,
+                ' 12, and the first match wins.
+                If SL(slipTeller, 1) = Emp(27).PadRight(122).Substring(119, 3) Then
                     empId = 27
-                ElseIf SL(slipTeller, 1) = (Emp(50) & "   ").Substring(119, 3) Then
+                ElseIf SL(slipTeller, 1) = Emp(50).PadRight(122).Substring(119, 3) Then
                     empId = 50
-                ElseIf SL(slipTeller, 1) = (Emp(29) & "   ").Substring(119, 3) Then
+                ElseIf SL(slipTeller, 1) = Emp(29).PadRight(122).Substring(119, 3) Then
                     empId = 29
-                ElseIf SL(slipTeller, 1) = (Emp(21) & "   ").Substring(119, 3) Then
+                ElseIf SL(slipTeller, 1) = Emp(21).PadRight(122).Substring(119, 3) Then
                     empId = 21
-                ElseIf SL(slipTeller, 1) = (Emp(12) & "   ").Substring(119, 3) Then
+                ElseIf SL(slipTeller, 1) = Emp(12).PadRight(122).Substring(119, 3) Then
                     empId = 12
                 Else
                     empId = 0
@@ -344,9 +345,9 @@ Partial Module PrintenSlipsGeneral
             ' The block is skipped when SL(17, 1) is zero or not numeric.
             If Val(SL(17, 1)) <> 0 Then
                 printTeller = printTeller + 1
-                Oude = AddCharToString(Emp(12), " ", Emp(12).Length + 18, StartPosition.Right, 0).Substring(0, 34).Trim
+                Oude = Emp(12).PadRight(34).Substring(0, 34).Trim
                 If Len(Oude) <> 0 Then
-                    Oude = AddCharToString(Emp(12), " ", Emp(12).Length + 10, StartPosition.Right, 0).Substring(0, 34).Trim
+                    Oude = Emp(12).PadRight(34).Substring(0, 34).Trim
                     PR(printTeller, 1) = "Netto " & Oude
                     If Mid(Emp(12), 77, 1) = "1" Then
                         Oude = Mid(Emp(12), 46, 31)
