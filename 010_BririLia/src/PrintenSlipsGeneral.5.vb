@@ -147,9 +147,9 @@ Partial Module PrintenSlipsGeneral
                                         ' For type 11 the base is column 2 minus column 3.
                                         ' Example: column 2 100 and column 3 40 gives (40 - 100) *
                                         ' -1 = 60.
-                                        Getal = (Val(SL(p, 3)) - Val(SL(p, 2))) * -1
+                                        Getal = (Val(SL(p, 3).Replace(",", ".")) - Val(SL(p, 2).Replace(",", "."))) * -1
                                         ResM(2, ResMT) = FormatNumber(Getal, 2, False, False, False, 0)  ' erg lomp maar werkt het
-                                        ResM(4, ResMT) = FormatNumber(Val(SL(p, 3)), 2, False, False, False, 0)
+                                        ResM(4, ResMT) = FormatNumber(Val(SL(p, 3).Replace(",", ".")), 2, False, False, False, 0)
                                     Else
                                         ResM(4, ResMT) = FormatNumber(0.0, 2, False, False, False, 0)
                                     End If
@@ -246,9 +246,9 @@ Partial Module PrintenSlipsGeneral
                                 ' subtracting additions and adding withdrawals. Example: ResC 40,
                                 ' column 2 8, column 3 0, column 4 16 gives begin 48, added 8,
                                 ' taken 16, and 48 + 8 - 16 = 40 again.
-                                Getal = ResC(ResTel) - Val(SL(p, 2)) - Val(SL(p, 3)) + Val(SL(p, 4))
+                                Getal = ResC(ResTel) - Val(SL(p, 2).Replace(",", ".")) - Val(SL(p, 3).Replace(",", ".")) + Val(SL(p, 4).Replace(",", "."))
                                 tvtM(tvtMT, 2) = FormatNumber(Getal, 2, False, False, False, 0)
-                                Getal = Val(SL(p, 2)) + Val(SL(p, 3))
+                                Getal = Val(SL(p, 2).Replace(",", ".")) + Val(SL(p, 3).Replace(",", "."))
                                 tvtM(tvtMT, 3) = FormatNumber(Getal, 2, False, False, False, 0)
                                 tvtM(tvtMT, 4) = FormatNumber(Val(SL(p, 4).Replace(",", ".")), 2, False, False, False, 0)
                                 tvtM(tvtMT, 5) = FormatNumber(ResC(ResTel), 2, False, False, False, 0)
