@@ -33,7 +33,7 @@ Partial Module PrintenSlipsGeneral
                 ' Codes 100 to 179 whose LK(4) text has "T" at position 28 are left out here; the
                 ' cost-price overview shows them with reversed sign.
                 If Contr >= 100 And Contr < 180 Then
-                    If LK(4, Contr - 100).Length >= 28 Then
+                    If Not IsNothing(LK(4, Contr - 100)) AndAlso LK(4, Contr - 100).Length >= 28 Then
                         If LK(4, Contr - 100).Substring(27, 1) = "T" Then
                             lh = True
                         End If
@@ -123,7 +123,7 @@ Partial Module PrintenSlipsGeneral
 
                 lh = False
                 If Contr >= 100 And Contr < 180 Then
-                    If LK(4, Contr - 100).Length >= 28 Then
+                    If Not IsNothing(LK(4, Contr - 100)) AndAlso LK(4, Contr - 100).Length >= 28 Then
                         If LK(4, Contr - 100).Substring(27, 1) = "T" Then
                             lh = True
                         End If
@@ -416,10 +416,9 @@ Partial Module PrintenSlipsGeneral
         Try
             Fase = 0
             ErBnaam = ""
-            ' Find with naamPdf.Contains checks whether any earlier name occurs inside naamPdf,
-            ' not whether it is equal to it. For example, with "A.pdf" in the list, "BA.pdf" also
-            ' counts as taken.
-            Dim test = lijstPdfNamen.Find(AddressOf naamPdf.Contains)
+            ' Find with naamPdf.Equals checks whether any earlier name is equal to naamPdf.
+            ' For example, with "A.pdf" in the list, "BA.pdf" does not count as taken.
+            Dim test = lijstPdfNamen.Find(AddressOf naamPdf.Equals)
             If test <> Nothing Then
                 Return False
             End If
