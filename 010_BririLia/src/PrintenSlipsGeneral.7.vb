@@ -242,10 +242,6 @@ Partial Module PrintenSlipsGeneral
             Fase = 0
             ErBnaam = ""
 
-            GetHeaderFooterGegevens(Kop, Trim(SV(10)) & Trim(SV(20)), "LogiSal® Salarisspecificatie", True)
-            reportFunctions.SetHeaderFooter(reportPdf, reportItems, Kop, SV)
-
-
             Fase = 15
             If printVerschillendeWerkGevers Then
                 ' WgNr is a shared value. Setting it here switches the employer whose master data
@@ -266,6 +262,9 @@ Partial Module PrintenSlipsGeneral
                 End If
                 GetLayout(instellingen.layOutCode)
             End If
+
+            GetHeaderFooterGegevens(Kop, Trim(SV(10)) & Trim(SV(20)), "LogiSal® Salarisspecificatie", True)
+            reportFunctions.SetHeaderFooter(reportPdf, reportItems, Kop, SV)
 
             Dim indDichtNaast As ReportLayOutItems
             Fase = 16
@@ -290,6 +289,7 @@ Partial Module PrintenSlipsGeneral
         Catch ex As Exception
             ErModule = "PrintenSlips - PrintenSlipsGeneral - CreatePdfSlipFile"
             ErPres()
+            Throw
         End Try
     End Sub
 
@@ -324,8 +324,6 @@ Partial Module PrintenSlipsGeneral
             ' The defaults replace only the local parameter; the caller's items are not changed.
             reportITems = reportFunctions.GetReportDefaultItems
             reportFunctions.SetReportMargins(reportPdf, reportITems)
-            GetHeaderFooterGegevens(Kop, False)
-            reportFunctions.SetHeaderFooter(reportPdf, reportITems, Kop, Nothing)
 
             Fase = 612
             If printVerschillendeWerkGevers Then
@@ -343,12 +341,16 @@ Partial Module PrintenSlipsGeneral
                 GetLayout(instellingen.layOutCode)
             End If
 
+            GetHeaderFooterGegevens(Kop, False)
+            reportFunctions.SetHeaderFooter(reportPdf, reportITems, Kop, Nothing)
+
             PrintBasisGegevensKostPrijs(reportPdf, reportITems, item)
             PrintKostPrijsGegevens(reportPdf, reportITems, item, 1)
 
         Catch ex As Exception
             ErModule = "PrintenSlips - PrintenSlipsGeneral - CreatePdfKostPrijs"
             ErPres()
+            Throw
         End Try
     End Sub
 
@@ -393,8 +395,6 @@ Partial Module PrintenSlipsGeneral
             Table.Width = Convert.ToSingle(SV(88)) + Convert.ToSingle(SV(89)) & "mm" 'breedte van de tabel
             Table.Cols(0).Width = SV(88) & "mm"      'breedte kolom afdeling
             Table.Cols(1).Width = SV(89) & "mm"      'breedte kolom naam
-
-            GridInstellingen(Table, SV(106), SV(107), SV(103), True)
 
             Table.Style.FontName = SV(100)
             Table.Style.FontSize = ConvertToInt32(SV(101))
@@ -456,6 +456,7 @@ Partial Module PrintenSlipsGeneral
                     Table.Cells(regelTeller, 1).Text = " "
                 Next
             End If
+            GridInstellingen(Table, SV(106), SV(107), SV(103), True)
             report.Body.Children.Add(Table)
 
         Catch ex As Exception
