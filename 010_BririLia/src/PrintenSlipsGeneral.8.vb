@@ -40,8 +40,6 @@ Partial Module PrintenSlipsGeneral
             row.Cols(0).Width = SV(88) & "mm"
             row.Cols(1).Width = SV(89) & "mm"
 
-            GridInstellingen(row, SV(86), SV(87), SV(83), True)
-
             row.Style.FontName = SV(80)
             row.Style.FontSize = ConvertToInt32(SV(81))
             row.Style.FontBold = System.Convert.ToBoolean(ConvertToInt32(SV(84)))
@@ -155,6 +153,8 @@ Partial Module PrintenSlipsGeneral
                 Next
 
             End If
+
+            GridInstellingen(row, SV(86), SV(87), SV(83), True)
 
             report.Body.Children.Add(row)
         Catch excep As System.Exception
@@ -401,8 +401,10 @@ Partial Module PrintenSlipsGeneral
                 If LogoDoen = "1" Then
                     If System.IO.File.Exists(LogoNaam) Then
                         ErBNaam = "Logonaam " & LogoNaam
-                        'Bitmap.FromFile maakt de image file. Hierdoor is de file niet verwijderbaar tot het programma wordt afgesloten. Dit is onwenselijk. 
-                        renderImage.Image = Bitmap.FromFile(LogoNaam)
+                        'Bitmap.FromFile houdt de image file open zolang de image bestaat. Daarom wordt een kopie gebruikt en het origineel direct vrijgegeven.
+                        Using bron As System.Drawing.Image = Bitmap.FromFile(LogoNaam)
+                            renderImage.Image = New Bitmap(bron)
+                        End Using
                         CType(renderImage, C1.C1Preview.RenderObject).X = CStr(ConvertToInt32(LogoLeft)) & "mm"
                         CType(renderImage, C1.C1Preview.RenderObject).Y = CStr(ConvertToInt32(LogoTop)) & "mm"
                         CType(renderImage, C1.C1Preview.RenderObject).Width = LogoBreed & "mm"
@@ -418,8 +420,10 @@ Partial Module PrintenSlipsGeneral
             If SV(180) = "1" Then
                 If System.IO.File.Exists(Pad & SV(183)) Then
                     ErBNaam = "Logonaam " & SV(183)
-                    'Bitmap.FromFile maakt de image file. Hierdoor is de file niet verwijderbaar tot het programma wordt afgesloten. Dit is onwenselijk. 
-                    renderImage.Image = Bitmap.FromFile(Pad & SV(183))
+                    'Bitmap.FromFile houdt de image file open zolang de image bestaat. Daarom wordt een kopie gebruikt en het origineel direct vrijgegeven.
+                    Using bron As System.Drawing.Image = Bitmap.FromFile(Pad & SV(183))
+                        renderImage.Image = New Bitmap(bron)
+                    End Using
                     CType(renderImage, C1.C1Preview.RenderObject).X = SV(182).Trim & "mm"
                     CType(renderImage, C1.C1Preview.RenderObject).Y = SV(181).Trim & "mm"
                     ' Val gives 0 for an empty or non-numeric width, and in that case the width is
