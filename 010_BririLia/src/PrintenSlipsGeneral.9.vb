@@ -146,7 +146,6 @@ Partial Module PrintenSlipsGeneral
             ' "prev.bottom" places this table directly under the object added to the body just
             ' before it, so the header must be added first.
             tableSlipGegevens.Y = "prev.bottom"
-            GridInstellingen(tableSlipGegevens, SV(126), SV(126), SV(123), True)
             tableSlipGegevens.Style.FontName = SV(120)
             tableSlipGegevens.Style.FontSize = ConvertToInt32(SV(121))
             tableSlipGegevens.Style.FontBold = ConvertToBoolean(SV(124))
@@ -197,6 +196,7 @@ Partial Module PrintenSlipsGeneral
             If SV(128) <> "XX" Then
                 tableSlipGegevens.Cols(4).Style.BackColor = Drawing.ColorTranslator.FromOle(ConvertToInt32(SV(128)))
             End If
+            GridInstellingen(tableSlipGegevens, SV(126), SV(127), SV(123), True)
             report.Body.Children.Add(tableSlipGegevens)
             ' The message goes below the table after one blank line, left-aligned with the table
             ' at SV(110). Integer.Parse throws on non-numeric text, which ends up in the Catch
@@ -344,7 +344,7 @@ Partial Module PrintenSlipsGeneral
             End If
             '
             Fase = 103
-            GridInstellingen(tableSnipperUren, SV(168), SV(169), SV(145), False)
+            GridInstellingen(tableSnipperUren, SV(168), SV(169), SV(165), False)
             Fase = 14
             tableSnipperUren.Rows(0).Height = "5mm"
             Fase = 105
@@ -383,7 +383,6 @@ Partial Module PrintenSlipsGeneral
             tableLoonBer.X = "prev.x"
             ' Placed directly under the leave-hours header added just above.
             tableLoonBer.Y = "prev.bottom"
-            GridInstellingen(tableLoonBer, SV(176), SV(177), SV(173), True)
             tableLoonBer.Style.FontName = SV(170)
             tableLoonBer.Style.FontSize = ConvertToInt32(SV(171))
             tableLoonBer.Style.FontBold = ConvertToBoolean(SV(174))
@@ -413,6 +412,7 @@ Partial Module PrintenSlipsGeneral
                 tableLoonBer.Rows(teller).Style.TextAlignVert = AlignVertEnum.Center
                 teller += 1
             Next
+            GridInstellingen(tableLoonBer, SV(176), SV(177), SV(173), True)
             report.Body.Children.Add(tableLoonBer)
         Catch ex As Exception
             ErModule = "PrintenSlips - PrintenSlipsGeneral - PrintSnipperUrenGegevens"
