@@ -253,7 +253,7 @@ Module PrintenSlipsGeneral
                             Oude = Oude.Substring(0, 2)
                         End If
                         ' aantalW > 0 alleen reex WN en aanvulgewaarborgd
-                        If Val(SL(SLk, 1)) = AantalW And Not Oude = "95" Then
+                        If AantalW > 0 AndAlso Val(SL(SLk, 1)) = AantalW And Not Oude = "95" Then
                             ResC(ResNr) = ResC(ResNr) - Val(SL(SLk, 3))
                             If ResStam(ResNr, 6) = "V" Then        'Verlofsaldi --> bij reductie 0
                                 ResC(ResNr) = 0
