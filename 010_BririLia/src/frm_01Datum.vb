@@ -294,7 +294,6 @@ Public Class frm_01Datum
                             ' "02/01/2020" is not placed before "10/12/2019" by string order.
                             If CDate(ProductieDatum) >= CDate(datumVan) And CDate(ProductieDatum) <= CDate(datumTm) Then
                                 Dim PrintItem As New ListViewItem(WgNr)
-                                lvw_Slips.Items.Add(PrintItem)
                                 PrintItem.SubItems.Add(EmpNr)
                                 PrintItem.SubItems.Add(AddCharToString(SL(1, 2), "0", 3, GeneralFunctions.StartPosition.Left, 0))
                                 PrintItem.SubItems.Add(SL(1, 3))
@@ -305,6 +304,7 @@ Public Class frm_01Datum
                                 ' The list item and its DS row are added in the same step, so list
                                 ' item i always matches DS row i + 1. Keep these together or a
                                 ' print picks the wrong slip.
+                                lvw_Slips.Items.Add(PrintItem)
                                 DSteller += 1
                                 DS(DSteller, 0) = WgNr & EmpNr
                                 DS(DSteller, 1) = Pad & WgNr & "\" & WgNr & "SL" & EmpNr & ".dat"
