@@ -84,9 +84,9 @@ Public Class frm_01Keuze
 
             lbl_Werkgever1.Text = WG(1)
             lbl_Werknemer1.Text = Emp(1)
-            ' Values 100 to 130 are kept; anything else falls back to 101. A WG(17) shorter than
-            ' three characters makes Substring throw, and the rest of Load is then skipped.
-            If Val(WG(17).Substring(0, 3)) >= 100 And Val(WG(17).Substring(0, 3)) <= 130 Then
+            ' Values 100 to 130 are kept; anything else falls back to 101, also when WG(17) is
+            ' shorter than three characters.
+            If Val(Mid(WG(17), 1, 3)) >= 100 And Val(Mid(WG(17), 1, 3)) <= 130 Then
                 txt_Layout.Text = WG(17).Substring(0, 3)
             Else
                 txt_Layout.Text = "101"
@@ -216,8 +216,6 @@ Public Class frm_01Keuze
 
     Private Sub cmd_KostPrijs_Click(sender As Object, e As EventArgs) Handles cmd_KostPrijs.Click
         Dim kostPrijsSpecificatie As New List(Of objSalarisSpecificatie)
-        Dim DSPrevious(3000, 2) As String
-        Dim j As Integer
 
         Dim frmKostPrijsFile As frm_01PrintKostPrijs
 
@@ -231,14 +229,6 @@ Public Class frm_01Keuze
 
             Me.Cursor = Cursors.WaitCursor
 
-            Fase = 14
-            ' This copy relies on DS rows 1..DSteller matching the list rows in order, row j being
-            ' list row j - 1, as KiesSlip fills them.
-            For j = 1 To DSteller                                       ' Bewaar loon namen zie loonteksten in GETSLIPn
-                DSPrevious(j, 1) = DS(j, 1)                             ' die wegstaan en die wegvallen bij geselecteerde records
-                DSPrevious(j, 2) = DS(j, 2)                             ' DSPREVIOUS(folio, [filenaam-newline-slipnummer]) 
-            Next
-
             Fase = 16
             Array.Clear(DS, 0, 9003)                                    ' DS wordt opnieuw gevuld met alleen de uitgezochte slips
 
@@ -248,10 +238,10 @@ Public Class frm_01Keuze
             DSteller = 0
             For Each idx As Integer In lvw_Slips.SelectedIndices
                 DSteller += 1
-                ' Selected list index idx reads DSPrevious(idx + 1), the one-based row for that
-                ' list entry.
-                DS(DSteller, 1) = DSPrevious(idx + 1, 1)            ' Neem alleen de gevraagde filenamen op
-                DS(DSteller, 2) = DSPrevious(idx + 1, 2)            ' Zoek filenamen en slipnrs uit DS
+                ' Selected list index idx takes the file name and the slip name from that list
+                ' entry.
+                DS(DSteller, 1) = Pad & WgNr & "\" & WgNr & "SL" & EmpNr & ".dat"            ' Neem alleen de gevraagde filenamen op
+                DS(DSteller, 2) = lvw_Slips.Items(idx).SubItems(5).Text            ' Neem de slipnamen uit de listview
             Next
             ' product=kostprijs en salaris bruto nodig
             Fase = 20
