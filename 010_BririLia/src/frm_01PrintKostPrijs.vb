@@ -392,8 +392,8 @@ Public Class frm_01PrintKostPrijs
                 Fase = 11
                 Dim pdfnaam As String = MaakNaamPdf(False)
 
-                ' SaveEenPdf only sets Oude on cancel, so Oude is cleared first. A leftover "Niets
-                ' opgeslagen" would otherwise be read as a cancel.
+                ' SaveEenPdf only sets Oude when nothing is saved, so Oude is cleared first. A
+                ' leftover "Niets opgeslagen" would otherwise be read as nothing saved.
                 Oude = ""
                 SaveEenPdf(pdfnaam, False)
                 ' After a successful save, ErBnaam holds the path the user chose in the dialog.
@@ -611,6 +611,7 @@ Public Class frm_01PrintKostPrijs
         Catch ex As Exception
             ErModule = "PrintenSlips - frm_PrintKostprijs - SaveEenPdf"
             ErPres()
+            Oude = "Niets opgeslagen"
         End Try
     End Sub
 
@@ -629,6 +630,7 @@ Public Class frm_01PrintKostPrijs
         Catch ex As Exception
             ErModule = "PrintenSlips-frm_PrintKostPrijs-cmd_Print_Click"
             ErPres()
+            cmd_Print.Enabled = True
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -645,6 +647,7 @@ Public Class frm_01PrintKostPrijs
         Catch ex As Exception
             ErModule = "PrintenSlips-frm_PrintKostPrijs-cmd_Print_Click"
             ErPres()
+            cmd_Setup.Enabled = True
             Me.Cursor = Cursors.Default
         End Try
     End Sub
