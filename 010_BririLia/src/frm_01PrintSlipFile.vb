@@ -216,6 +216,7 @@ Public Class frm_01PrintSlipFile
             ErBnaam = ""
             If VBLdoen Then
                 ' hier de pdf maken
+                PrintActions()
                 cmd_PDF_Click(sender, e)
                 Exit Sub
             End If
@@ -448,7 +449,7 @@ Public Class frm_01PrintSlipFile
                     If count = 1 Then
                         table.Cols(index).Style.TextAlignHorz = alignment
                     Else
-                        For I = index To count + index
+                        For I = index To count + index - 1
                             table.Cols(I).Style.TextAlignHorz = alignment
                         Next I
                     End If
@@ -456,7 +457,7 @@ Public Class frm_01PrintSlipFile
                     If count = 1 Then
                         table.Rows(index).Style.TextAlignHorz = alignment
                     Else
-                        For I = index To count + index
+                        For I = index To count + index - 1
                             table.Rows(I).Style.TextAlignHorz = alignment
                         Next I
                     End If
@@ -548,6 +549,8 @@ Public Class frm_01PrintSlipFile
 
         Catch ex As Exception
             ErModule = "PrintenSlips - frm_PrintSlipFile - cmd_Setup_Click"
+            Me.Cursor = Cursors.Default
+            cmd_Setup.Enabled = True
             ErPres()
         End Try
 
@@ -755,6 +758,7 @@ Public Class frm_01PrintSlipFile
                     Loop
                     ' The choice is written back to the employer record only when it differs from
                     ' the stored one.
+                    If WG(40).Length < 42 Then WG(40) = WG(40).PadRight(42)
                     If Keuze <> WG(40).Substring(41, 1) Then
                         WG(40) = VervangDeelString(WG(40), 42, Keuze)
                         SchrijfWgStam()
@@ -1258,6 +1262,8 @@ Public Class frm_01PrintSlipFile
             cmd_Print.Enabled = True
         Catch ex As Exception
             ErModule = "PrintenSlips - frm_PrintSlipFile - cmd_Print_Click"
+            Me.Cursor = Cursors.Default
+            cmd_Print.Enabled = True
             ErPres()
         End Try
     End Sub
@@ -1448,6 +1454,7 @@ Public Class frm_01PrintSlipFile
                     If Val(LogiKlantnr) < 1000 Then
                         MessageBox.Show("Kan klantnummer niet bepalen = " & LogiKlantnr,
                                         "LogiSal ESS", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        cmd_Ess.Enabled = True
                         Exit Sub
                     End If
                     ' pdf path and name
@@ -1503,6 +1510,8 @@ Public Class frm_01PrintSlipFile
 
                 If Not SaveSalarisSpecificatieAsPdf(True, salarisSpecificaties, destinationPath,
                                                      report, True, False, True, False, "") Then
+                    lblLess.Visible = False
+                    cmd_Ess.Enabled = True
                     Exit Sub
                 End If
 
@@ -1560,7 +1569,7 @@ Public Class frm_01PrintSlipFile
                 errDescription = errDescription & Chr(13)
                 errDescription = errDescription & "Deze fout komt van de server van ESS en dat kan tijdelijk zijn. Levering van deze specificatie aan ESS is niet gelukt. U kunt wel doorwerken. "
                 MessageBox.Show(errDescription, "Server ESS melding")
-                If Fase > 1113 Then Kill(Bnaam)
+                If Fase > 1113 AndAlso IO.File.Exists(documentPath) Then Kill(documentPath)
                 lblLess.Visible = False
                 cmd_Ess.Enabled = True
             Else
