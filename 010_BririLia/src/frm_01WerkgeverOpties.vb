@@ -120,6 +120,8 @@ Public Class frm_01WerkgeverOpties
             ErBnaam = ""
             Me.Cursor = Cursors.WaitCursor
             onderdeelKostPrijs = False
+            AlleenZonderEmail = chk_GeenEmail.Checked
+            AlleenZonderEss = chk_ZonderEss.Checked
             DSteller = 0
             VanForm = "WerkGeverOpties"
             ' A period of 0 (empty box) is rejected only in one-period mode; in all-periods mode
