@@ -48,6 +48,18 @@ Public Class frm_Gebruiker
           Me.cmd_Assistent.Enabled = False
           Me.grp_Toegangen.Enabled = False
           SetCheckBoxen(True, True)
+          Me.lgs_Administratie1.AddValue(gebruikerToEdit.administratieBlocked1)
+          Me.lgs_Administratie2.AddValue(gebruikerToEdit.administratieBlocked2)
+          Me.lgs_Administratie3.AddValue(gebruikerToEdit.administratieBlocked3)
+          Me.lgs_Administratie4.AddValue(gebruikerToEdit.administratieBlocked4)
+          Me.lgs_AdministratieToegang.AddValue(gebruikerToEdit.alleenToegangTot)
+          Me.txt_LoonAangifteNaam.Text = gebruikerToEdit.naamInLoonAangifte
+          Me.txt_LoonAangifteTelNr.Text = gebruikerToEdit.telInLoonAangifte
+          Try
+            txt_Email.Text = gebruikerToEdit.EmailGebruiker
+          Catch ex As Exception
+            txt_Email.Text = ""
+          End Try
           Exit Sub
         End If
       End If
