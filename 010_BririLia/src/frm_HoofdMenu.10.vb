@@ -288,9 +288,9 @@ Partial Public Class frm_HoofdMenu
         Try
             Fase = 731
             ErBnaam = ""
-            ' Same gate as the TKP handler. The year in the message below is not the year tested
-            ' here.
-            If instellingen.naamKantoor.ToUpper = "RENVOFEN" Or ditJaar >= 2020 Then
+            ' The same kind of gate as the TKP handler. The year in the message below is the year
+            ' tested here.
+            If instellingen.naamKantoor.ToUpper = "RENVOFEN" Or ditJaar >= 2021 Then
             Else
                 Dim waarschuw As DialogResult = MessageBox.Show("LogiSal UPA voor SAG is voor 2021.", "UPA SAG", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
