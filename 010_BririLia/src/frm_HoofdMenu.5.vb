@@ -309,6 +309,7 @@ Partial Public Class frm_HoofdMenu
             Me.TopMost = False
 
         Catch ex As Exception
+            Enabled = True
             ErModule = "LS_LogiSalStart - frm_HoofdMenu - ReorganiserenToolStripMenuItem_Click"
             ErPres()
         End Try
