@@ -68,7 +68,7 @@ Partial Public Class frm_HoofdMenu
 
             Fase = 9
             Try
-                Dim myWebClient As New System.Net.WebClient  'Make new object for downloading
+                Using myWebClient As New System.Net.WebClient  'Make new object for downloading
                 Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
                 Fase = 88
@@ -79,6 +79,7 @@ Partial Public Class frm_HoofdMenu
                 ' Download this file in the current directory (pad).
                 Fase = 91
                 myWebClient.DownloadFile("https://server1.example/" & ModChk, Pad & ModChkLokaal)
+                End Using
             Catch ex As Exception
                 MessageBox.Show("Downloaden " & ErBnaam & "  is NIET gelukt." & Environment.NewLine & "Fout: " & Err.Description & Environment.NewLine & "U kunt wel doorwerken.")
                 Exit Sub
@@ -102,12 +103,12 @@ Partial Public Class frm_HoofdMenu
             End If
 
             Fase = 12
-            If AppVersie < ChkInternetNieuwVersie Then
+            If New Version(AppVersie) < New Version(ChkInternetNieuwVersie) Then
                 Fase = 15
                 Try
                     NieuwVersieNaam = Pad & ModNwe
                     ErBnaam = NieuwVersieNaam
-                    Dim wReq As New Net.WebClient
+                    Using wReq As New Net.WebClient
                     Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
                     Fase = 88
@@ -117,6 +118,7 @@ Partial Public Class frm_HoofdMenu
 
                     Fase = 91
                     wReq.DownloadFile("https://server1.example/" & ModNwe, NieuwVersieNaam)
+                    End Using
                 Catch ex As Exception
                     MessageBox.Show("Downloaden " & ModNwe & " is NIET gelukt." & Environment.NewLine & "Fout: " & Err.Description & Environment.NewLine & "U kunt wel doorwerken.")
                     Exit Sub
@@ -286,7 +288,7 @@ Partial Public Class frm_HoofdMenu
             Dim tekst As String = ""
 
             Try
-                Dim myWebClient As New System.Net.WebClient  'Make new object for downloading
+                Using myWebClient As New System.Net.WebClient  'Make new object for downloading
                 Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
                 Fase = 88
@@ -298,6 +300,7 @@ Partial Public Class frm_HoofdMenu
                 Fase = 91
                 myWebClient.DownloadFile(strSoftwarePrimary, StatusLessBestand)  ' download en opslaan
                 tekst = "Poging 1 " & strSoftwarePrimary
+                End Using
             Catch ex As Exception
                 ' Beheer tijdens deze try-fase alle fouten
             End Try
@@ -306,7 +309,7 @@ Partial Public Class frm_HoofdMenu
             If IO.File.Exists(StatusLessBestand) = False Then  ' als er geen file is dan nieuwe download
                 Fase = 103
                 Try
-                    Dim myWebClient As New System.Net.WebClient  'Make new object for downloading
+                    Using myWebClient As New System.Net.WebClient  'Make new object for downloading
                     Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
                     Fase = 88
@@ -318,6 +321,7 @@ Partial Public Class frm_HoofdMenu
                     Fase = 91
                     myWebClient.DownloadFile(strSoftwareSecondary, StatusLessBestand)  ' download en opslaan
                     tekst = "Poging 2 " & strSoftwareSecondary
+                    End Using
                 Catch ex As Exception
                     ' Beheer tijdens deze try-fase alle fouten
                 End Try
@@ -325,7 +329,7 @@ Partial Public Class frm_HoofdMenu
                 If IO.File.Exists(StatusLessBestand) = False Then  ' als er geen file is dan laatste iets proberen
                     Fase = 105
                     Try
-                        Dim myWebClient As New System.Net.WebClient  'Make new object for downloading
+                        Using myWebClient As New System.Net.WebClient  'Make new object for downloading
                         Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
 
                         Fase = 88
@@ -337,6 +341,7 @@ Partial Public Class frm_HoofdMenu
                         Fase = 91
                         myWebClient.DownloadFile(strSoftwareTertiary, StatusLessBestand)  ' download en opslaan
                         tekst = "Poging 3 " & strSoftwareTertiary
+                        End Using
                     Catch ex As Exception
                         ' Beheer tijdens deze try-fase alle fouten
                     End Try
