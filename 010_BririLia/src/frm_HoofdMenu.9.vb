@@ -150,9 +150,11 @@ Partial Public Class frm_HoofdMenu
                             ' A missing key makes OpenSubKey return Nothing, and the next call
                             ' then throws. The inner Catch swallows that, so the copy is skipped
                             ' but the flag below is still set.
-                            ProgramKey = ProgramKey.OpenSubKey(Vandaag, True)
-                            ProgramKey = ProgramKey.OpenSubKey("Settings", True)
-                            LogiPad = ProgramKey.GetValue("OpgestartIn").ToString
+                            Using VersieKey As Microsoft.Win32.RegistryKey = ProgramKey.OpenSubKey(Vandaag, True)
+                                Using SettingsKey As Microsoft.Win32.RegistryKey = VersieKey.OpenSubKey("Settings", True)
+                                    LogiPad = SettingsKey.GetValue("OpgestartIn").ToString
+                                End Using
+                            End Using
                             ' LogiPad is joined without a separator, so the registry value must
                             ' end with one. An existing exe in that folder is overwritten.
                             File.Copy(Pad + Vandaag + ".exe", LogiPad + Vandaag + ".exe", True)
@@ -185,9 +187,11 @@ Partial Public Class frm_HoofdMenu
                         Try
                             Dim ProgramKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
                             Fase = 502
-                            ProgramKey = ProgramKey.OpenSubKey(Vandaag, True)
-                            ProgramKey = ProgramKey.OpenSubKey("Settings", True)
-                            LogiPad = ProgramKey.GetValue("OpgestartIn").ToString
+                            Using VersieKey As Microsoft.Win32.RegistryKey = ProgramKey.OpenSubKey(Vandaag, True)
+                                Using SettingsKey As Microsoft.Win32.RegistryKey = VersieKey.OpenSubKey("Settings", True)
+                                    LogiPad = SettingsKey.GetValue("OpgestartIn").ToString
+                                End Using
+                            End Using
                             File.Copy(Pad + Vandaag + ".exe", LogiPad + Vandaag + ".exe", True)
 
                             Vandaag = "lvvw8.rev" '*** bestand moet nog verwijdert worden.
@@ -215,9 +219,11 @@ Partial Public Class frm_HoofdMenu
                         Try
                             Dim ProgramKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser
                             Fase = 502
-                            ProgramKey = ProgramKey.OpenSubKey(Vandaag, True)
-                            ProgramKey = ProgramKey.OpenSubKey("Settings", True)
-                            LogiPad = ProgramKey.GetValue("OpgestartIn").ToString
+                            Using VersieKey As Microsoft.Win32.RegistryKey = ProgramKey.OpenSubKey(Vandaag, True)
+                                Using SettingsKey As Microsoft.Win32.RegistryKey = VersieKey.OpenSubKey("Settings", True)
+                                    LogiPad = SettingsKey.GetValue("OpgestartIn").ToString
+                                End Using
+                            End Using
                             File.Copy(Pad + Vandaag + ".exe", LogiPad + Vandaag + ".exe", True)
 
                             Vandaag = "lvvw7.rev" '*** bestand moet nog verwijdert worden.
