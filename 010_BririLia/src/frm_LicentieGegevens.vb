@@ -81,9 +81,10 @@ Public Class frm_LicentieGegevens
             instellingen.loonBelastingNummer = LicGeg(11)
             instellingen.uviNummer = LicGeg(10)
             instellingen.guoNummer = LicGeg(12)
-            ' Splices the APG update flag into position 6 of opties and keeps the rest. This needs
-            ' opties to be at least 7 characters, which the padding in Load ensures.
-            instellingen.opties = instellingen.opties.Substring(0, 6) & If(chk_CheckApgUpdate.Checked, "1", "0") & instellingen.opties.Substring(7)
+            ' Splices the land control flag into position 4 and the APG update flag into position
+            ' 6 of opties and keeps the rest. This needs opties to be at least 7 characters, which
+            ' the padding in Load ensures.
+            instellingen.opties = instellingen.opties.Substring(0, 4) & If(chk_LandControle.Checked, "1", "0") & instellingen.opties.Substring(5, 1) & If(chk_CheckApgUpdate.Checked, "1", "0") & instellingen.opties.Substring(7)
             instellingen.kleineLicentie = lgs_AdministratieNummer.Text
             instellingen.WriteFile(gebruiker)
 
@@ -285,8 +286,8 @@ Public Class frm_LicentieGegevens
 
     ''' <summary>
     ''' Weighs the first five digits by 6,5,4,3,2 and compares the sum mod 11 (10 counts as 0) with
-    ''' the sixth digit. Zero always passes. Because the value arrives as an Integer, leading zeros
-    ''' are lost: 012345 becomes "12345", Substring(5,1) throws, and the Catch returns False.
+    ''' the sixth digit. Zero always passes. Because the value arrives as an Integer, it is padded
+    ''' back to six digits: 12345 becomes "012345".
     ''' </summary>
     Private Function BeconCheck(ByVal beconNummer As Integer) As Boolean
         Dim beconCheckString As String
@@ -304,7 +305,7 @@ Public Class frm_LicentieGegevens
             End If
 
             Fase = 10
-            beconCheckString = beconNummer.ToString
+            beconCheckString = beconNummer.ToString("000000")
 
             For positie = 0 To 4
 
