@@ -30,7 +30,7 @@ Public Class frm_LijstGebruikers
             For i = 1 To 10
                 If Users(i) = "" Then Exit For
             Next
-            If i = 10 Then
+            If i > 10 Then
                 MessageBox.Show("Er zijn al 10 users. Meer kan niet.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
@@ -48,10 +48,10 @@ Public Class frm_LijstGebruikers
             Fase = 8
             user.loginNaam = response
             SetControls()
-            ' The name is matched without regard to case against all ten slots, and before
+            ' The name is matched without regard to case against "SUP" and all ten slots, and before
             ' WriteFile, so a duplicate creates no file.
             For j As Integer = 1 To 10
-                If Users(j).ToUpper = user.loginNaam.ToUpper Then
+                If Users(j).ToUpper = user.loginNaam.ToUpper OrElse user.loginNaam.ToUpper = "SUP" Then
                     MessageBox.Show("Gebruikersnaam bestaat al. Verzoek niet gehonoreerd.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
