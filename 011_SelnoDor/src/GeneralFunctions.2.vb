@@ -400,10 +400,10 @@ Partial Public Class GeneralFunctions
 
             Fase = 7
             LLeeftijd = dtProces.Year - dtGeb.Year
-            ' One year is always subtracted. This gives the age on 1 January of year AP(33) for
-            ' anyone not born on 1 January: born 15/06/1980 with AP(33) = 2020 gives 39. Someone
-            ' born on 1 January also gets 39, one less than the age reached that day.
-            LLeeftijd = LLeeftijd - 1 ' vanwege de geboorteverjaaring en d
+            ' One year is subtracted unless the birthday is 1 January. This gives the age on 1 January of year AP(33):
+            ' born 15/06/1980 with AP(33) = 2020 gives 39. Someone
+            ' born on 1 January gets 40, the age reached that day.
+            If Not (dtGeb.Month = 1 And dtGeb.Day = 1) Then LLeeftijd = LLeeftijd - 1 ' vanwege de geboorteverjaaring en d
             Return LLeeftijd
 
         Catch ex As Exception
@@ -822,9 +822,8 @@ Partial Public Class GeneralFunctions
             End Using
 
             Fase = 8
-            ' A field 7 shorter than two characters throws here, and the Emp(44) step below is
-            ' then skipped.
-            If Emp(7).Substring(0, 2) = "AN" Then
+            ' A field 7 shorter than two characters is left as it is.
+            If Emp(7).StartsWith("AN", StringComparison.Ordinal) Then
                 Emp(7) = "BQ - Caribisch gebied"
             End If
 
