@@ -15,8 +15,8 @@ Partial Public Class GeneralFunctions
             ErBnaam = Pad & "openbest.fix"
             If writeFile Then ' file maken
                 Fase = 14
-                ' This replaces the whole file with the single name Bnaam.
-                Using sw As StreamWriter = New StreamWriter(ErBnaam)
+                ' This adds the name Bnaam as a new line at the end of the file.
+                Using sw As StreamWriter = New StreamWriter(ErBnaam, True)
                     sw.WriteLine(Bnaam)
                 End Using
             Else                    ' verwijderen of alles leeghalen
@@ -31,10 +31,11 @@ Partial Public Class GeneralFunctions
                     End Using
                     Fase = 31
                     For Each tekst In listAllFiles
-                        ' Only the first line containing Bnaam anywhere in its text is dropped.
+                        ' Only the first line equal to Bnaam is dropped, compared as CheckBestandOpen
+                        ' reads it: without quotes and without regard to case.
                         ' Leaving the loop right after Remove is required, because the next step
                         ' of a For Each over a changed List throws.
-                        If tekst.Contains(Bnaam) Then
+                        If UCase(tekst.Replace(Chr(34), "")) = UCase(Bnaam) Then
                             listAllFiles.Remove(tekst)
                             Exit For
                         End If
@@ -369,12 +370,11 @@ Partial Public Class GeneralFunctions
                 OorsprStr = OorsprStr + Space(Pos - LenOorsp + 1)      ' dan ruimtes achteraan vastplakken
                 LenOorsp = LenOorsp + (Pos - LenOorsp + 1)               ' en de lengte aanpassen
             End If
-            ' Pos is 1-based, and Len(Vervangdoor) characters are overwritten in place, so the
-            ' length is kept. For example, "ABCDEF", Pos 3, "xy" gives "AB" + "xy" + "EF" =
-            ' "ABxyEF". If the replacement runs past the end, the count passed to Right is
-            ' negative, so the catch returns the original string.
+            ' Pos is 1-based, and Len(Vervangdoor) characters are overwritten in place. For
+            ' example, "ABCDEF", Pos 3, "xy" gives "AB" + "xy" + "EF" = "ABxyEF". If the
+            ' replacement runs past the end, the text grows to hold it.
             NewStr = Left(OorsprStr, PosLinks) + Vervangdoor +
-                Right(OorsprStr, LenOorsp - PosLinks - Len(Vervangdoor))
+                Right(OorsprStr, Math.Max(0, LenOorsp - PosLinks - Len(Vervangdoor)))
             Return NewStr
         Catch ex As Exception
             ErModule = "GeneralFunctions - Function VervangDeelString"
