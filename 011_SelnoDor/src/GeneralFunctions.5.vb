@@ -183,7 +183,7 @@ Partial Public Class GeneralFunctions
             cntrk = Emp(7).Trim
             If cntrk.Length = 0 Then
                 cntrk = "@"
-            ElseIf cntrk.Substring(0, 2).ToUpper = "NL" Or cntrk.Substring(0, 2).ToUpper = "NE" Then
+            ElseIf Left(cntrk, 2).ToUpper = "NL" Or Left(cntrk, 2).ToUpper = "NE" Then
                 cntrk = "@"
             End If
             If cntrk.Length > 40 Then cntrk = cntrk.Substring(0, 40)
@@ -390,13 +390,13 @@ Partial Public Class GeneralFunctions
 
                 'arbeidsduur uren per week
                 Fase = 22
-                ' Only one or two characters survive, and one is zero-padded: "8" becomes "08".
+                ' The whole hours keep one or two characters, and one is zero-padded: "8" becomes "08".
                 ' Any other length becomes "00". Whole "38" ends as "3800".
-                wekUur = Replace(Emp(93).Trim, ",", ".")
+                wekUur = Fix(Val(Replace(Emp(93).Trim, ",", "."))).ToString
                 If wekUur.Length = 1 Then wekUur = "0" & wekUur
                 If wekUur.Length <> 2 Then wekUur = "00"
                 Fase = 221
-                Dim sng As Double = Val(Emp(93)) - Val(wekUur)
+                Dim sng As Double = Val(Replace(Emp(93).Trim, ",", ".")) - Val(wekUur)
                 If sng > 0 Then
                     Fase = 222
                     AwdMin = Convert.ToInt16(sng * 60)
@@ -483,12 +483,12 @@ Partial Public Class GeneralFunctions
 
                 'ber.verktracht Em.wisselend
                 Fase = 263
-                ' foutNr is not reset before this scan, so when no slot starts with WNSWA the
-                ' WNSWE slot found above is checked again. The five-character prefix also matches
-                ' WNSWAO slots. Either check can only raise wnStr from its default of "2".
+                ' foutNr is reset before this scan, and WNSWAO slots are skipped. Either check
+                ' can only raise wnStr from its default of "2".
+                foutNr = 0
                 For i = 1 To 20
                     regel = WG(i * 30 + 22) & "******"
-                    If regel.Substring(0, 5) = "WNSWA" Then
+                    If regel.Substring(0, 5) = "WNSWA" And regel.Substring(0, 6) <> "WNSWAO" Then
                         foutNr = i
                     End If
                 Next
@@ -863,10 +863,11 @@ Partial Public Class GeneralFunctions
             End Select
 
 
-            ' TryParse results are ignored. A date that fails to parse becomes DateTime.MinValue,
-            ' so the difference is still computed from it.
-            DateTime.TryParse(datum1, DateTime1)
-            DateTime.TryParse(datum2, DateTime2)
+            ' A date that fails to parse is an error: the Catch below reports it through ErPres,
+            ' which ends the program, and returns -1.
+            If Not DateTime.TryParse(datum1, DateTime1) Or Not DateTime.TryParse(datum2, DateTime2) Then
+                Throw New FormatException(ErBnaam)
+            End If
 
             ' Result is datum1 minus datum2, so it is positive when datum1 is later. Day 10 minus
             ' day 1 of the same month gives 9 days, 216 hours or 12960 minutes.
