@@ -108,11 +108,10 @@ Partial Public Class GeneralFunctions
             End Using
             Fase = 20
             For Each module1 In modules
-                If module1.Contains(moduleNaam.ToUpper) Then
+                If module1.Replace("""", "") = moduleNaam.ToUpper Then
                     ' Exit For is required: removing from modules while For Each is still
                     ' enumerating it would throw on the next step. Only the first entry that
-                    ' contains the name is removed, and Contains also matches a longer entry that
-                    ' includes the name.
+                    ' equals the name, ignoring double quotes, is removed.
                     modules.Remove(module1)
                     Exit For
                 End If
@@ -204,7 +203,7 @@ Partial Public Class GeneralFunctions
                 If WG(40) <> Nothing AndAlso WG(40).Length >= 12 Then
                     If WG(40).Substring(11, 1) = "1" And isSlipFile = True Then
                         data(Kpos) = ""
-                    ElseIf isSlipFile = False And WG(40).Substring(12, 1) = "1" Then
+                    ElseIf isSlipFile = False AndAlso WG(40).Length >= 13 AndAlso WG(40).Substring(12, 1) = "1" Then
                         data(Kpos) = ""
                     End If
                 End If
@@ -288,7 +287,7 @@ Partial Public Class GeneralFunctions
             If WG(40) <> Nothing AndAlso WG(40).Length >= 12 Then
                 If isSlipFile = True And WG(40).Substring(11, 1) = "1" Then
                     data(Kpos) = ""
-                ElseIf isSlipFile = False And WG(40).Substring(12, 1) = "1" Then
+                ElseIf isSlipFile = False AndAlso WG(40).Length >= 13 AndAlso WG(40).Substring(12, 1) = "1" Then
                     data(Kpos) = ""
                 End If
             End If
@@ -300,7 +299,7 @@ Partial Public Class GeneralFunctions
             If WG(40) <> Nothing AndAlso WG(40).Length >= 14 Then
                 If isSlipFile = True And WG(40).Substring(13, 1) = "1" Then
                     data(Lpos) = ""
-                ElseIf isSlipFile = False And WG(40).Substring(14, 1) = "1" Then
+                ElseIf isSlipFile = False AndAlso WG(40).Length >= 15 AndAlso WG(40).Substring(14, 1) = "1" Then
                     data(Lpos) = ""
                 End If
             End If
@@ -337,7 +336,7 @@ Partial Public Class GeneralFunctions
                     ' The fallback is a fixed file on c:\ that lists candidate data directories,
                     ' one per line.
                     Pad = GetStartDirectoryFromFile(fileWithDir)
-                    Return True
+                    If Pad <> "" Then Return True
                 End If
                 MessageBox.Show("SelnoDor 2020 kon niet worden gestart. Neem contact op met de helpdesk.", "SelnoDor", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
