@@ -266,9 +266,9 @@ Partial Public Class GeneralFunctions
             ' Ampersands and apostrophes become spaces before any other mapping.
             gX = gX.Replace("&", " ")
             gX = gX.Replace("'", " ")
-            gX = gX.Replace("Ł", "l")
+            gX = gX.Replace("Ł", "L")
 
-            For i = 1 To gX.Length - 1
+            For i = 1 To gX.Length
 
                 ' Asc gives the character's code in the current ANSI code page, so the ranges
                 ' below only match as intended under that code page.
