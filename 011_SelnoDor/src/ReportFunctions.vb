@@ -96,14 +96,15 @@ Public Class ReportFunctions
             End If
 
             ' The outline colour comes from backColor and the fill comes from bColor. Both strings
-            ' are converted to OLE colour integers here and below, so they must hold numeric text.
+            ' are converted to OLE colour integers here and below, so they must hold numeric text,
+            ' apart from the "XX" marker for bColor, which is not converted.
             kader.Style.ShapeLine = New LineDef(lineWidth, ColorTranslator.FromOle(backColor))
             kader.Width = newWidth & "mm"
             kader.Height = newHeight & "mm"
             kader.X = newX & "mm"
             kader.Y = newY & "mm"
 
-            Dim backcolor1 As Color = ColorTranslator.FromOle(bColor)
+            Dim backcolor1 As Color = If(bColor = "XX", Color.Transparent, ColorTranslator.FromOle(bColor))
 
             ' The fill is transparent when bColor is "XX" or "0", and always for the Pagina frame,
             ' whose bColor of "-1" is therefore never shown.
