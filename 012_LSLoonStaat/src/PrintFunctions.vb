@@ -486,9 +486,9 @@ Module PrintFunctions
         Dim rij As Integer = 1
         Dim lastIndex As Integer
 
-        ' afdeling and leefijd are declared once for the whole call and are not reset per
-        ' employee. An employee whose entries all have an empty afdeling shows the department left
-        ' over from the employee before. For the first employee that leftover is "".
+        ' afdeling and leefijd are declared once for the whole call and are reset per
+        ' employee. An employee whose entries all have an empty afdeling shows an empty
+        ' department.
         Dim afdeling As String = ""
         Dim leefijd As String = ""
 
@@ -509,6 +509,8 @@ Module PrintFunctions
                 Fase = 9
                 ' Lets the catch show which employee number was being handled.
                 ErBnaam = "Werknemer " & werknemer.nummer
+                afdeling = ""
+                leefijd = ""
 
                 ' Walks every entry so that the last one with a department wins. With entries "A",
                 ' "", "B" the department shown is "B". With "A", "" it is "A".
