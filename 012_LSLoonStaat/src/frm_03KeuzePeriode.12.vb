@@ -47,6 +47,8 @@ Partial Public Class frm_03KeuzePeriode
             ' Employees with no sundry entries get no row and add nothing to the totals.
             For Each werknemer As objWerkNemer In loonStaatPrint.listLoonStaatWerknemer
                 If werknemer.listDiversen.Count <> 0 Then
+                    afdeling = ""
+                    leefTijd = ""
                     For i As Integer = 0 To werknemer.listDiversen.Count - 1
                         diversen = werknemer.listDiversen(i)
                         ' For a String, comparing with Nothing also matches an empty string. The
