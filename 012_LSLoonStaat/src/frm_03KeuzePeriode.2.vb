@@ -173,8 +173,18 @@ Partial Public Class frm_03KeuzePeriode
 
                 ' The date boxes hold only day and month, so ditJaar is appended. The whole range
                 ' therefore falls inside one year.
-                SelnoDor.GeneralFunctions.ConvertToDate(lgs_TijdvakVan.DatumAsDagMaand & "/" & ditJaar, tijdvakVan, "00/00/0000")
-                SelnoDor.GeneralFunctions.ConvertToDate(lgs_TijdvakTM.DatumAsDagMaand & "/" & ditJaar, tijdvakTM, "00/00/0000")
+                If Not SelnoDor.GeneralFunctions.ConvertToDate(lgs_TijdvakVan.DatumAsDagMaand & "/" & ditJaar, tijdvakVan, "00/00/0000") Then
+                    MessageBox.Show("Veld 'Datum van' is geen geldige datum.", "LogiSal DN", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    lgs_TijdvakVan.Focus()
+                    PeriodeChecks = False
+                    Exit Function
+                End If
+                If Not SelnoDor.GeneralFunctions.ConvertToDate(lgs_TijdvakTM.DatumAsDagMaand & "/" & ditJaar, tijdvakTM, "00/00/0000") Then
+                    MessageBox.Show("Veld 'Datum tot en met' is geen geldige datum.", "LogiSal DN", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    lgs_TijdvakTM.Focus()
+                    PeriodeChecks = False
+                    Exit Function
+                End If
 
             End If
 
