@@ -201,6 +201,7 @@ Partial Public Class frm_03KeuzePeriode
             ' 710071 is 10001 × 71, so every row 0 to 10000 with columns 0 to 70 is cleared.
             Array.Clear(werknemersTotalen, 0, 710071)
             Array.Clear(InhoudingenTotalen, 0, 710071)
+            Array.Clear(looncodesWerkNemersTotalen, 0, looncodesWerkNemersTotalen.Length)
 
             'netto naar werknemer en werkgever, waarbij werkgever als alternatief
             Array.Clear(werkgeverEindTotalen, 0, 11)
