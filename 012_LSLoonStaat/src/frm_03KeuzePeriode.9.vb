@@ -152,7 +152,7 @@ Partial Public Class frm_03KeuzePeriode
 
             For Each werknemer As objWerkNemer In loonStaatPrint.listLoonStaatWerknemer
                 ' An employee whose listInhoudingenWg is empty makes this index -1 and throws. The
-                ' catch below reports it, and the header and rows already appended stay in data.
+                ' catch below reports it and passes it on, so the caller writes no file.
                 lastInhoudingenWg = werknemer.listInhoudingenWg(werknemer.listInhoudingenWg.Count - 1)
                 ' The & operator formats each Double with the current culture, so 12.5 can come
                 ' out as 12,5. The semicolon separator keeps such a comma inside its field.
@@ -255,6 +255,7 @@ Partial Public Class frm_03KeuzePeriode
         Catch ex As Exception
             ErModule = "LoonStaat - frm_03KeuzePeriode - InhoudingenWg2Csv"
             ErPres()
+            Throw
         End Try
     End Sub
 #End Region
