@@ -299,6 +299,7 @@ Partial Public Class frm_03KeuzePeriode
 
             'parameters opslaan
             If Not SetParameters(True) Then
+                HerstelPrintKnoppen()
                 Exit Sub
             End If
 
@@ -327,6 +328,7 @@ Partial Public Class frm_03KeuzePeriode
                 If frList.ShowDialog = Windows.Forms.DialogResult.OK Then
                     loonStaatPrint = frList.LoonStaatPrint
                 Else
+                    HerstelPrintKnoppen()
                     Exit Sub
                 End If
             End If
@@ -394,6 +396,16 @@ Partial Public Class frm_03KeuzePeriode
             ErModule = "LoonStaat-frm_03KeuzePeriode-cmd_Printen_Click"
             Call GeneralFunctions.ErPres()
         End Try
+    End Sub
+
+    Private Sub HerstelPrintKnoppen()
+        cmd_Printen.Text = "&Printen"
+        cmd_Printen.Enabled = True
+        cmd_Terug.Enabled = True
+        cmd_Einde.Enabled = True
+        Cursor = Cursors.Default
+        ProgressBar1.Visible = False
+        Refresh()
     End Sub
     ''' <summary>
     ''' Clicking the label toggles its checkbox, so the text works as a larger click target.
