@@ -39,8 +39,9 @@ Public Class frm_03KiesWerkNemer
             Fase = 0
             ErBnaam = ""
 
-            ' KeyPreview is on, so Return moves focus to the next control anywhere on the form.
-            If e.KeyCode = Keys.Return Then
+            ' KeyPreview is on, so Return moves focus to the next control anywhere on the form,
+            ' except in the employee search box, whose own handler opens the selected employee.
+            If e.KeyCode = Keys.Return And Not txt_Zoek.Focused Then
                 SendKeys.Send("{TAB}")
                 e.Handled = True
             ElseIf e.KeyCode = Keys.F1 Or e.KeyCode = Keys.F2 Then
@@ -678,7 +679,7 @@ Public Class frm_03KiesWerkNemer
             If addMax Then
                 window = Screen.FromControl(Me)
                 If addMax Then
-                    Me.Location = New Point(Location.X, CInt((window.WorkingArea.Height / 2) - (Me.Height / 2)))
+                    Me.Location = New Point(Location.X, window.WorkingArea.Top + CInt((window.WorkingArea.Height / 2) - (Me.Height / 2)))
                 End If
             End If
         Catch ex As Exception
