@@ -311,8 +311,13 @@ Public Class frm_03LoonCodes
            For Each lc2 As Integer In lijstLCNrs
                ' The value from LK(1, x) is used as a slot index here, so it must fall within 0 to
                ' 99.
-               lst_LoonCodesGeselecteerd.Items.Add(CStr(lc2 + 100) & " " & GeneralFunctions.LK(2, lc2))
+               Dim ortCode As String = CStr(lc2 + 100) & " " & GeneralFunctions.LK(2, lc2)
+               If Not listLoonCodesSelected.Contains(ortCode) AndAlso listLoonCodesSelected.Count < 10 Then
+                   listLoonCodesSelected.Add(ortCode)
+               End If
            Next
+           listLoonCodesSelected.Sort()
+           FillListBoxes()
       Catch ex As Exception
            GeneralFunctions.ErModule = "LoonStaat - frm_03LoonCodes - cmd_Ort_Click"
            GeneralFunctions.ErPres()
