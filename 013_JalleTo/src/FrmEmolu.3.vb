@@ -51,11 +51,11 @@ Partial Public Class frmEmolu
             VraagAowGerechtigd()
             If IsInDezePeriodeAowerGeworden Then
                 Fase = 1437
-                Dim maand1 As Integer = ConvertToInt32(PerDatum.Substring(0, 2))
-                Dim maand2 As Integer = ConvertToInt32(Emp(10).Substring(0, 2))
+                Dim maand1 As Integer = ConvertToInt32(PerDatum.Substring(3, 2))
+                Dim maand2 As Integer = ConvertToInt32(Emp(10).Substring(3, 2))
                 maand2 = maand2 - 1 ' tm vorige maand
-                ' The warning needs the first two characters of Emp(10), minus 1, to be above zero
-                ' and to differ from the first two characters of PerDatum.
+                ' The warning needs the month of Emp(10), minus 1, to be above zero
+                ' and to differ from the month of PerDatum.
                 If maand2 > 0 AndAlso maand1 <> maand2 Then
                     Fase = 1438
                     Dim datumVorigeMaand As String = maand2.ToString & PerDatum.Substring(2, 8)
@@ -1211,12 +1211,12 @@ Partial Public Class frmEmolu
                     Else
                         Dim strPerDatum As String = ""
                         Dim BovenGrens = 117
-                        If Val(Emp(90)) = 3 Then
+                        If Val(Emp(90)) = 2 Then
                             BovenGrens = 127
                         End If
                         ' WG(21) holds period end dates in 10-character slots, starting at
                         ' position 7. Each slot's first five characters are read. The bound of 117
-                        ' covers slots 1 to 12, and 127 (type 3) covers slots 1 to 13. A slot of
+                        ' covers slots 1 to 12, and 127 (type 2) covers slots 1 to 13. A slot of
                         ' "00/00" is treated as 31/12 of this year.
                         For i = 7 To BovenGrens Step 10
                             strPerDatum = WG(21).Substring(i - 1, 5) & "/" & ditJaar.ToString
