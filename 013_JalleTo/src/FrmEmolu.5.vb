@@ -265,13 +265,15 @@ Partial Public Class frmEmolu
                     End If
                 End If
             Next u
-            ' This is a notice only. It sets KopTekst and the load carries on.
+            ' This is a notice only. It sets KopTekst, shows a message (not in a batch run) and
+            ' the load carries on.
             If WnFut = 1 AndAlso sociaalInformatie.invloedVerzekeringsPlicht = 3 Then
                 Teken = "Dit is een DGA en Zvw-hoog staat aan."
                 Teken += Environment.NewLine
                 Teken += "Dat kan goed zijn maar voor zekerheid tonen wij deze melding."
                 Teken += Environment.NewLine
                 KopTekst = Teken
+                If Not Bulken Then MessageBox.Show(Teken, "SelnoDor Controle", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Me.Refresh()
             End If
 
@@ -407,7 +409,7 @@ Partial Public Class frmEmolu
                 Oude = Oude & Environment.NewLine
                 Oude = Oude & "Opm: Loonaangifte staat op 4weken en het loon van deze werknemer staat op maand."
 
-                LA2.Text = Oude
+                LA2.Text = LA2.Text & Oude
             End If
 
             Fase = 224
@@ -417,7 +419,7 @@ Partial Public Class frmEmolu
                 Oude = Oude & " "
                 Oude = Oude & Environment.NewLine
                 Oude = Oude & "Opm: Loonaangifte staat op maand en het loon van deze werknemer staat op 4weken."
-                LA2.Text = Oude
+                LA2.Text = LA2.Text & Oude
             End If
 
             Fase = 226
@@ -607,6 +609,7 @@ Partial Public Class frmEmolu
                         If Val(UI(i, 6)) = 0 Then isStandaard = True Else isStandaard = False
 
                         Fase = 544
+                        hulpFactor = 0
                         Wlk(1, pos) = UI(i, 4)
                         If Val(UI(i, 5)) = 0 Then
                             Fase = 545
@@ -1016,9 +1019,10 @@ Partial Public Class frmEmolu
             FlexGridVul()
 
             Fase = 1837
-            ' A missing or unreadable note file raises an exception that lands in the Catch. The
-            ' minimum wage step and FormActief after it then do not run.
-            rtbBood.LoadFile(Pad & WgNr & "\" & WgNr & "TE" & EmpNr & ".dat")
+            ' A missing note file is skipped. An unreadable one raises an exception that lands in
+            ' the Catch; the minimum wage step and FormActief after it then do not run.
+            ErBnaam = Pad & WgNr & "\" & WgNr & "TE" & EmpNr & ".dat"
+            If IO.File.Exists(ErBnaam) Then rtbBood.LoadFile(ErBnaam)
 
             hulp1 = Len(rtbBood.Text)
 
