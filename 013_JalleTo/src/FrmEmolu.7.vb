@@ -29,6 +29,7 @@ Partial Public Class frmEmolu
                 Fase = 33 : WlkLaatste = WlkLaatste + 1
                 If WlkLaatste > 29 Then
                     Oude = "U kunt niet meer dan 29 looncodes per persoon benoemen"
+                    WlkLaatste = WlkLaatste - 1
                     MessageBox.Show(Oude, LI, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Me.Refresh() : Exit Sub
                 End If
