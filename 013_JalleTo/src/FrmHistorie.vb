@@ -48,6 +48,7 @@ Public Class FrmHistorie
             Dim N As Integer         'teller
 
             lstlijn = ""
+            SKteller = 0
             SomSlechtsEenAwfHoog = False
             lblWg.Text = WG(1)
             lblEmp.Text = EmpNaam
@@ -354,10 +355,15 @@ Public Class FrmHistorie
             Dim DocToDelete As New LessClass.Helpers.IDocuments(bestandsnaam, SL(1, 10).Trim, LogiKlantnr & "." & WgNr, ditJaar, ConvertToInt32(SL(1, 2)), SL(1, 9), LessClass.EnumDocType.LCStaatVanLoon)
             ApiHelper.DeleteDoc(DocToDelete)
             ErBnaam = ""
+        Catch ex As System.Net.WebException When TypeOf ex.Response Is System.Net.HttpWebResponse AndAlso
+                                                 CType(ex.Response, System.Net.HttpWebResponse).StatusCode = System.Net.HttpStatusCode.NotFound
+            ' The portal does not hold this slip (it was never sent), so there is nothing to delete.
+            ErBnaam = ""
         Catch ex As Exception
-            ' Errors are only shown here and not raised, so the caller carries on with the local
-            ' deletion.
+            ' Other errors are shown here and raised again, so the caller does not carry on with the
+            ' local deletion.
             MsgBox("Verwijderen boeking in Less niet gelukt: " & Fase.ToString & " - " & ErBnaam)
+            Throw
         End Try
     End Sub
     Public Sub Verwijder()
