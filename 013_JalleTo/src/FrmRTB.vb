@@ -62,24 +62,25 @@ Public Class FrmRTB
                 Me.Left = frmKies.Left + 100
                 Me.Top = frmKies.Top + 50
                 GeneralFunctions.ErBnaam = Rtbnaam
-                GeneralFunctions.Fase = 801 : RTB.LoadFile(Rtbnaam)
+                GeneralFunctions.Fase = 801 : If System.IO.File.Exists(Rtbnaam) Then RTB.LoadFile(Rtbnaam)
             Else
                 Me.Left = frmEmolu.Left + 500
                 Me.Top = frmEmolu.Top + 500
                 Label1.Text = "Notities voor werknemer " & GeneralFunctions.EmpNr & " " & Trim(GeneralFunctions.Emp(1))
                 GeneralFunctions.Fase = 801
                 GeneralFunctions.ErBnaam = Rtbnaam
-                RTB.LoadFile(Rtbnaam)
+                If System.IO.File.Exists(Rtbnaam) Then RTB.LoadFile(Rtbnaam)
             End If
             txtMeldEmp20.Text = GeneralFunctions.Emp(20)
             Label2.Text = "Notities voor werkgever " & GeneralFunctions.WgNr & " " & GeneralFunctions.WG(1).Trim
 
             ' A failed load of the employer notes is swallowed so the employee notes and message
-            ' still show.
+            ' still show; an existing non-RTF file is loaded as plain text.
             Try
                 GeneralFunctions.Fase = 806 : GeneralFunctions.ErBnaam = RtbWgnaam
                 RtbWg.LoadFile(RtbWgnaam)
             Catch ex As Exception
+                If System.IO.File.Exists(RtbWgnaam) Then RtbWg.LoadFile(RtbWgnaam, RichTextBoxStreamType.PlainText)
             End Try
 
         Catch ex As Exception
