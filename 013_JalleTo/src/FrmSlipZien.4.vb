@@ -327,6 +327,7 @@ Partial Public Class FrmSlipZien
                         Fase = 317
                         Co(KpLin, LInh) = "Netto verschil"
                     Else
+                        Kp = Kp - 1
                         Continue For
                     End If
 
@@ -612,7 +613,7 @@ Partial Public Class FrmSlipZien
 
                 Getal = Getal - Val(SLX(12, 6))
 
-                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, LInh)
+                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, 3)
             End If
 
             If Val(SLX(12, 7)) <> 0 Then
@@ -634,7 +635,7 @@ Partial Public Class FrmSlipZien
 
                 Getal = Getal - Val(SLX(12, 7))
 
-                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, LInh)
+                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, 3)
             End If
 
             If Val(SLX(12, 8)) <> 0 Then
@@ -656,7 +657,7 @@ Partial Public Class FrmSlipZien
 
                 Getal = Getal - Val(SLX(12, 8))
 
-                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, LInh)
+                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, 3)
             End If
 
             If Val(SLX(12, 9)) <> 0 Then
@@ -678,7 +679,7 @@ Partial Public Class FrmSlipZien
 
                 Getal = Getal - Val(SLX(12, 9))
 
-                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, LInh)
+                JalleToBas.Co(RegelPr + Kp, 3) = Co(KpLin, 3)
             End If
 
             SUplek = RegelPr + 2
@@ -727,8 +728,7 @@ Partial Public Class FrmSlipZien
                 Pp = 19
                 FillR = 0
                 Fase = 5125
-                ' The loop runs at least once, on BW row 20, and stops after row SlLaatste -
-                ' 1.
+                ' The loop runs at least once, on BW row 20, and stops after row SlLaatste.
                 Do
                     Pp = Pp + 1
                     If Strings.Left(BW(Pp, 1), 2) = "95" Then ' als het om verlof gaat
@@ -745,7 +745,7 @@ Partial Public Class FrmSlipZien
                             Next
                         End If
                     End If
-                Loop While Pp + 1 < SlLaatste
+                Loop While Pp < SlLaatste
                 BoekWyz2 = False
             End If
 
