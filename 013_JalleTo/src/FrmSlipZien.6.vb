@@ -156,7 +156,7 @@ Partial Public Class FrmSlipZien
                 Oude = Oude & Environment.NewLine
                 Tg2 = Interaction.InputBox(Oude, "Loonheffing ")
                 Fase = 14
-                If Tg2 = "" Then Exit Sub
+                If Tg2.Length < 2 Then Exit Sub
                 Fase = 16 : Teg1 = DateTime.Now.Day
                 Teg2 = ConvertToInt32(Tg2.Substring(0, 2))
                 Select Case Teg2
@@ -227,9 +227,9 @@ Partial Public Class FrmSlipZien
 
             If Val(Emp(57)) <> 0 Then Oude = Oude & Environment.NewLine : Oude = Oude & Emp(57)
             Dim i As Integer
-            If instellingen.naamKantoor = "RENVOFEN" Or instellingen.naamKantoor = "TESTBEDRIJF" Then
+            If instellingen.naamKantoor = "RENVOFEN" Or instellingen.naamKantoor.ToUpper = "TESTBEDRIJF" Then
                 Oude = Oude & Environment.NewLine : Oude = Oude & SL(19, 15) : Oude = Oude & Environment.NewLine
-                If SL(16, 7).Length > 4 Then
+                If SL(16, 7).Length > 13 Then
                     If SL(16, 7).Substring(0, 2) = "FR" Then
                         Getal = Val(SL(16, 7).Substring(4, 10)) / 100 : Oude = Oude & DoubleToString(Getal)
                     End If
