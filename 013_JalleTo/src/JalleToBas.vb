@@ -383,9 +383,13 @@ Module JalleToBas
                 maandloonMN = Val(Emp(91))
             Else
                 ' Without Emp(91) the monthly wage is derived back from the first amount, the
-                ' reverse of the formula above. Val returns Double, so an Emp(93) of zero gives
-                ' Infinity or NaN rather than an exception.
-                maandloonMN = Val(Wlk(2, 1)) / Val(Emp(93)) * Val(WG(18))
+                ' reverse of the formula above. An Emp(93) of zero is taken as full time, so the
+                ' first amount itself.
+                If Val(Emp(93)) <> 0 Then
+                    maandloonMN = Val(Wlk(2, 1)) / Val(Emp(93)) * Val(WG(18))
+                Else
+                    maandloonMN = Val(Wlk(2, 1))
+                End If
             End If
 
 
