@@ -122,7 +122,7 @@ Partial Module ModBereek
 
         Catch ex As Exception
             ErModule = "JalleToN - ModBereek - BerekenenNettoloon"
-            If Err.Number = 9 And Fase = 150 Then
+            If Err.Number = 9 And Fase = 116 Then
                 MessageBox.Show("Fout bij reserveringen. Controleer reserveringen en hun journaalposten. Bereken wordt afgebroken.")
                 DoeEindePelsalix()
             ElseIf Fase = 2 Then
