@@ -388,9 +388,12 @@ Partial Module ModBereek
                         Fase = 538 ' toegevoegd V201
                         Dim WnsEm As Double
                         ' This splits the employee amount. WnsEm is the untruncated part on
-                        ' GrSlEm, and EmpByz is the rest. For example, rate 0.1 on base 3000 gives
-                        ' -300; with GrSlEm 2000 that is WnsEm -200 and EmpByz -100.
-                        WnsEm = EmpPercDP * GrSlEm * -1
+                        ' GrSlEm capped at MaxGrSl, and EmpByz is the rest. For example, rate 0.1
+                        ' on base 3000 gives -300; with GrSlEm 2000 that is WnsEm -200 and EmpByz
+                        ' -100.
+                        WnsEm = GrSlEm
+                        If GrSlEm > MaxGrSl Then WnsEm = MaxGrSl
+                        WnsEm = EmpPercDP * WnsEm * -1
                         EmpByz = EmpDeel - WnsEm
                         EmpDeel = WnsEm
                         WnsEm = 0
@@ -415,8 +418,8 @@ Partial Module ModBereek
                 If GrSlWg <> 0 And WgDeel <> 0 Then
                     Fase = 538 ' toegevoegd V201
                     WnsWg = GrSlEm
-                    ' Only the employer's regular part is capped at MaxGrSl. For example, 0.07 on
-                    ' 3000 gives 210; with GrSlEm 2000 that is 140 regular and 70 special.
+                    ' The regular part is capped at MaxGrSl, as for the employee. For example, 0.07
+                    ' on 3000 gives 210; with GrSlEm 2000 that is 140 regular and 70 special.
                     If GrSlEm > MaxGrSl Then WnsWg = MaxGrSl
                     WnsWg = WgPercDP * WnsWg
                     WGByz = WgDeel - WnsWg
