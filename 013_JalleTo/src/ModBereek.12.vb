@@ -130,8 +130,8 @@ Partial Module ModBereek
                             ' below.
                             If Aantal > 21.75 _
                               And Emp(90) = "0" Then Aantal = 21.75
-                            MaxGrSl += Aantal * VcrMaxDg
-                            Fran += Aantal * VcrFrDg
+                            MaxGrSl = Aantal * VcrMaxDg
+                            Fran = Aantal * VcrFrDg
                             VcrDagen -= AantAbsDgen
                             If Int(Aantal) = Aantal Then
                                 SL(19, 4) = "TD=" & DoubleToString(Int(Aantal))
