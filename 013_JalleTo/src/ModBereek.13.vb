@@ -177,7 +177,7 @@ Partial Module ModBereek
                             If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then MaxGrSl = WnAantal / Jaardagen * VerjaardF(X, "LD")
                         End If
                     ElseIf UCase(Left(SelnoDor.GeneralFunctions.WG(X + 4), 1)) = "U" Then
-                        MaxGrSl = SelnoDor.GeneralFunctions.AfrondXDec(WnAantal * Jaaruren * WerkbareSVdagen * cvPtFact, 2)
+                        MaxGrSl = SelnoDor.GeneralFunctions.AfrondXDec(WnAantal * Jaaruren / Jaardagen * WerkbareSVdagen * cvPtFact, 2)
                         If SelnoDor.GeneralFunctions.verjaard > 0 Then
                             If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then MaxGrSl = WnAantal * Jaaruren / Jaardagen * VerjaardF(X, "LD")
                         End If
@@ -290,7 +290,7 @@ Partial Module ModBereek
                     ElseIf UCase(Left(SelnoDor.GeneralFunctions.WG(X + 16), 1)) = "U" Then
                         MinVrd = SelnoDor.GeneralFunctions.AfrondXDec(SchaalUren * Jaaruren / Jaardagen * CumHMP, 2)
                         If SelnoDor.GeneralFunctions.verjaard > 0 Then
-                            If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then MinVrd = SchaalUren * Jaaruren * Fact * VerjaardF(X, "LD")   ' Qx actuel bedrag
+                            If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then MinVrd = SchaalUren * Jaaruren / Jaardagen * VerjaardF(X, "LD")   ' Qx actuel bedrag
                         End If
 
                     End If
@@ -327,7 +327,7 @@ Partial Module ModBereek
                             If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then MinVrd = SchaalUren / Jaardagen * VerjaardF(X, "LD")
                         End If
                     ElseIf UCase(Left(SelnoDor.GeneralFunctions.WG(X + 16), 1)) = "U" Then
-                        MinVrd = SelnoDor.GeneralFunctions.AfrondXDec(SchaalUren * Jaaruren * WerkbareSVdagen * cvPtFact, 2)
+                        MinVrd = SelnoDor.GeneralFunctions.AfrondXDec(SchaalUren * Jaaruren / Jaardagen * WerkbareSVdagen * cvPtFact, 2)
                         If SelnoDor.GeneralFunctions.verjaard > 0 Then
                             If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then MinVrd = SchaalUren * VerjaardF(X, "LD")
                         End If
@@ -463,9 +463,9 @@ Partial Module ModBereek
                             If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then Fran = CumWnAantal / Jaardagen * VerjaardF(X, "LD")
                         End If
                     ElseIf UCase(Left(SelnoDor.GeneralFunctions.WG(X + 3), 1)) = "U" Then
-                        Fran = SelnoDor.GeneralFunctions.AfrondXDec(CumWnAantal * Jaaruren * WerkbareSVdagen * cvPtFact, 2)
+                        Fran = SelnoDor.GeneralFunctions.AfrondXDec(CumWnAantal * Jaaruren / Jaardagen * WerkbareSVdagen * cvPtFact, 2)
                         If SelnoDor.GeneralFunctions.verjaard > 0 Then
-                            If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then Fran = CumWnAantal * Jaaruren * VerjaardF(X, "LD")
+                            If SelnoDor.GeneralFunctions.Leeftijd = Val(Left(SelnoDor.GeneralFunctions.WG(X + 13), 2)) Then Fran = CumWnAantal * Jaaruren / Jaardagen * VerjaardF(X, "LD")
                         End If
                     End If
 
