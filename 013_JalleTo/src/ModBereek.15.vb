@@ -236,7 +236,7 @@ Partial Module ModBereek
                 JrBijdr = JrBijdr / PerTel
             Else
                 If i_Arh = True Then
-                    JrBijdr = JrBijdr / aantalGevuld
+                    If aantalGevuld <> 0 Then JrBijdr = JrBijdr / aantalGevuld
                 Else
                     JrBijdr = JrBijdr / plc
                 End If
@@ -437,7 +437,7 @@ Partial Module ModBereek
                     End If
                 Else                           ' Laatste dag van acrual p AnPe         
                     Fase = 1125
-                    verzBedrag = Cum(33, 2) + loonDagen * ingevuldeWG * XFcum
+                    verzBedrag = ingevuldeWG / AP(7) * (Cum(33, 2) + loonDagen) * XFcum
                     If verjaard > 0 And Leeftijd = Val(Left(WG(InkId + 13), 2)) Then
                         ' 23-08-2012 Verjaardag in deze periode
                         Effe = InkId
