@@ -312,9 +312,8 @@ Partial Module ModBereek
                             If Xfact(d) <> 0 Then TotXFact += 1
                         End If
                     Next d
-                    ' If no month counts, both values are 0 and the Double division yields NaN
-                    ' rather than an exception.
-                    QxCum /= TotXFact
+                    ' If no month counts, both values are 0 and QxCum stays 0.
+                    If TotXFact <> 0 Then QxCum /= TotXFact
                 End If
             End If
             QVerjaardF = VerjaardF
