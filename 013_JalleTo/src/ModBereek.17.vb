@@ -46,7 +46,7 @@ Partial Module ModBereek
                 ' A period with no wage days after dismissal gets no base.
                 If OntslagenVoorPeriode And loonDagen = 0 Then
                     PctMd = 0
-                ElseIf SelnoDor.GeneralFunctions.WG(ditX + 26).Length > 5 And SelnoDor.GeneralFunctions.WG(ditX + 26).Substring(0, 2) <> "00" Then  ' is 11 wg niet blanco
+                ElseIf SelnoDor.GeneralFunctions.WG(ditX + 26).Length > 5 AndAlso SelnoDor.GeneralFunctions.WG(ditX + 26).Substring(0, 2) <> "00" Then  ' is 11 wg niet blanco
                     SelnoDor.GeneralFunctions.Fase = 404
                     ConTijdvak = SelnoDor.GeneralFunctions.WG(ditX + 26).Substring(0, 5) + "/" + SelnoDor.GeneralFunctions.ditJaar.ToString
                     SelnoDor.GeneralFunctions.Fase = 406
