@@ -340,7 +340,8 @@ Partial Module ModBereek
                 'UPGRADE_WARNING: Couldn't resolve default property of object GeneralFunctions.Wg(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 If GeneralFunctions.verjaard > 0 And GeneralFunctions.Leeftijd = Val(Left(GeneralFunctions.Wg(InhX2 + 13), 2)) Then
                     'Indien verjaarsdag: krijgt verjaardag moet meegerekend worden.
-                    BegerkenPerBdd = "01/" & Mid(GeneralFunctions.Emp(10), 4, 3) & GeneralFunctions.ditJaar.ToString
+                    dif = DateDiff(DateInterval.Day, ConvDatum("01/" & Mid(GeneralFunctions.Emp(10), 4, 3) & GeneralFunctions.ditJaar.ToString), ConvDatum(BegerkenPerBdd))
+                    If dif < 0 Then BegerkenPerBdd = "01/" & Mid(GeneralFunctions.Emp(10), 4, 3) & GeneralFunctions.ditJaar.ToString
                 End If
 
                 GeneralFunctions.Fase = 4012
