@@ -253,14 +253,6 @@ Partial Module ModBereek
 
                 End If
 
-                If DezePeriodeAfwijkendeDagen Then
-
-                    ' Math.Round with two decimals rounds midpoints to even.
-                    Grondslag = Math.Round(Grondslag * DezePeriodeAfwijkendeFactor, 2)
-                    EmpDeel = Math.Round(EmpDeel * DezePeriodeAfwijkendeFactor, 2)
-
-                End If
-
                 Fase = 46
 
 
@@ -287,6 +279,14 @@ Partial Module ModBereek
                         wgGrondslag = Math.Round(wgGrondslag * DezePeriodeAfwijkendeFactor, 2)
                         WgDeel = Math.Round(WgDeel * DezePeriodeAfwijkendeFactor, 2)
                     End If
+                End If
+
+                If DezePeriodeAfwijkendeDagen Then
+
+                    ' Math.Round with two decimals rounds midpoints to even.
+                    Grondslag = Math.Round(Grondslag * DezePeriodeAfwijkendeFactor, 2)
+                    EmpDeel = Math.Round(EmpDeel * DezePeriodeAfwijkendeFactor, 2)
+
                 End If
             End If
 
@@ -473,6 +473,7 @@ Partial Module ModBereek
             Grondslagbedrag = sysloon
 
             InhGrondslagVoor = sysloon
+            InhGrondslagNa = sysloon
 
             Fase = 28
             GrondslagVOORnaarSL16(sysloon, InhX)
@@ -484,8 +485,7 @@ Partial Module ModBereek
             If MaxBipercentage > 100 AndAlso sysloon > MaxBipercentage Then
                 sysloon = MaxBipercentage
                 Grondslagbedrag = sysloon
-                ' InhGrondslagNa is only set when the cap applies. Otherwise it keeps its earlier
-                ' value.
+                ' InhGrondslagNa is overwritten with the capped amount when the cap applies.
                 InhGrondslagNa = sysloon
 
             End If
