@@ -136,6 +136,7 @@ Partial Module ModBereek
                     WlkLaatste = WlkLaatste - 1
                     For DSpoor = Spoor To WlkLaatste
                         NW(DSpoor) = NW(DSpoor + 1)
+                        UW(DSpoor) = UW(DSpoor + 1)
                     Next
                     ' After the loop, DSpoor is one past the new WlkLaatste, so this clears the NW
                     ' slot that was freed.
@@ -266,7 +267,6 @@ Partial Module ModBereek
                             Wlk(2, WlkLaatste) = Met
                             Wlk(3, WlkLaatste) = Wel
                             Wlk(4, WlkLaatste) = Jong
-                            WlkLaatste = 2
                             LeegmakenSLarray()
                             A30RaamBrutoNetto()
                             If sectorBouw Then
