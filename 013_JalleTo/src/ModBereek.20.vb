@@ -114,10 +114,10 @@ Partial Module ModBereek
                 Else
                     Dim PercPens As Double = Perc1Em + Perc1Wg
                     Dim AdWgDeel As Double = AfrondXDec(PensGrondslag * PercPens * PerCent, 2)
-                    ' EmpDeel is negative, so adding it takes the employee share out of the
+                    ' The unscaled employee share is negative, so adding it takes the employee share out of the
                     ' combined amount. With base 1000, Perc1Em 0.05 and Perc1Wg 0.10, that is 150
                     ' - 50 = 100.
-                    WgDeel = AdWgDeel + EmpDeel
+                    WgDeel = AdWgDeel + AfrondXDec(PensGrondslag * Perc1Em * PerCent * -1, 2)
                 End If
                 wgGrondslag = PensGrondslag
                 'AfwijkendeDagen
