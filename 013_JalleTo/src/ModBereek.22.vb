@@ -130,7 +130,7 @@ Partial Module ModBereek
                             IndienstInDeMaand = False
                         End If
                         If IsDatum(Emp(19)) = True And Emp(19) <> "00/00/0000" Then
-                            If PerDatum >= Emp(19) Then
+                            If ConvDatum(PerDatum) >= ConvDatum(Emp(19)) Then
                                 IndienstInDeMaand = False
                             End If
                         End If
@@ -287,7 +287,7 @@ Partial Module ModBereek
             ElseIf UCase(Left(WG(XX + 4), 2)) = "U1" Or UCase(Left(WG(XX + 4), 2)) = "U2" Then
                 If Val(WG(XX + 11)) = 0 Then
                     ToepUren = Val(SL(15, 2))
-                    If UCase(Left(WG(XX + 3), 2)) = "U2" Then
+                    If UCase(Left(WG(XX + 4), 2)) = "U2" Then
                         ToepUren = Val(SL(15, 2)) + Val(SL(15, 4))
                     End If
                     tmUd = BedragUd * ToepUren / Fact
@@ -389,8 +389,8 @@ Partial Module ModBereek
                 End If
                 Toeslagen = AfrondXDec(Toeslagen, 2)
                 Grondslag = Grondslag + Toeslagen
-                If Grondslag > tmUd - tmEr Then
-                    Grondslag = tmUd - tmEr
+                If tmUd > 0 AndAlso Grondslag > tmUd - tmEr Then
+                    Grondslag = Math.Max(tmUd - tmEr, 0)
                 End If
             End If
             InhGrondslagNa = Grondslag
