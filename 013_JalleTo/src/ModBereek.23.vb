@@ -272,7 +272,7 @@ Partial Module ModBereek
                         PerBeginDd = "01/10/" & ditJaar.ToString
                     Else
                         Fase = 201
-                        Dim PbDD As Date = DateAdd("m", 3, ConvDatum(VorigPerDatum))
+                        Dim PbDD As Date = DateAdd("m", -3, ConvDatum(VorigPerDatum))
                         PbDD = DateAdd("d", 1, PbDD)
                         PerBeginDd = PbDD.ToString("dd/MM/yyyy")
                     End If
