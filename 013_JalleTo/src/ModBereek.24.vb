@@ -228,7 +228,7 @@ Partial Module ModBereek
             Ing1 = Val(SL(6, 2)) : Ing2 = Val(SL(8, 2))
             Fase = 15
             ' This tests SL(15,2) even when InclOU took EmpU from SL(5,4).
-            If Val(SL(15, 2)) > 0 Then 'vermeerderd met Ploegdienst
+            If Val(SL(15, 2)) > 0 And EmpU > 0 Then 'vermeerderd met Ploegdienst
                 ' Ing1=3000 and EmpU=160 give 18.75.
                 UBterP = Ing1 / EmpU : UBterP = AfrondXDec(UBterP, 2)
                 'bij deeltijd bijv .8/.875 = 60,8% <31-12-2013 gedeclareerd bedrag binnen pelsalix op volledige FTE maken
