@@ -47,7 +47,7 @@ Partial Module ModBereek
                 For Lvert = 1 To WlkLaatste
                     If Mid(LK(4, ConvertToInt32(Wlk(1, Lvert)) - 100), 12, 1) = "J" Or Mid(LK(4, ConvertToInt32(Wlk(1, Lvert)) - 100), 14, 1) = "J" Then    'verlcode met 13e maand of Ipower teruggaaf
                         If Val(Wlk(3, Lvert)) <> 0 Then
-                            EmpUurL = Val(Wlk(2, 1)) / Val(Wlk(3, Lvert))
+                            EmpUurL = Val(Wlk(2, Lvert)) / Val(Wlk(3, Lvert))
                             Exit For
                         Else
                             If Val(Wlk(2, Lvert)) > 0 Then
