@@ -334,9 +334,9 @@ Public Sub BepaalLoondagen()
                 End If
             Next
             If DitIsEenUurloner Then
-                ' Wlk(2, 1) is the first line's value, not the matching one, and it is not
+                ' Wlk(2, L) is the matching line's value, and it is not
                 ' rounded.
-                EmpUurL = Val(Wlk(2, 1)) : Exit Sub
+                EmpUurL = Val(Wlk(2, L)) : Exit Sub
             End If
             BepaalEmpUurLoon(False)
             ' Only the rate from BepaalEmpUurLoon is rounded to two decimals.
