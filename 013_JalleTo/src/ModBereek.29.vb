@@ -177,7 +177,7 @@ Partial Module ModBereek
             If Bulken Then
                 If UrenImport Then
                     Dim j As Integer = 0
-                    Do While j <= UIlaatste And UIlaatste <> 0
+                    Do While j < UIlaatste And UIlaatste <> 0
                         j += 1
                         ' An imported row for this employee and company replaces UUvast when its
                         ' hours are nonzero. The last matching row wins.
