@@ -101,7 +101,8 @@ Partial Module ModBereek
                 End If
             Loop
             Oude = ""
-            ' This pass has no round limit and ends only when the net wage is at or above the
+            aap = 0
+            ' This pass runs for at most 100 rounds and ends when the net wage is at or above the
             ' target or within 0.01 of it. A gap over 0.1 adds half the gap to every non-zero
             ' component; for example, net 980 against 1000 adds 10 to each. Smaller gaps add 0.01.
             Do While Val(SL(3, 5)) < NW(0) And Math.Abs(NW(0) - Val(SL(3, 5))) > 0.01
@@ -118,6 +119,7 @@ Partial Module ModBereek
                         Wlk(2, x) = DoubleToDecs(Increment, 2)
                     End If
                 Next
+                If aap = 100 Then Exit Do
                 Call RondjeRaamNettoBruto()
             Loop
             Fase = 20
@@ -177,7 +179,7 @@ Partial Module ModBereek
                     Else
                         Increment = Val(SL(20, 3)) + Verschil
                         Increment = AfrondXDec(Increment, 2)
-                        SL(20, 4) = DoubleToDecs(Increment, 2)
+                        SL(20, 3) = DoubleToDecs(Increment, 2)
                         SL(3, 5) = DoubleToDecs(NW(0), 2)
                         Increment = Val(SL(3, 8)) + Verschil
                         Increment = AfrondXDec(Increment, 2)
