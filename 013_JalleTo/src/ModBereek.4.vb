@@ -174,6 +174,8 @@ Partial Module ModBereek
                 Else
                     If SL(2, 8) <> "Student" Then
                         Oude = "2"
+                    Else
+                        Oude = "1"
                     End If
                 End If
                 Oude2 = Oude2 & Oude
