@@ -243,10 +243,10 @@ Partial Module ModBereek
                             DoeEindePelsalix()
                         End If
                         ' With Emp(75) = 1, the deduction matching werknemerskortingOud has its
-                        ' flags overwritten from position 5, so it drops out of those bases.
+                        ' flag 5 cleared, so it drops out of base 5, as in the other ranges.
                         If Val(Emp(75)) = 1 And Val(SL(i, 1)) - 200 = werknemerskortingOud And werknemerskortingOud <> 0 Then
                             Fase = 2532
-                            bereken = VervangDeelString(bereken, 5, "00")
+                            bereken = VervangDeelString(bereken, 5, "0")
 
                         End If
 
