@@ -96,7 +96,7 @@ Partial Module ModBereek
                 Dag = Val(WG(18)) / 5 * 261 / 12
             ElseIf Val(Emp(90)) = 4 Then
                 Dag = Val(WG(18)) / 5
-            ElseIf Val(Emp(90)) = 4 Then
+            ElseIf Val(Emp(90)) = 5 Then
                 Dag = Val(WG(18)) / 5 * 261
             End If
 
@@ -237,11 +237,11 @@ Partial Module ModBereek
                                 '--------------------------------------
                                 Fase = 28 'Beperkt tot max per stamreservering basis
                                 ' ResStam(U,19) caps the running balance. Once the earlier balance
-                                ' plus KID passes it, only the remainder up to the cap is accrued,
+                                ' plus IS passes it, only the remainder up to the cap is accrued,
                                 ' never less than zero. Example: cap 1000 and balance 950 give IS
                                 ' = 50.
                                 If Val(ResStam(U, 19)) <> 0 Then
-                                    If Val(ResStam(U, 19)) < JalleToBas.ResC(U) + KID Then
+                                    If Val(ResStam(U, 19)) < JalleToBas.ResC(U) + [IS] Then
                                         Fase = 30
                                         [IS] = Val(ResStam(U, 19)) - JalleToBas.ResC(U)
                                         If [IS] < 0 Then [IS] = 0
