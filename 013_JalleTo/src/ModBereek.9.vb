@@ -358,7 +358,7 @@ Partial Module ModBereek
                 TeUrenMaand_ = Val(WG(18)) / 5 * 261 / 4
             ElseIf Val(Emp(90)) = 4 Then
                 TeUrenMaand_ = Val(WG(18)) / 5
-            ElseIf Val(Emp(90)) = 4 Then
+            ElseIf Val(Emp(90)) = 5 Then
                 TeUrenMaand_ = Val(WG(18)) / 5 * 261
             End If
             Pt234 = False
@@ -417,7 +417,7 @@ Partial Module ModBereek
                         PTfactor = PTfactor / TVfactDP
                         PTfactorOU = PTfactorOU / TVfactDP
                     ElseIf SectorID = "048" And Not Right(InhProdCode, 2) = "NT" Then
-                        PTfactor = PTfactor / TVfactDP
+                        If TVfactDP <> 0 Then PTfactor = PTfactor / TVfactDP
                         ' The ratio Emp(93) / WG(18) replaces the computed factor when the two
                         ' differ by less than 1.
                         If Math.Abs(Val(Emp(93)) / Val(WG(18)) - PTfactor) < 1 Then
