@@ -141,7 +141,7 @@ Module ModWijzig
       '
       '!!! we tellen weer op voor de nieuwe boeking
       If Jrgld Then
-        Jz = 0
+        Jz = 19
         Do
           Jz = Jz + 1
           If Val(SL(Jz, 1)) >= 100 And Val(SL(Jz, 1)) < 200 Then
@@ -545,6 +545,7 @@ Module ModWijzig
       For Jz = 11 To 20
         Fase = 43
         Fase = 43
+        Dim SpawwGeteld As Boolean = False
         ZoekCode = "2" & DoubleToString(Jz)
         ResVoorG = 0
         For Iz = 20 To SlLaatsteMin1
@@ -555,6 +556,7 @@ Module ModWijzig
         Next Iz
         If SL(ResVoorG, 15).ToUpper = "SPAWW" Then
           Fase = 431
+          SpawwGeteld = True
           Oude = Mid(SL(16, 3), ResVoorG + 5, 10)
           Oude = "PI" & DoubleToString(Jz - 1) & "="
           ' oude is nu bijvoorbeeld PI0
@@ -577,7 +579,7 @@ Module ModWijzig
           End If
         Next Iz
 
-        If SL(ResVoorG, 15).ToUpper = "SPAWW" Then
+        If SL(ResVoorG, 15).ToUpper = "SPAWW" And Not SpawwGeteld Then
           Fase = 441
           Oude = Mid(SL(16, 3), ResVoorG + 5, 10)
           Oude = "PI" & DoubleToString(Jz - 1) & "="
@@ -647,10 +649,10 @@ Module ModWijzig
           Cum(40, 1) = Cum(40, 1) + Val(SL(12, 3))
         ElseIf Val(Mid(SL(1, 3), 4, 2)) > 6 And Val(Mid(SL(1, 3), 4, 2)) < 10 Then
           Cum(39, 2) = Cum(39, 2) + Val(SL(5, 1))
-          Cum(40, 1) = Cum(40, 1) + Val(SL(12, 3))
+          Cum(40, 2) = Cum(40, 2) + Val(SL(12, 3))
         ElseIf Val(Mid(SL(1, 3), 4, 2)) > 9 Then
           Cum(39, 3) = Cum(39, 3) + Val(SL(5, 1))
-          Cum(40, 1) = Cum(40, 1) + Val(SL(12, 3))
+          Cum(40, 3) = Cum(40, 3) + Val(SL(12, 3))
         End If
       End If
       Fase = 36
