@@ -493,7 +493,7 @@ Module Module1
                                 LLK2 = 0
                                 amtK = 0
                                 If LHbyz < 0 Then
-                                    amtK = LHbyz
+                                    amtK = LHbyz * -1
                                     LHbyz = 0
                                 End If
                             End If
@@ -533,7 +533,7 @@ Module Module1
             ' NW(0) instead.
             If NW(0) <> 0 Then
                 Dim Vgl As Double = 0
-                Vgl = Val(SL(6, 5)) - NW(0)
+                Vgl = Math.Round(Val(SL(6, 5)) - NW(0), 2)
                 If Vgl = 0.01 Or Vgl = -0.01 Then
                     TABL = NW(0)
                 End If
@@ -1158,7 +1158,7 @@ Module Module1
                         TT1 = 73
                         TT2 = 939
                         TT3 = 997
-                        P4 = 0.00
+                        P4 = 0.01566
                     End If
                 End If
                 Fase = 124
@@ -1378,7 +1378,7 @@ Module Module1
                     If RechtAowEindMnd Then
                         If Inwoner = 0 Then
                             grens = 1614
-                            P6 = 0.014923
+                            P6 = 0.14923
                         Else
                             grens = 805
                             P6 = 0.07442
