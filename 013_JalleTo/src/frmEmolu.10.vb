@@ -81,8 +81,8 @@ Partial Public Class frmEmolu
 
 
             FrmReservering.ShowDialog()
-            ' A count above 28 means 29 lines are already taken. This check runs once, before any
-            ' of the up to nine releases are appended.
+            ' A count above 28 means 29 lines are already taken. This check runs before the
+            ' releases, and again before each release line is appended.
             If WlkLaatste > 28 Then
                 MessKop = LI
                 MessBody = "U kunt niet meer dan 29 looncodes per persoon benoemen. "
@@ -116,6 +116,13 @@ Partial Public Class frmEmolu
                             Catch EX As Exception
                                 GoTo VolgReser
                             End Try
+                        End If
+
+                        If WlkLaatste > 28 And (Val(ResStam(j, 9)) < 10 Or Val(ResStam(j, 9)) = 16 Or Val(ResStam(j, 9)) = 17) Then
+                            MessKop = LI
+                            MessBody = "U kunt niet meer dan 29 looncodes per persoon benoemen. "
+                            Antw = MessageBox.Show(MessBody, MessKop, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            Exit For
                         End If
 
                         ' Reservation types below 10 are booked as an amount, and types 16 and 17
