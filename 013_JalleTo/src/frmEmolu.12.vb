@@ -136,10 +136,9 @@ Partial Public Class frmEmolu
                     Fase = 45
                     If Val(Wlk(3, X)) = 0 Then
                         If Guren.GetalAsDouble = 0 Then
-                            ' Grid rows count from 0 and Wlk entries from 1, so this removes the
-                            ' entry under the selected grid row by shifting every later entry down
-                            ' one place. It needs a current row in FG2.
-                            For Pos = FG2.CurrentRow.Index + 1 To WlkLaatste + 1
+                            ' This removes entry X by shifting every later entry down one place;
+                            ' X then steps back so the entry moved into its place is checked too.
+                            For Pos = X To WlkLaatste + 1
                                 Wlk(0, Pos) = Wlk(0, Pos + 1)
                                 Wlk(1, Pos) = Wlk(1, Pos + 1)
 
@@ -151,6 +150,7 @@ Partial Public Class frmEmolu
 
                             Next Pos
                             WlkLaatste = WlkLaatste - 1
+                            X = X - 1
                         Else
                             Wlk(3, X) = Guren.GetalAsFormatted
                             Wlk(4, X) = Wlk(2, X)
