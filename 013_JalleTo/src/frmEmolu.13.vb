@@ -148,7 +148,11 @@ Partial Public Class frmEmolu
 						
 						' Probleem opgelost; corrigeer alle 'niet-gekorste' loonsoorten
 						
-						ZDVooreerste = ZDVooreerste / Val(Emp(92))
+						If Val(Emp(92)) = 0 Then
+							ZDVooreerste = 0
+						Else
+							ZDVooreerste = ZDVooreerste / Val(Emp(92))
+						End If
 						
 						' nu nog bekend: aantal ziektedagen (tijdvak)
 						
@@ -402,7 +406,8 @@ Partial Public Class frmEmolu
 						MiddelLoon = Val(Emp(91))
 
 						If MiddelLoon = 0 Then
-							MiddelLoon = ZDVooreerste / Val(Emp(93)) * Val(WG(18))
+							MiddelLoon = ZDVooreerste
+							If Val(Emp(93)) <> 0 Then MiddelLoon = ZDVooreerste / Val(Emp(93)) * Val(WG(18))
 						End If
 
 						VanDat = PerBeginDdVoorCorrInDienst
