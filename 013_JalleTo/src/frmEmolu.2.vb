@@ -26,8 +26,9 @@ Partial Public Class frmEmolu
                 ' The message is shown once and then cleared so a later Shown does not repeat it.
                 ' Errors from the dialog are swallowed and do not reach ErPres.
                 If BoodschapTekst = "Uurloon < MinimumUurloon" Then
-                    Dim ini As New frmBoodschap
-                    ini.ShowDialog(Me)
+                    Using ini As New frmBoodschap
+                        ini.ShowDialog(Me)
+                    End Using
                     BoodschapTekst = ""
                 End If
             Catch ex As Exception
