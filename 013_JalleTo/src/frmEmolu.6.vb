@@ -144,7 +144,7 @@ Partial Public Class frmEmolu
             ' A rate line with no amount yet is pre-filled from the pay code's factor in LK(7). A
             ' factor between 0.02 and 900 multiplies the employee's hourly wage, so wage 15.00 and
             ' factor 1.5 give 22.5000. A factor under 0.02 takes maandloonMN instead.
-            If Fout = 1 And Val(Wlk(2, rij)) = 0 And (Val(LK(3, ConvertToInt32(Wlk(1, rij)) - 100)) = 5 Or Val(LK(4, ConvertToInt32(Wlk(1, rij)) - 100)) = 6) Then
+            If Fout = 1 And Val(Wlk(2, rij)) = 0 And (Val(LK(3, ConvertToInt32(Wlk(1, rij)) - 100)) = 5 Or Val(LK(3, ConvertToInt32(Wlk(1, rij)) - 100)) = 6) Then
                 Fase = 601
                 If Val(LK(7, ConvertToInt32(Wlk(1, rij)) - 100)) > 0.02 And Val(LK(7, ConvertToInt32(Wlk(1, rij)) - 100)) < 900 Then
                     BepaalEmpUurLoon(False)
