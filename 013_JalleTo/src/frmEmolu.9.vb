@@ -257,7 +257,9 @@ Partial Public Class frmEmolu
                         Err.Clear()
 
                     End Try
-
+                    CmdBereken.Text = "&Bereken het loon"
+                    KnoppenAan()
+                    Exit Sub
                 End If
             End If
             Fase = 43
@@ -451,9 +453,8 @@ Partial Public Class frmEmolu
             For VcrX As Integer = 50 To 920 Step 30
                 J = J + 1
                 If WG(VcrX + 1) = "J" And Val(WG(VcrX + 23)) = 40 Then
-                    Beperking = True
-                    If Mid(Emp(94), J, 1) = "0" And Mid(Emp(95), J, 1) = "0" Then
-                        Beperking = False
+                    If Not (Mid(Emp(94), J, 1) = "0" And Mid(Emp(95), J, 1) = "0") Then
+                        Beperking = True
                     End If
                 End If
             Next
@@ -724,6 +725,8 @@ Partial Public Class frmEmolu
         Catch ex As Exception
             ErModule = "JalleToN - FrmEmolu - CmdBereken_Click"
             ErPres()
+            CmdBereken.Text = "&Bereken het loon"
+            KnoppenAan()
 
         End Try
     End Sub
