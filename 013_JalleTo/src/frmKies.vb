@@ -167,6 +167,7 @@ Public Class frmKies
                 Dim BULK As New FrmBulk
                 BULK.Show()
                 Me.Close()
+                Exit Sub
             End If
 
             Fase = 40
@@ -245,6 +246,7 @@ Public Class frmKies
                 Do
                     GT = GT + 1
                     If GT > EmpLaatste Then
+                        fromLoad = False
                         Exit Sub
                     End If
                 Loop Until Val(Strings.Left(EmpDex(GT), 4)) = Val(VorigeEmp)
@@ -747,6 +749,7 @@ Public Class frmKies
             ' SchrijfOpenBestandenFix registers it before frmEmolu appears.
             Bnaam = Pad & WgNr & "\" & WgNr & "EM" & EmpNr & ".dat"
             If CheckBestandOpen() Then
+                CmdBereken.Enabled = True
                 Exit Sub
             End If
             ' Bnaam is assigned again so it names this employee's file when it is registered,
@@ -1175,6 +1178,7 @@ Public Class frmKies
             ' Applies the picked date once, since ValueChanged was detached when the calendar
             ' opened.
             Call DtpPerDatum_ValueChanged(sender, System.EventArgs.Empty)
+            AddHandler DtpPerDatum.ValueChanged, AddressOf DtpPerDatum_ValueChanged
         Catch ex As Exception
             ErModule = "JalleToN - FrmKies - DtpPerDatum_CloseUp"
             ErPres()
@@ -1364,7 +1368,7 @@ Public Class frmKies
                 If richTe Then
                     ' Centres vertically in the working area of the screen showing the form; X
                     ' stays.
-                    Me.Location = New Point(Me.Location.X, (CurrentScreen.WorkingArea.Height / 2) - ((Me.Height / 2)))
+                    Me.Location = New Point(Me.Location.X, CurrentScreen.WorkingArea.Top + (CurrentScreen.WorkingArea.Height / 2) - ((Me.Height / 2)))
                 End If
             End If
 
@@ -1444,6 +1448,7 @@ Public Class frmKies
         Try
             Fase = 0
             ErBnaam = ""
+            If lst_WerkGevers.SelectedIndex = -1 Then Exit Sub
             ' When multiUser holds this value, the user's four blocked administration numbers are
             ' compared with the employer's 3-character number. Denial leaves before WgNr changes,
             ' so the previous employer stays loaded while the list shows the new one.
@@ -1681,6 +1686,7 @@ Public Class frmKies
             ErBnaam = ""
 
             ImportHours = False
+            Fout = 0
 
             ' regels lezen
             Fase = 2
@@ -1788,7 +1794,7 @@ Public Class frmKies
                 P99 = 0
                 For PK = 1 To aantalKolommenMax + 1
                     ' A header "*IMP4 nnn" takes its last 3 characters as the pay code, allowed
-                    ' from 99 to 199. Each non-zero cell in that column becomes one UI row. LK is
+                    ' from 100 to 199. Each non-zero cell in that column becomes one UI row. LK is
                     ' indexed by code minus 100, so code 105 reads LK(..., 5).
                     If UCase(Microsoft.VisualBasic.Left(WSI(1, PK), 5)) = "*IMP4" Then
                         For RF = 2 To PA
@@ -1799,7 +1805,7 @@ Public Class frmKies
                                 UI(P99, 2) = WSI(RF, ImportTimesl)
                                 UI(P99, 3) = "X"
                                 UI(P99, 4) = Microsoft.VisualBasic.Right(WSI(1, PK), 3)
-                                If Val(UI(P99, 4)) < 99 Or Val(UI(P99, 4)) > 199 Then
+                                If Val(UI(P99, 4)) < 100 Or Val(UI(P99, 4)) > 199 Then
                                     Fout = 7
                                     Exit For
                                 End If
@@ -1892,7 +1898,7 @@ Public Class frmKies
             Fase = 230
             ' Each failing check stores its UI column as Fout: column 1 must be 1 to 999, column 2
             ' 1 to 9999, column 4 100 to 959. foutRegel keeps the first row that failed.
-            Fout = 0
+            If Fout <> 7 Then Fout = 0
 
             For RF = 1 To UIlaatste
                 If Val(UI(RF, 1)) = 0 Then
@@ -1984,7 +1990,7 @@ Public Class frmKies
                     ' Codes 200 to 950 land in neither.
                     If Val(UI(RF, 4)) < 200 Then
                         uiTeller = uiTeller + 1
-                        For RK = 1 To 7
+                        For RK = 1 To 8
                             WSO(uiTeller, RK) = UI(RF, RK)
                         Next
                     ElseIf Val(UI(RF, 4)) >= 951 And Val(UI(RF, 4)) <= 959 Then
@@ -1995,12 +2001,12 @@ Public Class frmKies
                     End If
                 Next
                 For RF = 0 To 5000
-                    For RK = 0 To 7
+                    For RK = 0 To 8
                         UI(RF, RK) = ""
                     Next
                 Next
                 For RF = 1 To uiTeller
-                    For RK = 1 To 7
+                    For RK = 1 To 8
                         UI(RF, RK) = WSO(RF, RK)
                     Next
                 Next
