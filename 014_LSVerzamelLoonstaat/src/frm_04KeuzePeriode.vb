@@ -71,6 +71,7 @@ Public Class frm_04KeuzePeriode
             ' Vul PeriodeRegel
             periodeRegel = " "
             verzamelLoonstaatPrint.periodeRegel = " "
+            periodeVan = 0
 
             ' With Alle periodes checked, neither radio button is checked and the period line
             ' stays " ".
@@ -93,7 +94,7 @@ Public Class frm_04KeuzePeriode
             If Not cbo_Afdeling.Text.Length = 0 Then
                 ' The number before the first space is taken. This matches the "n name" items
                 ' added in the Load event.
-                afdeling = ConvertToInt32(cbo_Afdeling.Text.Substring(0, cbo_Afdeling.Text.IndexOf(" ")))
+                afdeling = ConvertToInt32(cbo_Afdeling.Text.Split(" "c)(0))
             Else
                 afdeling = 0
             End If
@@ -319,6 +320,15 @@ Public Class frm_04KeuzePeriode
                     lgs_TijdvakTM.Focus()
                     Return False
                 End If
+                ' Printen appends ditJaar, in which a day such as 29/02 may not exist.
+                If Not ConvertToDate(lgs_TijdvakVan.DatumAsDagMaand & "/" & ditJaar, tijdvakVan) Or
+                   Not ConvertToDate(lgs_TijdvakTM.DatumAsDagMaand & "/" & ditJaar, tijdvakTM) Then
+                    MessageBox.Show("Veld 'Datum van' of 'Datum tot en met' is geen geldige datum.",
+                                        "LogiSal DN",
+                                        MessageBoxButtons.OK,
+                                        MessageBoxIcon.Information)
+                    Return False
+                End If
             End If
 
             Return True
@@ -406,7 +416,7 @@ Public Class frm_04KeuzePeriode
             verzamelLoonStaatData.ziekenFondsJaNee = CheckZiekenFondsJaNee()
             ' Gegevens vorig jaar
             If VLperiodeKeuze = False And periodeVan = 0 Or
-               VLperiodeKeuze = False And tijdvakVan.ToString = "01/01" Then
+               VLperiodeKeuze = False And (tijdvakVan.Day = 1 And tijdvakVan.Month = 1) Then
                 GetDataVorigJaar(verzamelLoonStaatData)
             End If
 
@@ -638,11 +648,11 @@ Public Class frm_04KeuzePeriode
             Dim werkDagenInJaar As Int32
             ' The seventh character of WG(43) picks the working days. "0" gives 261 and "2" gives
             ' 260. "1" or any other character uses dagenInJaar.
-            If WG(43).PadRight(6).Substring(6, 1) = "0" Then
+            If WG(43).PadRight(7).Substring(6, 1) = "0" Then
                 werkDagenInJaar = 261
-            ElseIf WG(43).PadRight(6).Substring(6, 1) = "1" Then
+            ElseIf WG(43).PadRight(7).Substring(6, 1) = "1" Then
                 werkDagenInJaar = dagenInJaar
-            ElseIf WG(43).PadRight(6).Substring(6, 1) = "2" Then
+            ElseIf WG(43).PadRight(7).Substring(6, 1) = "2" Then
                 werkDagenInJaar = 260
             Else
                 werkDagenInJaar = dagenInJaar
@@ -652,7 +662,7 @@ Public Class frm_04KeuzePeriode
             PartDagLoon2 = PartDagLoon2 / kalenderDagen * werkDagenInJaar * (ConvertToInt32(WG(18)) / 5)
             PartDagLoon2 = Math.Round(werkNemer.aantalUren / PartDagLoon2, 4)
 
-            Dim difUren As Double = Math.Abs(Math.Round(werkNemer.aantalUren - (werkDagenInJaar * ConvertToInt32(WG(18)) / 5 * 100), 2))
+            Dim difUren As Double = Math.Abs(Math.Round(werkNemer.aantalUren - (werkDagenInJaar * ConvertToInt32(WG(18)) / 5), 2))
             ' A difference under 6 counts as full time, so the factor becomes exactly 1.
             If difUren < 6 Then
                 PartDagLoon2 = 1
