@@ -256,11 +256,16 @@ Public Class frm_04KiesWerkgever
             ErBnaam = ""
 
 
+            If lst_WerkGevers.SelectedIndex < 0 Then
+                cmd_Ok.Enabled = False
+                Exit Sub
+            End If
             ' The first three characters of the item are the employer number, as built in
             ' FillListWerkgevers. For example, "012 Bakkerij" gives "012".
             If instellingen.multiUser = "199959" Then
                 If lst_WerkGevers.SelectedItem.ToString.Substring(0, 3) = gebruiker.administratieBlocked1 Or lst_WerkGevers.SelectedItem.ToString.Substring(0, 3) = gebruiker.administratieBlocked2 Or lst_WerkGevers.SelectedItem.ToString.Substring(0, 3) = gebruiker.administratieBlocked3 Or lst_WerkGevers.SelectedItem.ToString.Substring(0, 3) = gebruiker.administratieBlocked4 Then
                     MessageBox.Show("U heeft geen toegang tot deze administratie", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    cmd_Ok.Enabled = False
                     ' Leaving here keeps WgNr and the last-opened setting unchanged.
                     Exit Sub
                 End If
@@ -310,7 +315,7 @@ Public Class frm_04KiesWerkgever
                     If setToBottom = True Then
                         ' Only a form this tall is centred vertically in the working area. X stays
                         ' unchanged.
-                        Me.Location = New Point(Me.Location.X, CInt((.WorkingArea.Height / 2) - (Me.Height / 2)))
+                        Me.Location = New Point(Me.Location.X, .WorkingArea.Top + CInt((.WorkingArea.Height / 2) - (Me.Height / 2)))
 
                     End If
                 End With
