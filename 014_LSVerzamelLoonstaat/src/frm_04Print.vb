@@ -433,6 +433,7 @@ Public Class frm_04Print
 
         Catch ex As Exception
             ErModule = "VerzamelLoonstaat - frm_Print - cmd_Print_Click" : ErPres()
+            cmd_Print.Enabled = True
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -450,6 +451,7 @@ Public Class frm_04Print
 
         Catch ex As Exception
             ErModule = "VerzamelLoonstaat - frm_Print - cmd_Setup_Click" : ErPres()
+            cmd_Setup.Enabled = True
             Me.Cursor = Cursors.Default
         End Try
     End Sub
@@ -534,6 +536,7 @@ Public Class frm_04Print
                         password_required = True
                         password = frm_GetPdfWachtwoord.txtWw.Text.Trim
                     End If
+                    frm_GetPdfWachtwoord.Dispose()
                 End If
 
                 If password_required Then
@@ -632,6 +635,7 @@ Public Class frm_04Print
                     password_required = True
                     password = frm_GetPdfWachtwoord.txtWw.Text.Trim
                 End If
+                frm_GetPdfWachtwoord.Dispose()
             End If
 
             If password_required Then
