@@ -910,6 +910,7 @@ Public Class Frm3Log2
                                     Z1 = ZoekInX("<InkomstenverhoudingInitieel>", Z2, TA2)
                                     If Z1 > 0 Then
                                         Z2 = ZoekInX("</InkomstenverhoudingInitieel>", Z1, TA2)
+                                        If Z2 = 0 Then Exit Do
                                         If Z2 > 0 Then
                                             Z3 = ZoekInX("<LbTab>", Z1, Z2)
                                             If Z3 > 0 Then
@@ -1175,6 +1176,7 @@ Public Class Frm3Log2
                                         If Z1 > 0 Then
                                             Fase = 482
                                             Z2 = ZoekInX("</Inkomstenverhouding", Z1, Co2)
+                                            If Z2 = 0 Then Exit Do
                                             ' ------------------------------ Intrekking in inkomstenverhouding inplaats
                                             If InStr(Ber(Z2), "intrekking") > 0 Then
                                                 Fase = 1234
@@ -1503,7 +1505,7 @@ Public Class Frm3Log2
                 If EmpsDone(EmpT) = True Then
                     bsnL += 1
                     ' The first ten characters of SofiDex, trimmed, leave only the BSN part.
-                    Bsn(bsnL, 1) = SofiDex(EmpT).Substring(0, 10).Trim
+                    Bsn(bsnL, 1) = (SofiDex(EmpT) & "          ").Substring(0, 10).Trim
                     Bsn(bsnL, 2) = WgNr
                     Bsn(bsnL, 3) = EmpT.ToString
                     Bsn(bsnL, 4) = NaamDex(EmpT)
