@@ -42,8 +42,13 @@ Public Class frmLogo
                 End If
             End If
             ' Stored as flag;left;top;width;name, e.g. "1;20;15;40;LOGO.JPG". It is written even
-            ' when printing is off, and it uses the fields below, not the controls, so each Leave
-            ' handler has to keep its field up to date.
+            ' when printing is off, and it uses the fields below, which each Leave handler keeps up
+            ' to date. Leave does not run when the form is closed from inside a box, so the box
+            ' that has the focus is read here.
+            If ActiveControl Is lgs_LogoLeft Then logoLeft = lgs_LogoLeft.GetalAsFormatted
+            If ActiveControl Is lgs_LogoTop Then logoTop = lgs_LogoTop.GetalAsFormatted
+            If ActiveControl Is lgs_LogoBreedte Then logoBreedte = lgs_LogoBreedte.GetalAsFormatted
+            If ActiveControl Is txt_LogoBestandsNaam Then logoNaam = txt_LogoBestandsNaam.Text.Trim
             LogoInfo = If(printLogo, "1", "0") & ";" & logoLeft & ";" & logoTop & ";" & logoBreedte & ";" & logoNaam
         Catch ex As Exception
             GeneralFunctions.ErModule = "WgMut - FrmLogo - FormClosing"
@@ -102,10 +107,13 @@ Public Class frmLogo
                         If (Mid(Oude, i, 1) = Chr(92)) Then x = i
                     Next i
                     Oude = Strings.Right(Oude, Len(Oude) - x)
-                    'zet hoofdletters
-                    List1.Items.Add(UCase(Oude))
                     'zet het naar de administratiemap
-                    FileSystem.FileCopy(CDlogo.FileName, Pad & WgNr & "\" + Oude)
+                    Dim doel As String = Pad & WgNr & "\" + Oude
+                    If Not String.Equals(System.IO.Path.GetFullPath(CDlogo.FileName), System.IO.Path.GetFullPath(doel), StringComparison.OrdinalIgnoreCase) Then
+                        FileSystem.FileCopy(CDlogo.FileName, doel)
+                    End If
+                    'zet hoofdletters
+                    If Not List1.Items.Contains(UCase(Oude)) Then List1.Items.Add(UCase(Oude))
                 End If
             End If
         Catch ex As Exception
