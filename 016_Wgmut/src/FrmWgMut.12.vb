@@ -458,7 +458,7 @@ Partial Public Class frmWgMut
             Else
                 mDex = WGdex(XDex + 1)
             End If
-            ToolTip1.Show(Oude, Me, MousePosition.X, MousePosition.Y, 3000)
+            ToolTip1.Show(Oude, Me, Me.PointToClient(MousePosition), 3000)
 
             LocPunt.Y += CInt(Me.Cursor.Size.Height * 1.5)
             mTxt = "Naar " & mDex
