@@ -362,8 +362,7 @@ Partial Public Class frmWgMut
             End If
 
             CD1.FilterIndex = 1
-            CD1.ShowDialog()
-            txtBestand.Text = CD1.FileName
+            If CD1.ShowDialog() = DialogResult.OK Then txtBestand.Text = CD1.FileName
         Catch ex As Exception
             ErModule = "WG(dn) - FrmWgMut - CmdZA_click"
             ErPres()
@@ -412,7 +411,7 @@ Partial Public Class frmWgMut
             If Trim(DoelPad) = "" Then
                 DoelPad = Strings.Left(Pad, 2) & "\"
             End If
-            FolderBrowserDialog1.SelectedPath = txtPdfOpslag.Text
+            FolderBrowserDialog1.SelectedPath = DoelPad
             FolderBrowserDialog1.ShowDialog()
             DoelPad = FolderBrowserDialog1.SelectedPath
             If Strings.Right(DoelPad, 1) <> "\" Then DoelPad += "\"
@@ -422,8 +421,8 @@ Partial Public Class frmWgMut
             WG(36) = DoelPad
 
 
-            SStab1.TabIndex = 3
-            SStabExport.TabIndex = 2
+            SStab1.SelectedIndex = 3
+            SStabExport.SelectedIndex = 1
         Catch ex As Exception
             ErModule = "WG(dn) - FrmWgMut - CmdZA2_click"
             ErPres()
