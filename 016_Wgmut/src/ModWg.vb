@@ -629,19 +629,19 @@ Module ModWg
                 End If
 
                 Fase = 16
-                If Left(WG((InhNr * 30) + 42) & "              ", 5) = "WNSWAO*" Then
+                If Left(WG((InhNr * 30) + 42) & "              ", 7) = "WNSWAO*" Then
                     WG((InhNr * 30) + 23) = "0"
                     WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(80) / 260, 2))
-                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSWHK*" Then
+                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 7) = "WNSWHK*" Then
                     WG((InhNr * 30) + 23) = "0"
                     WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(80) / 260, 2))
-                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSWE*" Then
+                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 6) = "WNSWE*" Then
                     WG((InhNr * 30) + 23) = DoubleToString(AfrondXDec(AP(82) / 260, 2))
                     WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(80) / 260, 2))
-                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSZVW*" Then
+                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 7) = "WNSZVW*" Then
                     WG((InhNr * 30) + 23) = "0"
                     WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(81) / 260, 2))
-                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSZVWV*" Then
+                ElseIf Left(WG((InhNr * 30) + 42) & "               ", 8) = "WNSZVWV*" Then
                     WG((InhNr * 30) + 23) = "0"
                     WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(81) / 260, 2))
                 End If
@@ -868,19 +868,19 @@ Module ModWg
                     End If
 
                     Fase = 16
-                    If Left(WG((InhNr * 30) + 42) & "              ", 5) = "WNSWAO*" Then
+                    If Left(WG((InhNr * 30) + 42) & "              ", 7) = "WNSWAO*" Then
                         WG((InhNr * 30) + 23) = "0"
                         WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(80) / 260, 2))
-                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSWHK*" Then
+                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 7) = "WNSWHK*" Then
                         WG((InhNr * 30) + 23) = "0"
                         WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(80) / 260, 2))
-                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSWE*" Then
+                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 6) = "WNSWE*" Then
                         WG((InhNr * 30) + 23) = DoubleToString(AfrondXDec(AP(82) / 260, 2))
                         WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(80) / 260, 2))
-                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSZVW*" Then
+                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 7) = "WNSZVW*" Then
                         WG((InhNr * 30) + 23) = "0"
                         WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(81) / 260, 2))
-                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 5) = "WNSZVWV*" Then
+                    ElseIf Left(WG((InhNr * 30) + 42) & "               ", 8) = "WNSZVWV*" Then
                         WG((InhNr * 30) + 23) = "0"
                         WG((InhNr * 30) + 24) = DoubleToString(AfrondXDec(AP(81) / 260, 2))
                     End If
