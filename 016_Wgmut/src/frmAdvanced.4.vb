@@ -247,7 +247,7 @@ Partial Public Class frmAdvanced
                 Try
                     ' Drops the first three characters of the code, so "WNSWE*" is matched as
                     ' "WE*". A code shorter than three characters makes Right raise an error,
-                    ' which the empty Catch swallows, leaving the three fields as they were.
+                    ' and the Catch then sets the three fields as for an unknown code.
                     Select Case Strings.Right(WG(52 + InhNr * 30), Len(WG(52 + InhNr * 30)) - 3)
                         Case "WA*"
                             GFran.Text = "0"
@@ -287,6 +287,9 @@ Partial Public Class frmAdvanced
                             GMaxlJaar.Text = "0"
                     End Select
                 Catch ex As Exception
+                    GFran.Text = "0"
+                    GMaxDL.Text = "0"
+                    GMaxlJaar.Text = "0"
                 End Try
 
                 ChkPTfactor.Enabled = False
