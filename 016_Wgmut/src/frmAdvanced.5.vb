@@ -64,7 +64,7 @@ Partial Public Class frmAdvanced
                     ' The template is 51 characters: the date sits at 1-5, the WG value at 9-15
                     ' and the EM value at 19-25. Slots 76 and 77 hold the first and the second
                     ' period of a personal scheme.
-                    If Len(WG((76 + (InhNr * 30)))) < 52 Then
+                    If Len(WG((76 + (InhNr * 30)))) < 51 Then
                         WG((76 + (InhNr * 30))) = "00/00=WG00.0000=EM00.0000=cpmWG00.0000=cpmEM00.0000"
                         WG((77 + (InhNr * 30))) = "00/00=WG00.0000=EM00.0000=cpmWG00.0000=cpmEM00.0000"
                     End If
@@ -528,6 +528,7 @@ Partial Public Class frmAdvanced
             KoppelLVP1()
             If LstLVP.SelectedIndex = 0 Then
                 LstWnsSrt.SelectedIndex = 7
+                InhNr = InhNr - 1
                 Exit Sub
             End If
             InhNr = InhNr - 1
