@@ -133,7 +133,7 @@ Public Class frmExport
 
             If OptScheidingsteken0.Checked = True Then
                 BHP(9) = "0"
-            ElseIf OptScheidingsteken0.Checked = False Then
+            ElseIf Optscheidingsteken1.Checked = True Then
                 BHP(9) = "1"
             End If
 
