@@ -99,7 +99,8 @@ Public Class frmHerstel
             LblNr.Text = WgNr
             TxtNaam.Text = WG(1)
         Catch ex As Exception
-
+            ErModule = "WG(dn) - FrmHerstel - Load"
+            ErPres()
         End Try
     End Sub
 
@@ -190,6 +191,7 @@ Public Class frmHerstel
                         ferr = True
 
                         Bnaam = Pad & WgNr & "\" & file(j)
+                        ErBnaam = Bnaam
                         i = 0
 
                         Try
