@@ -40,11 +40,12 @@ Public Class frmRTB
             ErBnaam = Pad & WgNr & "\" & WgNr & "TE.DAT"
             Fase = 801
             Try
-                ' A missing or non-RTF file throws here; the error is dropped so the window opens
-                ' empty.
+                ' A missing or non-RTF file throws here; a missing file leaves the window empty,
+                ' an existing non-RTF file is loaded as plain text.
                 RTB.LoadFile(ErBnaam)
             Catch ex As Exception
                 Err.Clear()
+                If IO.File.Exists(ErBnaam) Then RTB.LoadFile(ErBnaam, RichTextBoxStreamType.PlainText)
             End Try
 
         Catch ex As Exception
