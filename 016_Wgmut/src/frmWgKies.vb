@@ -55,7 +55,8 @@ Public Class frmWgKies
                 LeesWgStam()
                 instellingen.werkGeverLaatstGeopend = VolgWg
                 frmWgMut.Show()
-                Me.Close()
+                ' Hidden, not closed: closing raises FormClosed, which calls SluitWerkGever.
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Hide))
             End If
 
         Catch ex As Exception
@@ -198,6 +199,7 @@ Public Class frmWgKies
         Try
             ' Assumes a three-character number prefix. Recording the selection as last opened lets
             ' a refill, for example after a sort change, reselect the same employer.
+            If lst_WerkGevers.SelectedIndex = -1 Then Exit Sub
             WgNr = lst_WerkGevers.Text.Substring(0, 3)
             instellingen.werkGeverLaatstGeopend = WgNr
 
@@ -576,16 +578,14 @@ Public Class frmWgKies
             Dim index As Integer
             gevonden = 0
             index = -1
-            Do
+            For Each bestaand As objListWerkGever In listWerkGevers
                 index = index + 1
                 Fase = index
-                ' Each assignment raises SelectedIndexChanged, which rewrites WgNr and the
-                ' last-opened setting; WgNr is set again from teVullen after the scan.
-                lst_WerkGevers.SelectedIndex = index
-                ErBnaam = Me.lst_WerkGevers.Text
+                ' The full cached list is scanned, not only the items the search leaves visible.
+                ErBnaam = bestaand.nummer
                 ' Compared with Val so that "007" and "7" count as the same number.
-                If Val(teVullen) = Val(Microsoft.VisualBasic.Left(Me.lst_WerkGevers.Text, 3)) Then gevonden = 1
-            Loop While index <> lst_WerkGevers.Items.Count - 1
+                If Val(teVullen) = Val(bestaand.nummer) Then gevonden = 1
+            Next
             Fase = 317
             ErBnaam = "nummer bestaat"
             If gevonden = 1 Then
@@ -624,7 +624,7 @@ Public Class frmWgKies
         Try
             Fase = 0
             ErBnaam = ""
-            ' Runs whenever the picker closes, including through Me.Close in Load.
+            ' Runs whenever the picker closes.
             SluitWerkGever()
         Catch ex As Exception
             ErModule = "WG(dn) - Wgkies - frmWgKies_FormClosed"
@@ -665,7 +665,7 @@ Public Class frmWgKies
             If setFullScreen Then
                 Dim Screen_Info As System.Windows.Forms.Screen = Screen.FromControl(Me)
                 ' Only the vertical position changes; X is kept.
-                If setFullScreen Then Me.Location = New Point(Me.Location.X, CInt((Screen_Info.WorkingArea.Height / 2) - (Me.Height / 2)))
+                If setFullScreen Then Me.Location = New Point(Me.Location.X, Screen_Info.WorkingArea.Top + CInt((Screen_Info.WorkingArea.Height / 2) - (Me.Height / 2)))
             End If
 
 
