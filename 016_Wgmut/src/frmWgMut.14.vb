@@ -459,8 +459,10 @@ Partial Public Class frmWgMut
 
                     ' The loop never runs more than one pass. The first booking returns at once,
                     ' and "LEEG" in SL(1, 1) means there are no bookings, which moves on to the
-                    ' next employee. When BoeknEind is already True on entry, this employee's
-                    ' bookings are not read.
+                    ' next employee. BoeknEind and teller are reset first, so each employee's
+                    ' bookings are read from the start.
+                    BoeknEind = False
+                    teller = 0
                     Do Until BoeknEind
                         teller += 1
                         Call LeesBoeking(teller)
