@@ -354,6 +354,7 @@ Partial Public Class frmWgMut
                 quitingApplication = False
                 CloseKomtVan = "SectorWijzigen"
                 Close()
+                Exit Sub
             Else
                 If Antw = DialogResult.No Then
                 Else
@@ -438,12 +439,14 @@ Partial Public Class frmWgMut
             ' premium code sits at field +23. Teller counts the block, starting at 1.
             Fase = 153
             Dim GevLvpCode As Integer
+            Dim WhkGevonden As Boolean = False
             Dim Teller As Integer = 0
             Index = 50
             Do
                 Teller = Teller + 1
                 If WG(Index + 2) = "WNSWHK*" And WG(Index + 1) = "J" Then
                     GevLvpCode = WG(Index + 23) 'Mem.Lvpcode, kolom 1,(24)
+                    WhkGevonden = True
                     Exit Do
                 End If
                 Index = Index + 30
@@ -480,7 +483,7 @@ Partial Public Class frmWgMut
             Next LvpNummer
 
             Fase = 183
-            If Lvp_NewNummer <> "" Then
+            If Lvp_NewNummer <> "" And WhkGevonden Then
                 Fase = 193
                 Fase = 193
                 InhNr = Teller
