@@ -80,6 +80,7 @@ Public Class FrmBoek
     End Sub
     Private Sub CmdAnnuleer_Click(sender As Object, e As EventArgs) Handles CmdAnnuleer.Click
         Try
+            BezigMetWijzig = False
             MebPerDatum.Text = "__/__"
             GBedrag.Text = ""
             TxtTekst.Text = ""
@@ -124,6 +125,7 @@ Public Class FrmBoek
             GBedrag.Visible = True
             TxtTekst.Visible = True
             CmdGo.Visible = True
+            CmdDel.Enabled = False
             BezigMetWijzig = True
             Fase = 856
             MebPerDatum.Focus()
@@ -234,8 +236,8 @@ Public Class FrmBoek
     Private Sub LL_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LL.SelectedIndexChanged
         Try
             Fase = 0 : ErBnaam = ""
-            ' Selecting another line moves Z, and with it the row a pending edit will write to.
-            Z = LL.SelectedIndex
+            ' Selecting another line moves Z, except while an edit is pending.
+            If Not BezigMetWijzig Then Z = LL.SelectedIndex
         Catch ex As Exception
             ErModule = "WKR - FrmBoek - LL_SelectedIndexChanged"
             ErPres()
@@ -260,6 +262,7 @@ Public Class FrmBoek
     End Sub
     Public Sub DoeNieuwe()
         Try
+            BezigMetWijzig = False
             GBedrag.Visible = True
             MebPerDatum.Visible = True
             TxtTekst.Visible = True
@@ -290,6 +293,8 @@ Public Class FrmBoek
     End Sub
     Public Sub DoeDelete()
         Try
+            ' The menu's Verwijderen stays enabled during an edit, unlike CmdDel.
+            If BezigMetWijzig Then Exit Sub
             If LL.SelectedIndex < 0 Then
                 MsgBox("Selecteer svp een regel", MsgBoxStyle.OkOnly, "LogiSal WKR")
                 Exit Sub
