@@ -137,6 +137,7 @@ Public Class frmWgKies
     End Sub
     Private Sub lst_WerkGevers_SelectedIndexChanged() Handles lst_WerkGevers.SelectedIndexChanged
         Try
+            If lst_WerkGevers.SelectedIndex = -1 Then Exit Sub
             WgNr = lst_WerkGevers.Text.Substring(0, 3)
             instellingen.werkGeverLaatstGeopend = WgNr
         Catch ex As Exception
@@ -246,7 +247,7 @@ Public Class frmWgKies
 
             If scherm40 Then
                 Dim screen4 As Screen = Screen.FromControl(CType(Me, Control))
-                If scherm40 Then Me.Location = New Point((Me.Location.X), CInt(screen4.WorkingArea.Height / 2 - Me.Height / 2))
+                If scherm40 Then Me.Location = New Point((Me.Location.X), screen4.WorkingArea.Top + CInt(screen4.WorkingArea.Height / 2 - Me.Height / 2))
             End If
         Catch ex As Exception
             ErModule = "WKR - frmWgkies - SetFormHeightControls"
