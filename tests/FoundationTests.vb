@@ -78,6 +78,13 @@ Public Class FoundationTests
     End Sub
 
     <Fact>
+    Public Sub AgeOnTheFirstOfJanuaryCountsABirthdayThatDay()
+        AP(33) = 2020
+        Assert.Equal(40, Leeftijd0101("01/01/1980"))
+        Assert.Equal(39, Leeftijd0101("15/06/1980"))
+    End Sub
+
+    <Fact>
     Public Sub InputControlsParseDutchValues()
         Dim getal As New SelnoDorNumberBox
         getal.AddValue("1.234,5")
