@@ -124,6 +124,22 @@ Public Class MainProgramTests
     End Sub
 
     <Fact>
+    Public Sub SupervisorKeepsItsReturnNameAndEmailWhenSaved()
+        NieuwPad()
+        StartAltijd()
+        Dim sup As New objUser
+        sup.ReadFile(instellingen, "SUP")
+        sup.naamInLoonAangifte = "Piet Jansen" : sup.EmailGebruiker = "piet@example.nl" : sup.WriteFile(False)
+        Startmodule.GetMethod("LeesUserList").Invoke(Nothing, Nothing)
+        Dim lijst = Start(Of frm_LijstGebruikers)()
+        wachtwoord = "pw1"
+        Veld(Of Button)(lijst, "cmd_Bewerken").PerformClick()
+        Dim gelezen As New objUser
+        gelezen.ReadFile(instellingen, "SUP")
+        Assert.Equal({"Piet Jansen", "piet@example.nl"}, {gelezen.naamInLoonAangifte, gelezen.EmailGebruiker})
+    End Sub
+
+    <Fact>
     Public Sub MenuItemStartsItsProgramWithTheLoginName()
         Dim pad = NieuwPad()
         StartAltijd()
