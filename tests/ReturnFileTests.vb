@@ -189,6 +189,25 @@ Public Class ReturnFileTests
         Assert.Equal({"1.270,00", "", ""}, {5, 9, 10}.Select(Function(k) tbl.Cells(p, k).Text))
     End Sub
 
+    ''' <summary>
+    ''' Jansen without a BSN, returned on the anonymous table 940 (matched by PersNr): his row and
+    ''' Pietersen's after it are both in the report, with no error.
+    ''' </summary>
+    <Fact>
+    Public Sub WabCheckKeepsTheEmployeesAfterOneWithoutBsn()
+        PadMetAangiften()
+        Dim em = Pad & "001/001EM0001.dat"
+        File.WriteAllLines(em, File.ReadAllLines(em).Select(Function(r, i) If(i = 8, "", r)))
+        For Each x In Directory.GetFiles(Pad & "001", "*.xml")
+            Dim tekst = File.ReadAllText(x), p = tekst.IndexOf("<LbTab>010</LbTab>")
+            File.WriteAllText(x, tekst.Substring(0, p) & "<LbTab>940</LbTab>" & tekst.Substring(p + 18))
+        Next
+        Dim f6 = WabControle(New Wabjaar.Frm3Log2)
+        Assert.Empty(meldingen)
+        Dim tbl = f6.CP.Body.Children.OfType(Of RenderTable).Single
+        Assert.Equal({"Jansen, J.-J.", "Pietersen, P.-P."}, Enumerable.Range(1, 2).Select(Function(r) tbl.Cells(r, 1).Text).OrderBy(Function(n) n))
+    End Sub
+
     <Fact>
     Public Sub WabCheckCountsAStarterFromHisFirstDay()
         PadMetAangiften()
