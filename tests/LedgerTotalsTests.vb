@@ -126,6 +126,21 @@ Public Class LedgerTotalsTests
         Assert.Equal("Totaal;;;;;;;80,00;505,05;0,2419;10.101,00;10.101,00;10.101,00;8.100,00;", File.ReadAllLines(bestand).Last)
     End Sub
 
+    ''' <summary>Jansen's 1040 + 1045 = 2085 hours are within 6 of the year's 261 × 8 = 2088: part-time factor 1.</summary>
+    <Fact>
+    Public Sub VerzamelLoonstaatGivesFactorOneForNearlyTheFullYearsHours()
+        BoekPeriodes()
+        Dim sl = Path.Combine(pad, "001", "001SL0001.dat"), regels = File.ReadAllLines(sl)
+        For Each u In {(4, "1040"), (27, "1045")}
+            Dim velden = regels(u.Item1).Split(";"c)
+            velden(3) = """" & u.Item2 & """"
+            regels(u.Item1) = String.Join(";", velden)
+        Next
+        File.WriteAllLines(sl, regels)
+        Dim preview = VerzamelLoonstaat(Sub(k) Return)
+        Assert.Equal({"2.085,00", "1,0000"}, {8, 9}.Select(Function(k) Cel(preview, "VerzamelLoonStaat", 1, k)))
+    End Sub
+
     <Fact>
     Public Sub VerzamelLoonstaatPdfKeepsItsPasswordAndTheMailGoesToLogiMail()
         BoekPeriodes()
