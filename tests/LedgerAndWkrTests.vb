@@ -176,6 +176,25 @@ Public Class LedgerAndWkrTests
     End Sub
 
     <Fact>
+    Public Sub WkrBookingAfterAnAbandonedChangeIsAdded()
+        WkrWerkgever()
+        Dim h = WKR.My.MyProject.Forms.FrmWkrHfd
+        h.Show()
+        h.CmdBoek.PerformClick()
+        Dim b = WKR.My.MyProject.Forms.FrmBoek
+        b.LL.SelectedIndex = 0
+        b.CmdChange.PerformClick()
+        b.CmdNw.PerformClick()
+        b.MebPerDatum.Text = "0103" : b.GBedrag.Text = "150,50" : b.TxtTekst.Text = "Fiets"
+        b.CmdGo.PerformClick()
+        Assert.Equal(3, b.LL.Items.Count)
+        b.CmdExit.PerformClick()
+        h.CmdSave.PerformClick()
+        h.Close()
+        WKR.My.MyProject.Forms.frmWgKies.Close()
+    End Sub
+
+    <Fact>
     Public Sub WkrOverviewIsPrintedAndItsLevyBooked()
         WkrWerkgever()
         Dim h = WKR.My.MyProject.Forms.FrmWkrHfd
