@@ -386,6 +386,15 @@ Public Class CalculationTests
         Assert.Equal(560.0, s("120"))
     End Sub
 
+    ''' <summary>A balance cap of 1000 (ResStam(1, 19)) above the 280 accrued leaves the accrual at 280.</summary>
+    <Fact>
+    Public Sub ReservationCapAboveTheAccrualKeepsTheAccrual()
+        Begin()
+        Dim s = Bereken("0001", Sub() ResStam(1, 19) = "1000")
+        Sluit()
+        Assert.Equal(280.0, s("951"))
+    End Sub
+
     ''' <summary>
     ''' Deduction slot 1 of employer 001 filled by vul in WgMut's frmAdvanced and saved, 0001 taking
     ''' part; what lees reads from the reopened slot comes back, and the calculation is begun.
