@@ -342,6 +342,8 @@ Public Class FrmPrint
         Catch ex As Exception
             GeneralFunctions.ErModule = "WKR - FrmPrint - CmdPrint_Click"
             GeneralFunctions.ErPres()
+            Me.Cursor = Cursors.Default
+            cmdPrint.Enabled = True
         End Try
     End Sub
     Private Sub cmdSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSetup.Click
@@ -359,6 +361,8 @@ Public Class FrmPrint
         Catch ex As Exception
             GeneralFunctions.ErModule = "WKR - FrmPrint - CmdSetup_Click"
             GeneralFunctions.ErPres()
+            Me.Cursor = Cursors.Default
+            cmdSetup.Enabled = True
         End Try
     End Sub
     Private Sub cmdPDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPDF.Click
