@@ -225,7 +225,7 @@ Public Class AnnualStatementTests
         Assert.True(Opent(map & "Jopg2020-W001E0002.pdf", ""))
         Assert.True(Opent(map & "Jopg2020-0002-111222333.pdf", ""))
         Assert.Equal(8, Directory.GetFiles(map, "*.pdf").Length)
-        Assert.Equal(4, meldingen.Count)                             ' one "opgeslagen" per mode 1 to 4
+        Assert.Equal(5, meldingen.Count)                             ' one "opgeslagen" per mode
     End Sub
 
     <Fact>
