@@ -101,6 +101,31 @@ Public Class ReturnFileTests
     End Sub
 
     <Fact>
+    Public Sub ImportedEmployeeWithoutBsnGetsNoBsnOfTheOneBefore()
+        NieuwPad()
+        StartAltijd()
+        Dim bron = Path.Combine(Path.GetTempPath(), "la-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(bron)
+        ' Pietersen, the second relation, without a BSN, as for an anonymous employee.
+        File.WriteAllText(Path.Combine(bron, "la.xml"), File.ReadAllText(Path.Combine(Aangiften, "001LA123456789L01_2002.xml")).Replace("<SofiNr>111222333</SofiNr>", ""))
+        Wgmut.ModWg.StartDezeModule() : WgNr = "002" : Wgmut.FrmNweWg.MaakWerkgever("algemeen.bra")
+        Beantwoord(Sub()
+                       ImpDerden.ImpDerdenStart()
+                       LeesWgDex()
+                       Dim f1 As New ImpDerden.Frm1Wgkies
+                       f1.Show() : f1.List1.SelectedIndex = 1 : f1.cmd_Volgende.PerformClick()
+                       ImpDerden.Bron = bron & "\" : ImpDerden.Unit4 = False
+                       ImpDerden.LASelectDex(1) = "la.xml" : ImpDerden.LASelectDexLaatste = 1
+                       Dim f5 As New ImpDerden.Frm5LAcontr
+                       f5.Show()
+                       Dim f7 As New ImpDerden.Frm7WgEmps
+                       f7.Show()
+                   End Sub)
+        Assert.Equal("1234.56.782", Regel(Pad & "002/002EM0001.dat", 9))
+        Assert.Equal("", Regel(Pad & "002/002EM0002.dat", 9))
+    End Sub
+
+    <Fact>
     Public Sub MonthChosenInTheWizardGivesTheMonthTable()
         NieuwPad()
         StartAltijd()
