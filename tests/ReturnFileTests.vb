@@ -199,6 +199,25 @@ Public Class ReturnFileTests
     End Sub
 
     <Fact>
+    Public Sub Unit4ReturnWithAnOpeningTagAfterTheLastClosingTagIsChecked()
+        NieuwPad()
+        Dim bron = Path.Combine(Path.GetTempPath(), "la-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(bron)
+        ' Unit4 puts several elements on a line: this line ends in an opening tag.
+        File.WriteAllText(Path.Combine(bron, "a.xml"), File.ReadAllText(Path.Combine(Aangiften, "001LA123456789L01_2001.xml")).Replace("</DatEindTv>" & vbLf, "</DatEindTv>"))
+        ImpDerden.Bron = bron & "\" : ImpDerden.Unit4 = True
+        ImpDerden.LASelectDex(1) = "a.xml" : ImpDerden.LASelectDexLaatste = 1
+        Dim f5 As New ImpDerden.Frm5LAcontr
+        Try
+            Beantwoord(Sub() f5.Show())
+        Finally
+            ImpDerden.Unit4 = False
+        End Try
+        Assert.Empty(meldingen)
+        Assert.True(f5.cmd_Volgende.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub WabCheckGivesWeeklyHoursAndExcessByHand()
         PadMetAangiften()
         Dim f6 = WabControle(New Wabjaar.Frm3Log2)
