@@ -250,7 +250,7 @@ Partial Module ModBereek
                 uam = 0
                 ' Rows are matched on employee and WgNr. Each matching row with nonzero column 8
                 ' overwrites UUVast, so the last match wins, even over the de-duplication above.
-                Do While uam <= UIlaatste And UIlaatste <> 0
+                Do While uam < UIlaatste And UIlaatste <> 0
                     uam = uam + 1
                     If Val(UI(uam, 2)) = Val(EmpNr) Then
                         If Val(WgNr) = Val(UI(uam, 1)) Then
