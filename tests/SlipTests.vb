@@ -133,6 +133,22 @@ Public Class SlipTests
         Assert.Empty(meldingen)
     End Sub
 
+    ''' <summary>Bank saving (slip row 17) under a short savings name in Emp(12) gets its row.</summary>
+    <Fact>
+    Public Sub BankSavingUnderAShortNameIsOnTheSlip()
+        Dim pad = Werkgever()
+        Dim em = Path.Combine(pad, "001", "001EM0001.dat")
+        Dim r = File.ReadAllLines(em) : r(11) = "Spaarrekening" : File.WriteAllLines(em, r)
+        LeesSlipFile("001", "0001") : lsf(22 + 17, 1) = "150.00" : SchrijfSlipFile("001", "0001")
+        Printen("GetAlgemeneGegevens")
+        Dim keuze = Start(Of frm_01Keuze)()
+        Veld(Of ListView)(keuze, "lvw_Slips").Items(1).Selected = True
+        Veld(Of Button)(keuze, "cmd_SalarisSpecificatie").PerformClick()
+        Dim spec = Specificaties(Application.OpenForms.OfType(Of frm_01PrintSlipFile).Single).Single
+        Assert.Contains("|Netto Spaarrekening=150,00", Regels(spec))
+        Assert.Empty(meldingen)
+    End Sub
+
     ''' <summary>
     ''' The preview's Print button on the default printer: the PDF printer of the README (cups-pdf) writes
     ''' the slip to its Out folder (cups-pdf.conf; ${HOME} is the job owner's home in /etc/passwd, not $HOME).
