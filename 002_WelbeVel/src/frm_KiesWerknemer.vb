@@ -844,7 +844,7 @@ Public Class frm_KiesWerknemer
                 Dim currentScreen As Screen = Screen.FromControl(Me)
                 ' Only the vertical position changes: the form is centred in the working area of
                 ' its current screen and keeps its X.
-                If wasResized Then Me.Location = New Point(Me.Location.X, currentScreen.WorkingArea.Height / 2 - ((Me.Height / 2))) 'middenpos
+                If wasResized Then Me.Location = New Point(Me.Location.X, currentScreen.WorkingArea.Top + currentScreen.WorkingArea.Height / 2 - ((Me.Height / 2))) 'middenpos
             End If
 
         Catch ex As Exception
