@@ -1248,7 +1248,7 @@ Public Class frm_KiesWerknemer
                 S = Screen.FromControl(Me)
 
                 If fullScreen Then
-                    Me.Location = New System.Drawing.Point(Location.X, (S.WorkingArea.Height / 2) - (Me.Height / 2))
+                    Me.Location = New System.Drawing.Point(Location.X, S.WorkingArea.Top + (S.WorkingArea.Height / 2) - (Me.Height / 2))
                 End If
 
             End If
