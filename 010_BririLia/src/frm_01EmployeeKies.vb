@@ -611,7 +611,7 @@ Public Class frm_01EmployeeKies
             If max Then
                 Dim currentScreen As Screen = Screen.FromControl(Me)
                 If max = True Then
-                    Me.Location = New Point(Location.X, CInt((currentScreen.WorkingArea.Height / 2) - (Me.Height / 2)))
+                    Me.Location = New Point(Location.X, currentScreen.WorkingArea.Top + CInt((currentScreen.WorkingArea.Height / 2) - (Me.Height / 2)))
                 End If
             End If
         Catch ex As Exception
