@@ -48,18 +48,7 @@ Public Class frm_Gebruiker
           Me.cmd_Assistent.Enabled = False
           Me.grp_Toegangen.Enabled = False
           SetCheckBoxen(True, True)
-          Me.lgs_Administratie1.AddValue(gebruikerToEdit.administratieBlocked1)
-          Me.lgs_Administratie2.AddValue(gebruikerToEdit.administratieBlocked2)
-          Me.lgs_Administratie3.AddValue(gebruikerToEdit.administratieBlocked3)
-          Me.lgs_Administratie4.AddValue(gebruikerToEdit.administratieBlocked4)
-          Me.lgs_AdministratieToegang.AddValue(gebruikerToEdit.alleenToegangTot)
-          Me.txt_LoonAangifteNaam.Text = gebruikerToEdit.naamInLoonAangifte
-          Me.txt_LoonAangifteTelNr.Text = gebruikerToEdit.telInLoonAangifte
-          Try
-            txt_Email.Text = gebruikerToEdit.EmailGebruiker
-          Catch ex As Exception
-            txt_Email.Text = ""
-          End Try
+          VulAdministratiesEnAangifte()
           Exit Sub
         End If
       End If
@@ -100,26 +89,31 @@ Public Class frm_Gebruiker
       Me.chk_Import.Checked = ConvertToInt32(gebruikerRechten.Substring(43, 1))
       Me.chk_CheckList.Checked = ConvertToInt32(gebruikerRechten.Substring(45, 1))
       Me.chk_Opslag.Checked = ConvertToInt32(gebruikerRechten.Substring(46, 1))
-      Fase = 27
-      Me.lgs_Administratie1.AddValue(gebruikerToEdit.administratieBlocked1)
-      Fase = 271
-      Me.lgs_Administratie2.AddValue(gebruikerToEdit.administratieBlocked2)
-      Fase = 272
-      Me.lgs_Administratie3.AddValue(gebruikerToEdit.administratieBlocked3)
-      Fase = 273
-      Me.lgs_Administratie4.AddValue(gebruikerToEdit.administratieBlocked4)
-      Fase = 29
-      Me.lgs_AdministratieToegang.AddValue(gebruikerToEdit.alleenToegangTot)
-      Fase = 31
-      Me.txt_LoonAangifteNaam.Text = gebruikerToEdit.naamInLoonAangifte
-      Me.txt_LoonAangifteTelNr.Text = gebruikerToEdit.telInLoonAangifte
-      Try
-        txt_Email.Text = gebruikerToEdit.EmailGebruiker
-      Catch ex As Exception
-        txt_Email.Text = ""
-      End Try
+      VulAdministratiesEnAangifte()
     Catch ex As Exception
       ErModule = procName : ErPres()
+    End Try
+  End Sub
+
+  ' The blocked administrations, the payroll-return name and phone and the email, for SUP too.
+  Private Sub VulAdministratiesEnAangifte()
+    Fase = 27
+    Me.lgs_Administratie1.AddValue(gebruikerToEdit.administratieBlocked1)
+    Fase = 271
+    Me.lgs_Administratie2.AddValue(gebruikerToEdit.administratieBlocked2)
+    Fase = 272
+    Me.lgs_Administratie3.AddValue(gebruikerToEdit.administratieBlocked3)
+    Fase = 273
+    Me.lgs_Administratie4.AddValue(gebruikerToEdit.administratieBlocked4)
+    Fase = 29
+    Me.lgs_AdministratieToegang.AddValue(gebruikerToEdit.alleenToegangTot)
+    Fase = 31
+    Me.txt_LoonAangifteNaam.Text = gebruikerToEdit.naamInLoonAangifte
+    Me.txt_LoonAangifteTelNr.Text = gebruikerToEdit.telInLoonAangifte
+    Try
+      txt_Email.Text = gebruikerToEdit.EmailGebruiker
+    Catch ex As Exception
+      txt_Email.Text = ""
     End Try
   End Sub
 
