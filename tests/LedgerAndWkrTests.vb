@@ -154,6 +154,9 @@ Public Class LedgerAndWkrTests
         h.Show()
         h.CmdBoek.PerformClick()
         Dim b = WKR.My.MyProject.Forms.FrmBoek
+        ' A change abandoned by New does not turn the new booking into a change.
+        b.LL.SelectedIndex = 0
+        b.CmdChange.PerformClick()
         b.CmdNw.PerformClick()
         b.MebPerDatum.Text = "0103" : b.GBedrag.Text = "150,50" : b.TxtTekst.Text = "Fiets"
         b.CmdGo.PerformClick()
@@ -171,25 +174,6 @@ Public Class LedgerAndWkrTests
         WkrMod.LeesWkr("001")
         Assert.Equal({"Fiets", "350", "Kerstpakketten", "200"}, {WkrMod.Boekingen(11, 3), WkrMod.Boekingen(11, 2), WkrMod.Boekingen(12, 3), WkrMod.Boekingen(12, 2)})
         Assert.Equal(12, WkrMod.BoeT)
-        h.Close()
-        WKR.My.MyProject.Forms.frmWgKies.Close()
-    End Sub
-
-    <Fact>
-    Public Sub WkrBookingAfterAnAbandonedChangeIsAdded()
-        WkrWerkgever()
-        Dim h = WKR.My.MyProject.Forms.FrmWkrHfd
-        h.Show()
-        h.CmdBoek.PerformClick()
-        Dim b = WKR.My.MyProject.Forms.FrmBoek
-        b.LL.SelectedIndex = 0
-        b.CmdChange.PerformClick()
-        b.CmdNw.PerformClick()
-        b.MebPerDatum.Text = "0103" : b.GBedrag.Text = "150,50" : b.TxtTekst.Text = "Fiets"
-        b.CmdGo.PerformClick()
-        Assert.Equal(3, b.LL.Items.Count)
-        b.CmdExit.PerformClick()
-        h.CmdSave.PerformClick()
         h.Close()
         WKR.My.MyProject.Forms.frmWgKies.Close()
     End Sub
