@@ -276,12 +276,14 @@ Public Class AnnualStatementTests
     <Fact>
     Public Sub YearTotalsFollowTheFlagsCodesAndRounding()
         Werkgever()
-        Wijzig("001EM0001.dat", Sub(r) r(124) = "200")
+        Wijzig("001EM0001.dat", Sub(r)
+                                     r(124) = "200" : r(140) = "12.40"           ' Emp(141): master amount of slot 11, WNSWE*
+                                 End Sub)
         Boek("0001", "1000.60", "101", "410;1000.60;-100.10", "102;;25.90", "103;;10.50", "104;;300.70", "105;;-50.20")
         Boek("0001", "500.20", "100", "410;500.20;-50.05", "401;;99.99")
         Dim o = Kies("cmd_Print").opgaves.Single
-        Assert.Equal({1700.0, 151, 1100, 25, 10, 300, 51}, {o.loonVoorloonHeffing, o.ingehoudenLoonHeffing, o.loonVoorZvw,
-                     o.algemeneOnkostenvergoeding, o.kinderOpvangVergoeding, o.autoZaak, o.autoEigenBijdrage})
+        Assert.Equal({1700.0, 151, 1100, 25, 10, 300, 51, 13}, {o.loonVoorloonHeffing, o.ingehoudenLoonHeffing, o.loonVoorZvw,
+                     o.algemeneOnkostenvergoeding, o.kinderOpvangVergoeding, o.autoZaak, o.autoEigenBijdrage, o.socialeLastenWgDeel})
         Assert.Empty(meldingen)
     End Sub
 

@@ -1171,16 +1171,6 @@ Public Class frm_KiesWerknemer
             Loop
 
 
-            x = 1
-            Do Until x > 30
-                If WG(x * 30 + 22) = "WNSWE*" Then
-                    WgdSocl = WgdSocl + ConvertToDouble(Emp(x + 130))
-                    Exit Do
-                End If
-                x = x + 1
-            Loop
-
-
         Catch ex As Exception
             ErModule = "Jaaropgaaf - frmKiesWerknemer - GetCumulatieven"
             ErPres()
