@@ -292,6 +292,7 @@ Public Class AnnualStatementTests
         Werkgever()
         Boek("0001", "1000", "111", "410;1000;-100")
         Assert.Equal({"0001"}, Kies("cmd_PrintAll", Sub(k) Veld(Of CheckBox)(k, "chk_NulOverslaan").Checked = True).opgaves.Select(Function(o) o.werkNemerNummer))
+        Assert.Equal({"0001", "0002"}, Kies("cmd_PrintAll", Sub(k) Veld(Of CheckBox)(k, "chk_NulOverslaan").Checked = False).opgaves.Select(Function(o) o.werkNemerNummer))
         Kiezer().Close()
         Vlaggen()
         Dim zonder = Kies("cmd_PrintAll", Sub(k) Veld(Of CheckBox)(k, "chk_AlleenZonderEmail").Checked = True).opgaves.Single

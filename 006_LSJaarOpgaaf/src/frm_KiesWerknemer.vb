@@ -272,7 +272,7 @@ Public Class frm_KiesWerknemer
             ' During Load the stored last employee is kept so FillListWerknemers can reselect it;
             ' after Load, "0" makes the first employee the default.
             If Not fromLoad Then instellingen.werkNemerLaatstGeopend = "0"
-            ' listWerkNemers is shared with the batch print, whose filters remove entries from it.
+            ' listWerkNemers is shared with the batch print, whose filters work on a copy of it.
             listWerkNemers = werkNemer.ReadFile(instellingen, instellingen.werkGeverLaatstGeopend)
 
             FillListWerknemers()
@@ -667,12 +667,12 @@ Public Class frm_KiesWerknemer
     End Sub
 
     ''' <summary>
-    ''' Applies the optional filters by removing entries from the shared listWerkNemers, then builds
-    ''' a statement per remaining employee. The removals stay in that list until another employer is
-    ''' selected, which reloads it.
+    ''' Applies the optional filters by removing entries from a copy of the shared listWerkNemers
+    ''' (the local of the same name shadows it), then builds a statement per remaining employee.
     ''' </summary>
     Private Sub GetGegevensAlleWerknemers()
         'Versie 2020
+        Dim listWerkNemers As New List(Of objListWerkNemer)(JaarOpgaafGeneral.listWerkNemers)
         Dim x As Integer
         Dim uurSom As Double
         Dim i As Integer
