@@ -130,6 +130,9 @@ Public Class EmployerTests
                        f.MebUvi.Text = "004-123456780101"
                        f.UviControleGak()
                        Assert.Equal(1, Fout)
+                       f.MebUvi.Text = "018-000000000056"
+                       GetType(frmWgMut).GetMethod("MebUvi_LostFocus", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, EventArgs.Empty})
+                       Assert.Contains("De proef op het Detamnummer faalt. Druk F2 voor help.", teksten)
                        f.Close()
                    End Sub)
         Assert.Equal({"Controle", "Invoercontrole"}, meldingen.Distinct)

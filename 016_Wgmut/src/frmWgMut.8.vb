@@ -14,8 +14,6 @@ Partial Public Class frmWgMut
         Try
             Fase = 0 : ErBnaam = ""
             If SectorBouw Then Exit Sub
-            ' A number starting with 018 is accepted here without any further check.
-            If Strings.Left(MebUvi.Text, 3) = "018" Then Exit Sub
             ' A 000 prefix resets the whole field to zeros and is accepted as it is.
             If Strings.Left(MebUvi.Text, 3) = "000" Then MebUvi.Text = "000-000000000000" : Exit Sub
             Dim j As Integer
