@@ -322,6 +322,35 @@ Public Class CalculationTests
         Assert.Equal(104.4, UrenVanGuren)
     End Sub
 
+    ''' <summary>
+    ''' A quarterly employee's 3500 as a day rate over 261 days a year (WG(43) position 4 "0"):
+    ''' 3500 x 4 / 261 = 53.64 a day; 30 days in service 1609.20, 65 wage days 3486.59, 5 sick
+    ''' days 268.20 off.
+    ''' </summary>
+    <Fact>
+    Public Sub QuarterlySalaryScalesByTheDay()
+        Begin()
+        Dim ja = Beantwoord(DialogResult.Yes, New List(Of String))
+        For Each stap In {"dienst", "ziek"}
+            EmpNr = "0001" : BoekingLeeg() : Array.Clear(Wlk, 0, 155) : VanForm = "Kies"
+            Dim f As New frmEmolu
+            f.Show()
+            Dim roep = Function(naam As String, a As Object()) GetType(frmEmolu).GetMethod(naam, Alles).Invoke(f, a)
+            Emp(90) = "3" : WG(43) = "0000"
+            If stap = "dienst" Then
+                Assert.Equal(1609.2, roep("BerekenLoonBijInUitDienst", {30.0, False}))
+                f.GLD.Text = "65" : roep("GLD_LostFocus", {f.GLD, EventArgs.Empty})
+                Assert.Equal(3486.59, Val(Wlk(2, 1)))
+            Else
+                ZD = 5 : loonDagenVoorVerandering = loonDagen : f.GZiekProcent.Text = "100"
+                roep("BtnZiekProcentOK_Click", {f, EventArgs.Empty})
+                Assert.Equal({268.2, 3231.8}, {Val(Wlk(2, 1)), Val(Wlk(2, 2))})
+            End If
+            f.Dispose()
+        Next
+        ja.Dispose() : VanForm = ""
+    End Sub
+
     ''' <summary>Book then another: the booking is written and the choice screen comes back.</summary>
     <Fact>
     Public Sub BookThenAnotherReturnsToTheChoice()

@@ -234,7 +234,6 @@ Partial Public Class frmEmolu
                                     ElseIf Val(Emp(90)) = 2 Then
                                         NieuwBedrag = NieuwBedrag / loonDagen * Val(Emp(92))
                                     ElseIf Val(Emp(90)) = 3 Then
-                                        NieuwBedrag *= 4.0
                                         If Mid(WG(43) & "    ", 4, 1) = "0" Then
                                             NieuwBedrag = NieuwBedrag * 4.0 / 261 * 5.0
                                         ElseIf Mid(WG(43) & "    ", 4, 1) = "1" Then

@@ -125,8 +125,6 @@ Partial Public Class frmEmolu
 						ElseIf Val(Emp(90)) = 3 Then
 							' Week
 							Fase = 417
-							ZDVooreerste = ZDVooreerste * 4
-
 							If Mid(WG(43) & "    ", 4, 1) = "0" Then
 								ZDVooreerste = ((ZDVooreerste * 4 / 261) * 5)
 								'4*5
@@ -446,8 +444,6 @@ Partial Public Class frmEmolu
 					ZDVooreerste = ZDVooreerste / loonDagen * Val(Emp(92))
 				ElseIf Val(Emp(90)) = 3 Then
 					' Week
-					ZDVooreerste = ZDVooreerste * 4
-
 					If Mid(WG(43) & "    ", 4, 1) = "0" Then
 						ZDVooreerste = ((ZDVooreerste * 4 / 261) * 5)
 						'4*5
