@@ -20,7 +20,8 @@ Public Class EmployerTests
                                        meldingen.Add(f.Text) : f.DialogResult = DialogResult.Yes
                                        teksten.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)))
                                    ElseIf f.GetType Is GetType(Form) AndAlso f.Modal AndAlso f.DialogResult = DialogResult.None Then
-                                       f.Controls.OfType(Of TextBox).Single.Text = antwoorden.Dequeue : f.DialogResult = DialogResult.OK
+                                       Dim a = antwoorden.Dequeue     ' Nothing: Cancel
+                                       f.Controls.OfType(Of TextBox).Single.Text = a : f.DialogResult = If(a Is Nothing, DialogResult.Cancel, DialogResult.OK)
                                    End If
                                Next
                            End Sub
@@ -50,12 +51,16 @@ Public Class EmployerTests
                        Assert.Equal("40", f.GUren.Text)
                        f.txtNaam.Text = "Bakkerij De Korf"
                        f.txtPlaats.Text = "Utrecht"
+                       antwoorden.Enqueue("00012") : antwoorden.Enqueue(Nothing)
+                       Dim pvfDigi = GetType(frmWgMut).GetMethod("CmdPvfDigi_Click", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       pvfDigi.Invoke(f, {f, EventArgs.Empty}) : pvfDigi.Invoke(f, {f, EventArgs.Empty})
                        f.Close()
                        WG(1) = "" : WG(5) = ""
                        Dim g As New frmWgMut
                        g.Show()
                        Assert.Equal("Bakkerij De Korf", g.txtNaam.Text)
                        Assert.Equal("Utrecht", g.txtPlaats.Text)
+                       Assert.Equal("00012", WG(31))
                        g.Close()
                    End Sub)
         Assert.Empty(meldingen)

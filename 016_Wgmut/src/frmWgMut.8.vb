@@ -294,8 +294,9 @@ Partial Public Class frmWgMut
 
             Oude = Oude & Chr(13)
             Oude = Oude & "Geef hier het eerstvolgende nummer min 1 op: "
-            ' Cancel in InputBox returns an empty string, which is stored in WG(31).
-            WG(31) = InputBox(Oude, "Stipp volgnr digitale loonopgaaf", DefVal)
+            ' Cancel in InputBox returns an empty string, which leaves WG(31) as it was.
+            DefVal = InputBox(Oude, "Stipp volgnr digitale loonopgaaf", DefVal)
+            If DefVal <> "" Then WG(31) = DefVal
         Catch ex As Exception
             ErModule = "WG(dn) - FrmWgMut - CmdPvfDigi-click"
             ErPres()
