@@ -249,6 +249,13 @@ Public Class EmployerTests
                    End Sub)
         Dim afd = File.ReadAllLines(Pad & "005\005afd.dat")
         Assert.Equal({"""Exact""", """70"""}, {afd(100), afd(109)})
+        BHP(1) = "AccountView" : BHP(15) = "9"
+        Dim av As New frmExport
+        av.Show()
+        Assert.True(av.KpOnderdruk.Checked)
+        av.KpOnderdruk.Checked = False
+        av.Close()
+        Assert.Equal("", BHP(15))
     End Sub
 
     <Fact>

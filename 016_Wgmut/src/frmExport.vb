@@ -68,11 +68,14 @@ Public Class frmExport
             End If
 
             ' The suppress flag must come after the position count, because "9" overwrites it. For
-            ' ACCOUNTVIEW, Load reads "9" back as KpOnderdruk checked.
+            ' ACCOUNTVIEW, Load reads "9" back as KpOnderdruk checked, and the hidden box still
+            ' holds that marker when the box is unchecked, so it is cleared.
             BHP(15) = GKpPosities.Text
 
             If KpOnderdruk.Checked = True Then
                 BHP(15) = "9"
+            ElseIf UCase(BHP(1)) = "ACCOUNTVIEW" And BHP(15) = "9" Then
+                BHP(15) = ""
             End If
 
         Catch ex As Exception
