@@ -60,6 +60,10 @@ Public Class MainProgramTests
         Veld(Of Button)(wijzig, "cmd_Ok").PerformClick()
         instellingen = New objInstellingen : instellingen.ReadFile()
         Assert.Equal("geheim", instellingen.wachtWoord)
+        Dim leeg = Start(Of frm_WijzigWachtwoord)()
+        Veld(Of TextBox)(leeg, "txt_WachtWoordOud").Text = "geheim"
+        Veld(Of Button)(leeg, "cmd_Ok").PerformClick()
+        Assert.Contains("Veld 'wachtwoord nieuw' is verplicht.", meldingen)
 
         Dim login = Start(Of frm_Login)()
         Veld(Of TextBox)(login, "txt_Wachtwoord").Text = "fout"

@@ -17,17 +17,15 @@ Public Class frm_WijzigWachtwoord
     Try
       Fase = 0 : ErBnaam = ""
 
-      If nieuwWachtWoord = True Then
-        If txt_WachtwoordNieuw.Text.Trim.Length = 0 Then
-          MessageBox.Show("Veld 'wachtwoord nieuw' is verplicht.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
-          txt_WachtwoordNieuw.Focus()
-          Exit Sub
-        End If
-        If txt_WachtwoordControle.Text.Trim.Length = 0 Then
-          MessageBox.Show("Veld 'wachtwoord controle' is verplicht.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
-          txt_WachtwoordControle.Focus()
-          Exit Sub
-        End If
+      If txt_WachtwoordNieuw.Text.Trim.Length = 0 Then
+        MessageBox.Show("Veld 'wachtwoord nieuw' is verplicht.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        txt_WachtwoordNieuw.Focus()
+        Exit Sub
+      End If
+      If txt_WachtwoordControle.Text.Trim.Length = 0 Then
+        MessageBox.Show("Veld 'wachtwoord controle' is verplicht.", "LogiSal", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        txt_WachtwoordControle.Focus()
+        Exit Sub
       End If
       If nieuwWachtWoord = False Then
         If txt_WachtWoordOud.Text.Trim.Length = 0 Then
