@@ -13,7 +13,7 @@ Public Class MainProgramTests
     Private WithEvents beantwoord As New Timer With {.Interval = 50, .Enabled = True}
 
     ''' <summary>Message boxes are kept and answered Yes; the InputBox gets antwoord, frm_Gebruiker wachtwoord when empty (getoond keeps what it showed),
-    ''' Mono's print dialog OK (its default printer).</summary>
+    ''' Mono's print dialog OK (its default printer), its colour dialog Cancel.</summary>
     Private Sub beantwoord_Tick(sender As Object, e As EventArgs) Handles beantwoord.Tick
         For Each f In Application.OpenForms.Cast(Of Form).ToList
             Select Case f.GetType.Name
@@ -28,7 +28,8 @@ Public Class MainProgramTests
                     If getoond = "" Then Veld(Of TextBox)(f, "txt_Wachtwoord").Text = wachtwoord
                     Veld(Of Button)(f, "cmd_Ok").PerformClick()
                 Case "DialogForm"
-                    Veld(Of Button)(Veld(Of PrintDialog)(f, "owner"), "accept_button").PerformClick()
+                    Dim eigenaar = Veld(Of CommonDialog)(f, "owner")
+                    Veld(Of Button)(eigenaar, If(TypeOf eigenaar Is ColorDialog, "cancelButton", "accept_button")).PerformClick()
             End Select
         Next
     End Sub
@@ -169,6 +170,7 @@ Public Class MainProgramTests
         instellingen.KnoppenHoofdmenu = ""
         Dim knoppen = Start(Of frm_Knoppen)()
         Veld(Of Button)(knoppen, "btn_Sjabloon1").PerformClick()
+        Veld(Of Button)(knoppen, "btn_KleurBereken").PerformClick()
         Veld(Of Button)(knoppen, "cmd_Einde").PerformClick()
         instellingen = New objInstellingen : instellingen.ReadFile()
         Assert.StartsWith("H100/B100/BER255/PRI16711680/", instellingen.KnoppenHoofdmenu)

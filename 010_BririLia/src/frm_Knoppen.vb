@@ -203,7 +203,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurBereken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_KleurBereken.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurBereken : KiesKleur()
             kleurBereken = GekozenKleur
             btn_KleurBereken.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -214,9 +214,9 @@ Public Class frm_Knoppen
     Private Sub KiesKleur()
         Try
             If clr_KiesKleur.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                ' Cancel or white leaves GekozenKleur unchanged. It still holds the last colour
-                ' picked for any button, or Nothing before the first pick, and every caller copies
-                ' it into its own field all the same. The colour buttons draw their text in white.
+                ' Cancel or white leaves GekozenKleur unchanged. Each caller sets it to its own
+                ' field first, so the button keeps its colour. The colour buttons draw their text
+                ' in white.
                 If clr_KiesKleur.Color <> Color.White Then
                     ' ToOle stores a colour as red + green*256 + blue*65536, so a pure red from
                     ' the dialog is saved as "255".
@@ -277,7 +277,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurPrintenSlips_Click(sender As Object, e As EventArgs) Handles btn_KleurPrintenSlips.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurPrintenSlips : KiesKleur()
             kleurPrintenSlips = GekozenKleur
             btn_KleurPrintenSlips.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -287,7 +287,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurBetalen_Click(sender As Object, e As EventArgs) Handles btn_KleurBetalen.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurBetalen : KiesKleur()
             kleurBetalen = GekozenKleur
             btn_KleurBetalen.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -297,7 +297,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurWkr_Click(sender As Object, e As EventArgs) Handles btn_KleurWkr.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurWkr : KiesKleur()
             kleurWkr = GekozenKleur
             btn_KleurWkr.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -307,7 +307,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurLA_Click(sender As Object, e As EventArgs) Handles btn_KleurLA.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurLA : KiesKleur()
             kleurLA = GekozenKleur
             btn_KleurLA.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -317,7 +317,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurJournaal_Click(sender As Object, e As EventArgs) Handles btn_KleurJournaal.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurJournaal : KiesKleur()
             kleurJournaal = GekozenKleur
             btn_KleurJournaal.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -327,7 +327,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurWg_Click(sender As Object, e As EventArgs) Handles btn_KleurWg.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurWg : KiesKleur()
             kleurWg = GekozenKleur
             btn_KleurWg.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -337,7 +337,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurEmp_Click(sender As Object, e As EventArgs) Handles btn_KleurEmp.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurEmp : KiesKleur()
             kleurEmp = GekozenKleur
             btn_KleurEmp.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -347,7 +347,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurLooncode_Click(sender As Object, e As EventArgs) Handles btn_KleurLooncode.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurLooncode : KiesKleur()
             kleurLooncode = GekozenKleur
             btn_KleurLooncode.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -357,7 +357,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurVerwijder_Click(sender As Object, e As EventArgs) Handles btn_KleurVerwijder.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurVerwijderen : KiesKleur()
             kleurVerwijderen = GekozenKleur
             btn_KleurVerwijder.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -367,7 +367,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurHelp_Click(sender As Object, e As EventArgs) Handles btn_KleurHelp.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurHelp : KiesKleur()
             kleurHelp = GekozenKleur
             btn_KleurHelp.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -377,7 +377,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurEinde_Click(sender As Object, e As EventArgs) Handles btn_KleurEinde.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurEinde : KiesKleur()
             kleurEinde = GekozenKleur
             btn_KleurEinde.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
@@ -503,7 +503,7 @@ Public Class frm_Knoppen
 
     Private Sub btn_KleurKnoppen_Click(sender As Object, e As EventArgs) Handles btn_KleurKnoppen.Click
         Try
-            KiesKleur()
+            GekozenKleur = kleurKnoppen : KiesKleur()
             kleurKnoppen = GekozenKleur
             btn_KleurKnoppen.BackColor = ColorTranslator.FromOle(ConvertToInt32(GekozenKleur))
         Catch ex As Exception
