@@ -325,13 +325,13 @@ Public Class CalculationTests
     ''' <summary>
     ''' A quarterly employee's 3500 as a day rate over 261 days a year (WG(43) position 4 "0"):
     ''' 3500 x 4 / 261 = 53.64 a day; 30 days in service 1609.20, 65 wage days 3486.59, 5 sick
-    ''' days 268.20 off.
+    ''' days 268.20 off. Days set to 0 with only a bonus line: zeroing the salary leaves the bonus.
     ''' </summary>
     <Fact>
     Public Sub QuarterlySalaryScalesByTheDay()
         Begin()
         Dim ja = Beantwoord(DialogResult.Yes, New List(Of String))
-        For Each stap In {"dienst", "ziek"}
+        For Each stap In {"dienst", "ziek", "nul"}
             EmpNr = "0001" : BoekingLeeg() : Array.Clear(Wlk, 0, 155) : VanForm = "Kies"
             Dim f As New frmEmolu
             f.Show()
@@ -341,6 +341,10 @@ Public Class CalculationTests
                 Assert.Equal(1609.2, roep("BerekenLoonBijInUitDienst", {30.0, False}))
                 f.GLD.Text = "65" : roep("GLD_LostFocus", {f.GLD, EventArgs.Empty})
                 Assert.Equal(3486.59, Val(Wlk(2, 1)))
+            ElseIf stap = "nul" Then
+                Wlk(1, 1) = "110" : Wlk(2, 1) = "500"
+                f.GLD.Text = "0" : roep("GLD_LostFocus", {f.GLD, EventArgs.Empty})
+                Assert.Equal({"1", "110"}, {CStr(WlkLaatste), Wlk(1, 1)})
             Else
                 ZD = 5 : loonDagenVoorVerandering = loonDagen : f.GZiekProcent.Text = "100"
                 roep("BtnZiekProcentOK_Click", {f, EventArgs.Empty})

@@ -298,7 +298,7 @@ Partial Public Class frmEmolu
                                 MessKop = "U heeft het aantal loondagen op 0 gezet"
                                 MessBody = "Wilt u het salaris ook nulstellen?"
                                 Antw = MessageBox.Show(MessBody, MessKop, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                                If Antw = DialogResult.Yes Then
+                                If Antw = DialogResult.Yes And WiHoogste > 0 Then
                                     ' The rows from the salary line onward shift down by one,
                                     ' which drops that line. The loop reads index WlkLaatste + 2,
                                     ' so Wlk needs that many columns.
