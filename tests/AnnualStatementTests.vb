@@ -87,7 +87,7 @@ Public Class AnnualStatementTests
 
     ''' <summary>The choices frm_KiesWerknemer keeps in its module (a new program start has them off).</summary>
     Private Shared Sub Vlaggen()
-        For Each vlag In {"NulOverslaan", "alleenZonderEmail", "VlgsModel"}
+        For Each vlag In {"NulOverslaan", "alleenZonderEmail", "VlgsModel", "EssAan"}
             GetType(frm_Print).Assembly.GetType("LS_JaarOpgaaf.JaarOpgaafGeneral").GetField(vlag).SetValue(Nothing, False)
         Next
     End Sub
@@ -194,9 +194,12 @@ Public Class AnnualStatementTests
         ' Wage, withheld tax, work credit, life course, Zvw wage, Zvw premium, employer's social
         ' charges, expenses, travel, car, own contribution.
         Dim jan = "6.100|1.131|500|0|6.100|409|62|0|80|0|0", piet = "4.001|600|500|0|4.001|269|40|0|0|0|0"
-        Assert.Equal({jan}, Kies("cmd_Print").getoond)
+        Dim een = Kies("cmd_Print")
+        Assert.Equal({jan}, een.getoond)
+        Assert.Equal(0, een.opgaves.Single.Ess)                      ' 0001 is on ESS, the option is off at the start
         Dim alle = Kies("cmd_PrintAll")
         Assert.Equal({jan, piet}, alle.getoond)
+        Assert.Equal({1, 0}, alle.opgaves.Select(Function(o) o.Ess))   ' frm_Print found ESS on for 001
         Assert.Equal({"001wn0001", "001wn0002"}, alle.opgaves.Select(Function(o) o.werkNemerLoonNummer))
         Assert.Equal({"0002"}, Kies("cmd_Print", Sub(k) Veld(Of ListBox)(k, "lst_WerkNemers").SelectedIndex = 1).opgaves.Select(Function(o) o.werkNemerNummer))
         Assert.Empty(meldingen)

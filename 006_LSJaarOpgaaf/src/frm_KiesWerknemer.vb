@@ -1034,8 +1034,6 @@ Public Class frm_KiesWerknemer
                 JaarOpgaafGeneral.jaarOpgaveGegevens = jaarOpgaveGegevens
             End If
 
-            jaarOpgaveGegevens.Ess = sociaalInformatie.Less
-
         Catch ex As Exception
             ErModule = "Jaaropgaaf - frmKiesWerknemer - VoorElkeSlip"
             ErPres()
